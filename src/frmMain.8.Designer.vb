@@ -1,0 +1,50 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnSichtProfile As System.Windows.Forms.RibbonButton
+    Friend WithEvents RibbonSeparator2 As System.Windows.Forms.RibbonSeparator
+    Friend WithEvents btnSichtSpeichern As System.Windows.Forms.RibbonButton
+    Friend WithEvents RibbonSeparator3 As System.Windows.Forms.RibbonSeparator
+    Friend WithEvents pnlSichtprofile As System.Windows.Forms.Panel
+    Friend WithEvents Label207 As System.Windows.Forms.Label
+    Friend WithEvents lvSichtprofile As System.Windows.Forms.ListView
+    Friend WithEvents gbAnsichtsprofil As System.Windows.Forms.GroupBox
+    Friend WithEvents btnSPLöschen As System.Windows.Forms.Button
+    Friend WithEvents btnSPSpeichern As System.Windows.Forms.Button
+    Friend WithEvents profilname As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cmbFelder As System.Windows.Forms.ComboBox
+    Friend WithEvents Label208 As System.Windows.Forms.Label
+    Friend WithEvents Label209 As System.Windows.Forms.Label
+    Friend WithEvents lvSPFelder As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblTabellentyp As System.Windows.Forms.Label
+    Friend WithEvents Label210 As System.Windows.Forms.Label
+    Friend WithEvents btnFeldFilter As System.Windows.Forms.Button
+    Friend WithEvents btnFeldRunter As System.Windows.Forms.Button
+    Friend WithEvents btnFeldHoch As System.Windows.Forms.Button
+    Friend WithEvents cmbSortDir As System.Windows.Forms.ComboBox
+    Friend WithEvents imglistSPTypen As System.Windows.Forms.ImageList
+    Friend WithEvents btnSichtprofilNeu As System.Windows.Forms.Button
+    Friend WithEvents menuNeuesAnsichtsprofil As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tsmiNeuesProfil As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnHandbuch As System.Windows.Forms.RibbonButton
+    Friend WithEvents chkNewsletter As System.Windows.Forms.CheckBox
+    Friend WithEvents chkVNNewsletter As System.Windows.Forms.CheckBox
+    Friend WithEvents chkEMNewsletter As System.Windows.Forms.CheckBox
+    Friend WithEvents btnAddIBAN As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnUnterrichtung As System.Windows.Forms.RibbonButton
+    Friend WithEvents chkXLSImportMitgliederIBAN As System.Windows.Forms.CheckBox
+    Friend WithEvents chkXLSImportVNIBAN As System.Windows.Forms.CheckBox
+    Friend WithEvents btnSEPAHandbuch As System.Windows.Forms.RibbonButton
+    Friend WithEvents RibbonButton1 As System.Windows.Forms.RibbonButton
+    Friend WithEvents btnUnterrichtungEinzel As System.Windows.Forms.RibbonButton
+    Friend WithEvents btnUnterrichtungMasse As System.Windows.Forms.RibbonButton
+    Friend WithEvents dtpSEPAUnterrichtung As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label211 As System.Windows.Forms.Label
+    Friend WithEvents dtpVNSEPAUnterrichtung As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label212 As System.Windows.Forms.Label
+    Friend WithEvents Label213 As System.Windows.Forms.Label
+    Friend WithEvents btnUpdateHistory As System.Windows.Forms.RibbonButton
+End Class

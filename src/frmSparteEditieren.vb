@@ -1,0 +1,3 @@
+Public Class frmSparteEditieren
+
+End Class
