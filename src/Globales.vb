@@ -96,7 +96,7 @@ Module Globales
     ''' "vereinsname".
     ''' </summary>
     Friend strVersicherungFelderIntern() As String = New String() {"id", "verwendungszweck", "grundwert", "zusatzbeitrag", _
-           "sonderbeitrag_nutzen", "beitrag", "verwaltungsgebuehr", "sparte", "anrede", "vn_ame", "vn_vorname", "vn_strasse", "vn_plz", "ort", "vn_telefon", "vn_email", _
+           "sonderbeitrag_nutzen", "beitrag", "verwaltungsgebuehr", "sparte", "anrede", "vn_name", "vn_vorname", "vn_strasse", "vn_plz", "vn_ort", "vn_telefon", "vn_email", _
            "bank_blz", "bank_institut", "bank_konto", "bank_inhaber", "abschlussdatum", "enddatum", "mitglied_id", "vereinsname", _
             "zusatzspalte1", "zusatzspalte2", "zusatzspalte3", "kommentar", "aktiv", "vn_email_aktiv", "vn_email_deaktivierungsdatum", "sepa_unterrichtung"}
 
@@ -104,9 +104,9 @@ Module Globales
     'Felder Mailingmodul
     Friend strMailingFelder() As String = New String() {"ID", "Adresse", "Bundesland", "Sparte", "Newsletter", "Newsletterdatum"}
     ''' <summary>
-    ''' Parallel to strMailingFelder by index; the label "Sparte" reads the column "schulform".
+    ''' Parallel to strMailingFelder by index; the label "Sparte" reads the column "sparte".
     ''' </summary>
-    Friend strMailingFelderIntern() As String = New String() {"id", "adresse", "bundesland", "schulform", "adresse_aktiv", "adresse_deaktivierungsdatum"}
+    Friend strMailingFelderIntern() As String = New String() {"id", "adresse", "bundesland", "sparte", "adresse_aktiv", "adresse_deaktivierungsdatum"}
 
     'Update-URL
     Friend strUpdateUrl As String = "www.update-server.example/noah"

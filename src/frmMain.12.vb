@@ -168,7 +168,7 @@ Partial Public Class frmMain
                        txtTemp.Tag = "email_aktiv" Or _
                        txtTemp.Tag = "vn_email_aktiv" Or _
                        txtTemp.Tag = "adresse_aktiv" Or _
-                       txtTemp.Tag = "sondebreitrag_nutzen" Then
+                       txtTemp.Tag = "sonderbeitrag_nutzen" Then
                         ' For flag columns, 1 and 0 are rewritten to TRUE and FALSE in the box
                         ' itself, so the user sees the typed text change.
                         If txtTemp.Text = "1" Then

@@ -189,9 +189,9 @@ Partial Public Class frmMain
         If tabelle.StartsWith("verband") Then
             comDel = New MySqlCommand("DELETE FROM `verbandsmitglieder` WHERE `id` = '" & id & "'", con)
             comDel.ExecuteNonQuery()
-            ' In buchungen, notizen and dokumente, `table` = '1' marks rows that belong to a
-            ' member and '2' rows that belong to an insurance entry. fremdschluessel holds the
-            ' owner's id.
+            ' `table` = '1' marks rows that belong to a member; an insurance entry's rows are
+            ' '2' in buchungen and '3' in notizen, and its documents are stored under the member
+            ' ('1') with sekundaerschluessel = the entry's id. fremdschluessel holds the owner's id.
             comDel = New MySqlCommand("DELETE FROM `buchungen` WHERE `table` = '1' AND `fremdschluessel` = '" & id & "'", con)
             comDel.ExecuteNonQuery()
             comDel = New MySqlCommand("DELETE FROM `notizen` WHERE `table` = '1' AND `fremdschluessel` = '" & id & "'", con)
@@ -236,9 +236,9 @@ Partial Public Class frmMain
             comDel.ExecuteNonQuery()
             comDel = New MySqlCommand("DELETE FROM `buchungen` WHERE `table` = '2' AND `fremdschluessel` = '" & id & "'", con)
             comDel.ExecuteNonQuery()
-            comDel = New MySqlCommand("DELETE FROM `notizen` WHERE `table` = '2' AND `fremdschluessel` = '" & id & "'", con)
+            comDel = New MySqlCommand("DELETE FROM `notizen` WHERE `table` = '3' AND `fremdschluessel` = '" & id & "'", con)
             comDel.ExecuteNonQuery()
-            comDel = New MySqlCommand("SELECT `id` FROM `dokumente` WHERE `table` = '2' AND `fremdschluessel` = '" & id & "'", con)
+            comDel = New MySqlCommand("SELECT `id` FROM `dokumente` WHERE `table` = '1' AND `sekundaerschluessel` = '" & id & "'", con)
             rdrDel = comDel.ExecuteReader()
             Dim del As New List(Of Integer)
             Do While rdrDel.Read()

@@ -136,9 +136,8 @@ Partial Public Class frmMain
 				End If
 			Else
 				Dim editKonto As New frmKontoEditieren
-				' This takes the first list box named "Kontenliste" found anywhere inside the tab
-				' control.
-				Dim selectedIndex As Integer = CType(CType(tcVereine.Controls.Find("Kontenliste", True).First, ListBox).SelectedIndex, Integer)
+				' The list box named "Kontenliste" on the clicked button's tab page.
+				Dim selectedIndex As Integer = CType(CType(CType(sender, Button).Parent.Controls.Find("Kontenliste", True).First, ListBox).SelectedIndex, Integer)
 				' When nothing is selected, the method leaves before any connection is opened.
 				If selectedIndex = -1 Then Exit Sub
 				Dim KID As Integer
