@@ -446,7 +446,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub RedrawFilterboxesBUCHUNG()
+    Private Sub RedrawFilterboxesBUCHUNG() Handles dgBuchungen.Scroll
         Try
             Dim headr As Integer = -1
             ' Probes every pixel across the header at y = 3; a 600-pixel-wide grid means 601 hit

@@ -293,7 +293,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub RedrawFilterboxesBRIEFE()
+    Private Sub RedrawFilterboxesBRIEFE() Handles dgBriefe.Scroll
         Try
             Dim DisplayedColumn As Integer = -1
             ' Scans each pixel across the grid, just below its top edge, to find the column under

@@ -131,7 +131,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub VorlageÖffnen(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvVorlagen.MouseDoubleClick
+    Private Sub VorlageÖffnen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvVorlagen.MouseDoubleClick, btnVorlageVorschau.Click
         Try
             'Vorlage öffnen:
             If (lvVorlagen.SelectedIndices.Count > 0) Then
@@ -186,7 +186,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub NeueVorlage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNeueVorlage.Click
+    Private Sub NeueVorlage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNeueVorlage.Click, btnVorlageNeu.Click
         Try
             Dim frmÜbersicht As New frmDokumentImportieren
             For Each Kategorie In sDokumentkategorien

@@ -137,7 +137,7 @@ Partial Public Class frmMain
             SysInfo.AddMessage("Es ist ein Fehler in UpdateViewWithFiltersEMAIL() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub
-    Private Sub RedrawFilterboxesEMAIL()
+    Private Sub RedrawFilterboxesEMAIL() Handles dgMailing.Scroll
         Try
             Dim shownindex As Integer = -1
             ' Walks the header row (y = 3) pixel by pixel and hit-tests each x. The first pixel of

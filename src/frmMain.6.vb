@@ -284,7 +284,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub RedrawFilterboxes()
+    Private Sub RedrawFilterboxes() Handles dgView.Scroll
         Try
             Dim intLastColumn As Integer = -1
             ' Each pixel across the grid is hit-tested at y = 3, in the header row, so columns are
