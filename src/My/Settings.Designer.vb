@@ -38,6 +38,78 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public Property DBHost() As String
+            Get
+                Return CType(Me("DBHost"),String)
+            End Get
+            Set
+                Me("DBHost") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("3306")>  _
+        Public Property DBPort() As String
+            Get
+                Return CType(Me("DBPort"),String)
+            End Get
+            Set
+                Me("DBPort") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("noah")>  _
+        Public Property DBDatenbank() As String
+            Get
+                Return CType(Me("DBDatenbank"),String)
+            End Get
+            Set
+                Me("DBDatenbank") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("noah")>  _
+        Public Property DBBenutzer() As String
+            Get
+                Return CType(Me("DBBenutzer"),String)
+            End Get
+            Set
+                Me("DBBenutzer") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property DBPasswort() As String
+            Get
+                Return CType(Me("DBPasswort"),String)
+            End Get
+            Set
+                Me("DBPasswort") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property UpdatePfad() As String
+            Get
+                Return CType(Me("UpdatePfad"),String)
+            End Get
+            Set
+                Me("UpdatePfad") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
