@@ -425,7 +425,7 @@ Partial Public Class frmMain
                     ' The column name in Tag is how RedrawFilterboxesBUCHUNG pairs each box with
                     ' its column.
                     txtBox.Tag = dgBuchungen.Columns(i).Name
-                    AddHandler txtBox.TextChanged, AddressOf filtereDGBUCHUNG
+                    AddHandler txtBox.TextChanged, AddressOf DatensätzeFilternBUCHUNG
                     pnlFilters2.Controls.Add(txtBox)
                     i += 1
                 End While

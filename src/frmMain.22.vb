@@ -21,7 +21,7 @@ Partial Public Class frmMain
             If (pnlVorlagen.Visible = True) Then
                 Me.ApplyPermissions(btnVorlagen)
             Else
-                Me.ApplyPermissions()
+                Me.ApplyPermissions(Nothing)
             End If
 
             cmbVorlageKategorie.Items.Clear()

@@ -124,7 +124,7 @@ Partial Public Class frmMain
                     tx.Top = 1
                     tx.Width = dgMailing.Columns(i).Width
                     tx.Tag = dgMailing.Columns(i).Name
-                    AddHandler tx.TextChanged, AddressOf Me.Filterboxes_TextChanged
+                    AddHandler tx.TextChanged, AddressOf Me.DatensätzeFilternEMAIL
                     pnlFilters3.Controls.Add(tx)
                     i += 1
                 End While

@@ -10,7 +10,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Wird ausgelöst, wenn in der Detailansicht auf den Button 'Email' geklickt wird.
     ''' </summary>
-    Private Sub Einzelmail(sender As Object, e As EventArgs) Handles btnEmailEinzel.Click
+    Private Sub Einzelmail(sender As Object, e As EventArgs) Handles btnEmailEinzel.Click, btnMailing1.Click, btnMailing2.Click, btnMailing3.Click
         Try
             Dim frmEmail As New frmEmail
 

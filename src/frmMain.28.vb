@@ -78,7 +78,7 @@ Partial Public Class frmMain
                     ReDim blnSichtSaved(Globales.strVerbandFelder.Count - 1)
                     ReDim intSortSaved(Globales.strVerbandFelder.Count - 1)
                     strTabellentyp = "verband"
-                    For x = 0 To Globales.strVerbandFelder.Count - 1
+                    For x As Integer = 0 To Globales.strVerbandFelder.Count - 1
                         blnSichtSaved(x) = True
                         intSortSaved(x) = x
                     Next
@@ -86,7 +86,7 @@ Partial Public Class frmMain
                     ReDim blnSichtSaved(Globales.strVersicherungFelder.Count - 1)
                     ReDim intSortSaved(Globales.strVersicherungFelder.Count - 1)
                     strTabellentyp = "versicherung"
-                    For x = 0 To Globales.strVersicherungFelder.Count - 1
+                    For x As Integer = 0 To Globales.strVersicherungFelder.Count - 1
                         blnSichtSaved(x) = True
                         intSortSaved(x) = x
                     Next
@@ -94,7 +94,7 @@ Partial Public Class frmMain
                     ReDim blnSichtSaved(Globales.strMailingFelder.Count - 1)
                     ReDim intSortSaved(Globales.strMailingFelder.Count - 1)
                     strTabellentyp = "mailingliste"
-                    For x = 0 To Globales.strMailingFelder.Count - 1
+                    For x As Integer = 0 To Globales.strMailingFelder.Count - 1
                         blnSichtSaved(x) = True
                         intSortSaved(x) = x
                     Next
@@ -178,7 +178,7 @@ Partial Public Class frmMain
             ' Stays False while display indexes are rewritten and is set True again only after
             ' filtering and colouring.
             blnDIChange = False
-            For x = 0 To dgView.Columns.Count - 1
+            For x As Integer = 0 To dgView.Columns.Count - 1
                 Try
                     ' If the saved arrays are shorter than the column count, the index fails and
                     ' the catch resets only that column.
