@@ -20,8 +20,10 @@ Public Class ctlLoading
                 imgStatus = My.Resources.N_Kreis
         End Select
 
-        e.Graphics.DrawImage(imgStatus, New Rectangle(61, 25, 128, 128))
-        TextRenderer.DrawText(e.Graphics, frm.strLoadingScreen, Me.Font, New Rectangle(10, 165, 230, 75), Me.ForeColor,
+        'Symbol 128 × 128 oben mittig, Text darunter
+        Dim intBreite As Integer = ClientSize.Width
+        e.Graphics.DrawImage(imgStatus, New Rectangle((intBreite - 128) \ 2, 25, 128, 128))
+        TextRenderer.DrawText(e.Graphics, frm.strLoadingScreen, Me.Font, New Rectangle(10, 165, intBreite - 20, ClientSize.Height - 170), Me.ForeColor,
                               TextFormatFlags.HorizontalCenter Or TextFormatFlags.Top Or TextFormatFlags.WordBreak)
     End Sub
 
