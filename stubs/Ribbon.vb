@@ -135,7 +135,7 @@ Namespace Global.System.Windows.Forms
     ''' <summary>A panel: a captioned box holding its items; Enabled covers all it holds.</summary>
     Public Class RibbonPanel
         Friend ReadOnly Kasten As New GroupBox With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Margin = New Padding(2, 0, 2, 0)}
-        Private ReadOnly _fläche As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False, .Location = New Point(3, 15)}
+        Private ReadOnly _fläche As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False, .Location = New System.Drawing.Point(3, 15)}
 
         Public ReadOnly Property Items As RibbonCollection(Of RibbonItem)
         Public Property Tag As Object
@@ -307,11 +307,11 @@ Namespace Global.System.Windows.Forms
             If Klein Then
                 _knopf.Image = Bild(If(SmallImage, Image), 16)
                 _knopf.TextImageRelation = TextImageRelation.ImageBeforeText
-                _knopf.Size = New Size(breite + If(_knopf.Image Is Nothing, 12, 32), 24)
+                _knopf.Size = New System.Drawing.Size(breite + If(_knopf.Image Is Nothing, 12, 32), 24)
             Else
                 _knopf.Image = Bild(If(Image, SmallImage), 32)
                 _knopf.TextImageRelation = TextImageRelation.ImageAboveText
-                _knopf.Size = New Size(Math.Max(breite + 12, 48), 58)
+                _knopf.Size = New System.Drawing.Size(Math.Max(breite + 12, 48), 58)
             End If
         End Sub
 
@@ -337,7 +337,7 @@ Namespace Global.System.Windows.Forms
                 AddHandler eintrag.Click, Sub(s, a) TryCast(CType(s, ToolStripItem).Tag, RibbonButton)?.OnClick(EventArgs.Empty)
                 DropDownMenü.Items.Add(eintrag)
             Next
-            DropDownMenü.Show(_knopf, New Point(0, _knopf.Height))
+            DropDownMenü.Show(_knopf, New System.Drawing.Point(0, _knopf.Height))
         End Sub
 
         Public Sub CloseDropDown()
@@ -373,7 +373,7 @@ Namespace Global.System.Windows.Forms
     Public Class RibbonSeparator
         Inherits RibbonItem
 
-        Private ReadOnly _linie As New Panel With {.BackColor = SystemColors.ControlDark, .Size = New Size(1, 54), .Margin = New Padding(4, 3, 4, 3)}
+        Private ReadOnly _linie As New Panel With {.BackColor = SystemColors.ControlDark, .Size = New System.Drawing.Size(1, 54), .Margin = New Padding(4, 3, 4, 3)}
 
         Friend Overrides ReadOnly Property Anzeige As Control
             Get
