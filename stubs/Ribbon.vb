@@ -275,7 +275,7 @@ Namespace Global.System.Windows.Forms
 
         ' The list is built anew each time it opens, so a change needs no rebuild.
         Public ReadOnly Property DropDownItems As New RibbonCollection(Of RibbonItem)(Sub() Return)
-        Public Property DropDownArrowSize As Size
+        Public Property DropDownArrowSize As System.Drawing.Size
         Public Event Click As EventHandler
 
         Public Sub New()
