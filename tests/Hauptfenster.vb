@@ -144,6 +144,7 @@ Public Class Hauptfenster
         Catch
         End Try
         _thread.Join(TimeSpan.FromSeconds(30))
+        NOAH.My.MySettings.Default.UpdatePfad = ""
     End Sub
 
 End Class
