@@ -204,7 +204,7 @@ Partial Public Class frmMain
             ' they stay fixed.
             dgView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
             dgBuchungen.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
-            dgBuchungen.AutoResizeColumnHeadersHeight()
+            If dgBuchungen.ColumnCount > 0 Then dgBuchungen.AutoResizeColumnHeadersHeight() ' Mono: ohne Spalten wäre die Kopfhöhe 0 und löst eine Ausnahme aus
             dgBuchungen.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
 
             'Neue Filter generieren

@@ -246,7 +246,7 @@ Partial Public Class frmMain
             dgView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
 
             dgBuchungen.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
-            dgBuchungen.AutoResizeColumnHeadersHeight()
+            If dgBuchungen.ColumnCount > 0 Then dgBuchungen.AutoResizeColumnHeadersHeight() ' Mono: ohne Spalten wäre die Kopfhöhe 0 und löst eine Ausnahme aus
             dgBuchungen.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
 
             'pnlFilter mit Filterboxen füllen
