@@ -162,7 +162,8 @@ Namespace Global.System.Windows.Forms
             End Get
             Set(value As Boolean)
                 _enabled = value
-                Kasten.Enabled = value
+                ' Wie in der Ribbon-Bibliothek geht der Wert an die Einträge; ein danach eingeschalteter bleibt bedienbar.
+                For Each it As RibbonItem In Items : it.Enabled = value : Next
             End Set
         End Property
     End Class

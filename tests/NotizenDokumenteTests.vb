@@ -196,6 +196,7 @@ Public Class NotizenDokumenteTests
         Dim datei = Path.Combine(Path.GetTempPath(), "noah-vorlage.doc")
         File.WriteAllText(datei, "Liebe Mitglieder")
         Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnVorlagen)
             h.Antworten.Enqueue(CType(Sub(f As Form)
                                           Dim dlg = CType(f, NOAH.frmDokumentImportieren)
@@ -214,6 +215,7 @@ Public Class NotizenDokumenteTests
     <Fact>
     Public Sub VorlageÖffnenSchreibtTempDateiUndÖffnetSie()
         Using h As New Hauptfenster(daten:=Daten), öffner As New Öffner
+            h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnVorlagen)
             h.Ausführen(Sub()
                             VorlageWählen(h, "Begrüßung")
@@ -228,6 +230,7 @@ Public Class NotizenDokumenteTests
     <Fact>
     Public Sub VorlageBearbeitenUndLöschen()
         Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnVorlagen)
             h.Ausführen(Sub()
                             VorlageWählen(h, "Begrüßung")
@@ -243,6 +246,10 @@ Public Class NotizenDokumenteTests
                         End Sub)
             Assert.Equal(0L, TestDatenbank.Wert("SELECT (SELECT COUNT(*) FROM vorlagen) + (SELECT COUNT(*) FROM vorlagen_blobs)"))
             Assert.Equal(0, h.Lesen(Function() h.Fenster.lvVorlagen.Items.Count))
+            ' Der gedrückte Knopf "Vorlagen" schließt die Ansicht wieder, wie ihn der Benutzer anklickt
+            h.Ausführen(Sub() CType(h.Fenster.btnVorlagen.Anzeige, Button).PerformClick())
+            Assert.False(h.Lesen(Function() h.Fenster.pnlVorlagen.Visible))
+            Assert.True(h.Lesen(Function() h.Fenster.dgView.Visible))
         End Using
     End Sub
 
