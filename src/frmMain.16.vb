@@ -167,7 +167,7 @@ Partial Public Class frmMain
                     subitem.Tag = rdr.Item("extension")
                     item.SubItems.Add(subitem)
                     ' In versicherung mode only items in the selected policy's group are added.
-                    If strCurrentlySelected.StartsWith("verband") Or (strCurrentlySelected.StartsWith("versicherung") And item.Group.Name.StartsWith("vers" & i)) Then
+                    If strCurrentlySelected.StartsWith("verband") Or strCurrentlySelected.StartsWith("mail") Or (strCurrentlySelected.StartsWith("versicherung") And item.Group.Name.StartsWith("vers" & i)) Then
                         lvDokumente.Items.Add(item)
                     End If
                 End While

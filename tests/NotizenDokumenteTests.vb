@@ -91,12 +91,14 @@ Public Class NotizenDokumenteTests
 
     ' ---------------------------------------------------------------- Dokumente
 
-    <Fact>
-    Public Sub DokumentAusDateiImportieren()
-        Dim datei = Path.Combine(Path.GetTempPath(), "noah-antrag.pdf")
+    <Theory>
+    <InlineData("verband_1", "1 10000001")>
+    <InlineData("mailingliste_1", "2 1")>
+    Public Sub DokumentAusDateiImportieren(tabelle As String, schlüssel As String)
+        Dim datei = Path.Combine(Path.GetTempPath(), "noah-antrag-" & tabelle & ".pdf")
         File.WriteAllBytes(datei, {37, 80, 68, 70, 0, 255})
         Using h As New Hauptfenster(daten:=Daten)
-            h.TabelleÖffnen("verband_1")
+            h.TabelleÖffnen(tabelle)
             h.Klicken(h.Fenster.btnDokumente)
             ' erst ohne Beschreibung (nichts geschieht), dann vollständig
             h.Antworten.Enqueue(CType(Sub(f As Form)
@@ -108,7 +110,7 @@ Public Class NotizenDokumenteTests
                                           dlg.btnImport.PerformClick()
                                       End Sub, Action(Of Form)))
             h.Ausführen(Sub() h.Fenster.AusDateiImportierenToolStripMenuItem.PerformClick())
-            Assert.Equal("1 10000001 0 pdf 4", TestDatenbank.Wert("SELECT CONCAT_WS(' ', `table`, fremdschluessel, sekundaerschluessel, extension, typ) FROM dokumente WHERE beschreibung = 'Antrag'"))
+            Assert.Equal(schlüssel & " 0 pdf 4", TestDatenbank.Wert("SELECT CONCAT_WS(' ', `table`, fremdschluessel, sekundaerschluessel, extension, typ) FROM dokumente WHERE beschreibung = 'Antrag'"))
             Assert.Equal(File.ReadAllBytes(datei), TestDatenbank.Wert("SELECT file FROM dokumente_blobs b JOIN dokumente d ON d.id = b.dokumente_id WHERE beschreibung = 'Antrag'"))
             Assert.Equal(NOAH.Globales.sDokumentkategorien(3), h.Lesen(Function() h.Fenster.lvDokumente.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Antrag").Group.Header))
         End Using
