@@ -191,6 +191,29 @@ Public Class NotizenDokumenteTests
         End Try
     End Sub
 
+    ''' <summary>Ohne Seite im Scanner endet der Scan ohne Dokument, und das Fenster ist wieder bedienbar.</summary>
+    <Fact>
+    Public Sub ScanOhneSeiteGibtFensterFrei()
+        Dim ordner = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "noah-scan-" & Guid.NewGuid().ToString("N"))).FullName
+        Environment.SetEnvironmentVariable("NOAH_SCANORDNER", ordner)
+        Try
+            Using h As New Hauptfenster(daten:=Daten)
+                h.TabelleÖffnen("verband_1")
+                h.Klicken(h.Fenster.btnDokumente)
+                h.Ausführen(Sub() h.Fenster.DirektscanTwainToolStripMenuItem.PerformClick())
+                Dim ende = Date.Now.AddSeconds(10)
+                Do Until h.Lesen(Function() h.Fenster.Enabled) OrElse Date.Now > ende
+                    Threading.Thread.Sleep(200)
+                Loop
+                Assert.True(h.Lesen(Function() h.Fenster.Enabled))
+                Assert.Equal(2L, TestDatenbank.Wert("SELECT COUNT(*) FROM dokumente"))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("NOAH_SCANORDNER", Nothing)
+            Directory.Delete(ordner)
+        End Try
+    End Sub
+
     ' ---------------------------------------------------------------- Vorlagen
 
     <Fact>
