@@ -196,6 +196,16 @@ Partial Public Class frmMain
                     blnError = True
                 End Try
             Next
+            ' Mono: the DisplayIndex setter does not shift the other columns (on a tie the lower
+            ' index wins), so the order is set again position by position; a column that keeps the
+            ' place is moved to the end.
+            For d As Integer = 0 To dgView.Columns.Count - 1
+                Dim x As Integer = Array.IndexOf(intSortSaved, d)
+                If blnError OrElse x < 0 OrElse x >= dgView.Columns.Count Then Continue For
+                Dim belegt As DataGridViewColumn = dgView.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DisplayIndex = d)
+                dgView.Columns(x).DisplayIndex = d
+                If dgView.Columns(x).DisplayIndex <> d Then belegt.DisplayIndex = dgView.Columns.Count
+            Next
 
 
             dgView.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)

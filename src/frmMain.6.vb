@@ -306,7 +306,10 @@ Partial Public Class frmMain
                         Try
                             ' Boxes are shown only for displayed columns. A Tag that names no grid
                             ' column is ignored.
-                            txtFilter.Visible = dgView.Columns(txtFilter.Tag).Displayed
+                            ' Mono: Displayed is False until the grid has been painted and stays True
+                            ' for a scrolled-out column, so the display rectangle decides.
+                            Dim rect As Rectangle = dgView.GetColumnDisplayRectangle(dgView.Columns(txtFilter.Tag).Index, True)
+                            txtFilter.Visible = rect.Width > 0 AndAlso rect.X < dgView.Width
                         Catch
                         End Try
                         ' The scan of boxes stops at the matching one. Boxes checked before it

@@ -57,7 +57,9 @@ Namespace Global.System.Windows.Forms
         Inherits Control
 
         Private ReadOnly _kopfzeile As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 25, .WrapContents = False}
-        Private ReadOnly _körper As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True}
+        ' Panels that do not fit side by side wrap to a further row, and the ribbon grows to show
+        ' them all (no scroll bars hiding buttons).
+        Private ReadOnly _körper As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
         Private _aktiv As RibbonTab
 
         Public ReadOnly Property Tabs As RibbonCollection(Of RibbonTab)
@@ -104,6 +106,18 @@ Namespace Global.System.Windows.Forms
                 Next
             End If
             _körper.ResumeLayout()
+            HöheAnpassen()
+        End Sub
+
+        Protected Overrides Sub OnSizeChanged(e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            HöheAnpassen()
+        End Sub
+
+        ''' <summary>Height of the tab row plus the panels as they wrap at the current width.</summary>
+        Private Sub HöheAnpassen()
+            Dim höhe As Integer = _kopfzeile.Height + _körper.GetPreferredSize(New System.Drawing.Size(Width, 0)).Height
+            If Height <> höhe Then Height = höhe
         End Sub
     End Class
 
