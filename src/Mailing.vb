@@ -394,7 +394,7 @@ Public Class Mailing
     ''' missing column or empty cell throws, and the placeholder is then removed rather than left in
     ''' the text.
     ''' </summary>
-    Private Shared Function ReplacePlaceHoldersInMessage(ByVal sOriginalMessage As String,
+    Friend Shared Function ReplacePlaceHoldersInMessage(ByVal sOriginalMessage As String,
                                                          ByRef dgvrow As DataGridViewRow,
                                                          ByRef con As MySqlConnection) As String
 

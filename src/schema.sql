@@ -277,7 +277,7 @@ CREATE TABLE mailhistory (
   PRIMARY KEY (id)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
-CREATE TABLE briefhistory (             -- writer (serial-letter module) is not in src/
+CREATE TABLE briefhistory (             -- written by Einzelbrief/Serienbrief (frmMain.29.vb)
   id         INT NOT NULL AUTO_INCREMENT,
   datum      DATETIME NOT NULL,
   betreff    VARCHAR(255) NOT NULL,
@@ -286,6 +286,12 @@ CREATE TABLE briefhistory (             -- writer (serial-letter module) is not 
   filters    TEXT NOT NULL,
   extension  VARCHAR(255) NOT NULL,
   PRIMARY KEY (id)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
+
+CREATE TABLE briefhistory_blobs (       -- the written letter document
+  briefhistory_id INT NOT NULL,
+  file            LONGBLOB NOT NULL,
+  PRIMARY KEY (briefhistory_id)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 -- ---------------------------------------------------------------- rows the program expects
