@@ -462,9 +462,9 @@ Partial Public Class frmMain
             ' the title bar height.
             Dim xInfo As Integer = (Me.Width - Me.ClientSize.Width) / 2
             Dim yInfo As Integer = (Me.Height - Me.ClientSize.Height - 2 * xInfo)
-            ' The menu is placed in screen coordinates, relative to btnNotizNeu inside pnlNotizen
+            ' The menu is placed in screen coordinates, relative to btnSichtprofilNeu inside pnlSichtprofile
             ' and shifted by fixed pixel offsets.
-            Dim locInfo As New Point(Me.Left + xInfo + 36, Me.Top + yInfo + pnlNotizen.Top + btnNotizNeu.Location.Y - 18)
+            Dim locInfo As New Point(Me.Left + xInfo + 36, Me.Top + yInfo + pnlSichtprofile.Top + btnSichtprofilNeu.Location.Y - 18)
             menuNeuesAnsichtsprofil.Show(locInfo)
 
         Catch ex As Exception

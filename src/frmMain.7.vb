@@ -188,6 +188,8 @@ Partial Public Class frmMain
                 panSerienbrief.Enabled = False
                 btnSpezialselektion.Enabled = False
                 panLöschen.Enabled = False
+                ' The sums dialog reads beitrag columns, which the mailing list does not have.
+                panStatistiken.Enabled = False
             End If
 
         Catch excError As Exception

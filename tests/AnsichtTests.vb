@@ -204,6 +204,14 @@ Public Class AnsichtTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BeitragssummenGibtEsNichtFürDieMailingliste()
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("mailingliste_1")
+            Assert.False(h.Lesen(Function() h.Fenster.panStatistiken.Enabled))
+        End Using
+    End Sub
+
     ''' <summary>Die Syntax der Filterboxen, Operator für Operator, an den Mitgliedern 10000001, 10000002 und 10000004.</summary>
     <Fact>
     Public Sub FiltersyntaxJedesOperators()
