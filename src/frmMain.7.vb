@@ -93,7 +93,6 @@ Partial Public Class frmMain
 
                 btnExport.Enabled = blnPermissions(Roles.Export)
 
-                panImportExport.Enabled = blnPermissions(Roles.Export) Or blnPermissions(Roles.Import)
                 btnImport.Enabled = blnPermissions(Roles.Import)
 
                 panLöschen.Enabled = blnPermissions(Roles.Löschen)
