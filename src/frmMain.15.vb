@@ -175,7 +175,7 @@ Partial Public Class frmMain
         Try
             gbNotiz.Text = "Ausgewählte Notiz"
             If lvNotizen.SelectedIndices.Count > 0 Then
-                dtpDatum.Value = CDate(lvNotizen.SelectedItems(0).Text) ' Mono: der Text-Setter nimmt nur das eigene Format an
+                dtpDatum.Text = lvNotizen.SelectedItems(0).Text
                 txtBetreff.Text = lvNotizen.SelectedItems(0).SubItems(1).Text
                 txtNachricht.Text = lvNotizen.SelectedItems(0).Tag
                 ' The database id is kept on the subject subitem and the note text on the item

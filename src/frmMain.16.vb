@@ -377,7 +377,7 @@ Partial Public Class frmMain
             If lvDokumente.SelectedIndices.Count > 0 Then
                 gbDokumente.Enabled = True
                 txtBeschreibung.Text = lvDokumente.SelectedItems(0).Text
-                dtpDokumenteDatum.Value = CDate(lvDokumente.SelectedItems(0).SubItems(1).Text) ' Mono: der Text-Setter nimmt nur das eigene Format an
+                dtpDokumenteDatum.Text = lvDokumente.SelectedItems(0).SubItems(1).Text
                 ' This selection works only if the group header exists in cmbKategorie, which is
                 ' why policy headers are added there too.
                 cmbKategorie.SelectedItem = lvDokumente.SelectedItems(0).Group.Header

@@ -172,7 +172,7 @@ Partial Public Class frmMain
                 gbVorlage.Enabled = True
                 txtVorlageBeschreibung.Text = lvVorlagen.SelectedItems(0).Text
                 ' The date text still carries its trailing space from the list display.
-                dtpVorlage.Value = CDate(lvVorlagen.SelectedItems(0).SubItems(1).Text) ' Mono: der Text-Setter nimmt nur das eigene Format an
+                dtpVorlage.Text = lvVorlagen.SelectedItems(0).SubItems(1).Text
                 cmbVorlageKategorie.SelectedItem = lvVorlagen.SelectedItems(0).Group.Name
                 lblID3.Text = lvVorlagen.SelectedItems(0).Tag
             Else
