@@ -1,0 +1,159 @@
+Imports System.Reflection
+Imports System.Text
+Imports System.Text.RegularExpressions
+Imports ClosedXML.Excel
+
+''' <summary>
+''' E-Mail (Einzel- und Serienmail mit Platzhaltern und Anhang an den lokalen Mailserver, Mailverlauf)
+''' und Excel (Export der Ansicht, Import mit Tabellenprüfung) über das Hauptfenster.
+''' </summary>
+Public Class MailExcelTests
+
+    ''' <summary>Testdaten mit SMTP-Einstellungen auf den lokalen Mailserver und einer BIC zur BLZ der Testkonten.</summary>
+    Const Daten As String = HauptfensterTests.Gruppen &
+        "INSERT INTO system_config (name, value) VALUES ('smtp_host', '127.0.0.1'), ('smtp_port', '25');" &
+        "INSERT INTO bicliste (bankleitzahl, bic, country) VALUES ('37040044', 'COBADEFFXXX', 'DE');"
+
+    Const Postfach As String = "/tmp/noah-mails/new"
+
+#Region "Hilfen"
+
+    ''' <summary>
+    ''' Die beim lokalen Mailserver eingegangenen Mails mit diesem Betreff, als Text mit
+    ''' entschlüsselten base64-Teilen.
+    ''' </summary>
+    Private Shared Function Mails(betreff As String) As List(Of String)
+        Return Directory.GetFiles(Postfach).Select(Function(f) Entschlüsseln(File.ReadAllText(f))).
+            Where(Function(t) t.Contains(vbLf & "Subject: " & betreff & vbLf)).ToList()
+    End Function
+
+    Private Shared Function Entschlüsseln(mail As String) As String
+        Return Regex.Replace(mail.Replace(vbCrLf, vbLf), "(content-transfer-encoding: base64\n(?:[^\n]+\n)*\n)([A-Za-z0-9+/=\n]+)",
+                             Function(m) m.Groups(1).Value & Encoding.UTF8.GetString(Convert.FromBase64String(m.Groups(2).Value.Replace(vbLf, ""))) & vbLf,
+                             RegexOptions.IgnoreCase)
+    End Function
+
+    ''' <summary>
+    ''' Beantwortet den Mail-Dialog: Betreff und Text, dahinter das Tabellenfeld feld über "einfügen",
+    ''' ein Anhang über den Dateidialog, dann "Senden".
+    ''' </summary>
+    Private Shared Sub MailDialog(h As Hauptfenster, betreff As String, text As String, feld As String, anhang As String)
+        h.Antworten.Enqueue(New Action(Of Form)(
+            Sub(f)
+                Dim m = CType(f, NOAH.frmEmail)
+                m.txtSubject.Text = betreff
+                m.txtEmail.Text = text
+                m.txtEmail.Select(text.Length, 0)
+                m.cmbFields.SelectedItem = feld
+                m.btnInsertField.PerformClick()
+                m.BeginInvoke(New Action(AddressOf m.btnAdd.PerformClick))
+            End Sub))
+        h.Antworten.Enqueue(anhang)
+        h.Antworten.Enqueue(New Action(Of Form)(Sub(f) CType(f, NOAH.frmEmail).btnSend.PerformClick()))
+    End Sub
+
+    Private Shared Function Anhang() As String
+        Dim pfad = Path.Combine(Path.GetTempPath(), "Anlage-" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".txt")
+        File.WriteAllText(pfad, "Inhalt der Anlage")
+        Return pfad
+    End Function
+
+    Private Shared Sub ZeileWählen(h As Hauptfenster, zeile As Integer)
+        h.Ausführen(Sub()
+                        h.Fenster.dgView.ClearSelection()
+                        h.Fenster.dgView.Rows(zeile).Selected = True
+                    End Sub)
+    End Sub
+
+    Private Shared Function Abfrage(sql As String) As List(Of String)
+        Dim zeilen As New List(Of String)
+        Using con = TestDatenbank.Verbindung()
+            Using r = New MySqlCommand(sql, con).ExecuteReader()
+                While r.Read()
+                    zeilen.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) CStr(r(i).ToString()))))
+                End While
+            End Using
+        End Using
+        Return zeilen
+    End Function
+
+    Private Shared Sub ZelleKlicken(h As Hauptfenster, dg As DataGridView, spalte As String, zeile As Integer)
+        h.Ausführen(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                              Invoke(dg, {New DataGridViewCellEventArgs(dg.Columns(spalte).Index, zeile)}))
+    End Sub
+
+#End Region
+
+#Region "Jobs"
+
+    <Fact>
+    Public Sub EinzelmailAnMitgliedMitPlatzhalterUndAnhang()
+        Dim betreff = "Einzel-" & Guid.NewGuid().ToString("N")
+        Dim datei = Anhang()
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("verband_1")
+            ZeileWählen(h, 1)
+            MailDialog(h, betreff, "Guten Tag ", "Organisation", datei)
+            h.Antworten.Enqueue(MsgBoxResult.Yes)   ' Notiz beim Empfänger anlegen
+            h.Klicken(h.Fenster.btnEmailEinzel)
+
+            Dim mail = Assert.Single(Mails(betreff))
+            Assert.Contains(vbLf & "To: schmidt@example.org" & vbLf, mail)
+            Assert.Contains("Guten Tag Schmidt KG", mail)
+            Assert.Contains("filename=" & Path.GetFileName(datei), mail)
+            Assert.Contains("Inhalt der Anlage", mail)
+            Dim verlauf = Assert.Single(Abfrage("SELECT id, empfaenger, empfaenger_einzel, tabelle, TRIM(TRAILING '\n' FROM filters), inhalt FROM mailhistory")).Split("|"c)
+            Assert.Equal({"1", "schmidt@example.org", "verband_1", "id=10000002;", "Guten Tag <Organisation>"}, verlauf.Skip(1))
+            Assert.Equal({"1|10000002|#EMAIL" & verlauf(0) & "|99"}, Abfrage("SELECT `table`, fremdschluessel, notiz, typ FROM notizen"))
+            Assert.True(h.Lesen(Function() h.Fenster.dgMailing.Visible))
+        End Using
+    End Sub
+
+    ''' <summary>Auch Issue 11 Fehler 2: Beitragsnehmer Name und Ort kommen gefüllt an.</summary>
+    <Fact>
+    Public Sub SerienmailAnAlleBeitragsnehmerMitPlatzhalternUndAnhang()
+        Dim betreff = "Serie-" & Guid.NewGuid().ToString("N")
+        Dim datei = Anhang()
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("versicherung_1")
+            MailDialog(h, betreff, "Hallo <Beitragsnehmer Name> aus ", "Ort", datei)
+            h.Antworten.Enqueue(MsgBoxResult.Yes)   ' Notizen bei den Empfängern anlegen
+            h.Klicken(h.Fenster.btnEmailMasse)
+
+            Dim eingang = Mails(betreff)
+            Assert.Equal(2, eingang.Count)
+            Assert.Single(eingang, Function(m) m.Contains("To: hans@example.org" & vbLf) AndAlso m.Contains("Hallo Müller aus Köln"))
+            Assert.Single(eingang, Function(m) m.Contains("To: eva@example.org" & vbLf) AndAlso m.Contains("Hallo Schmidt aus München"))
+            Assert.All(eingang, Sub(m) Assert.Contains("filename=" & Path.GetFileName(datei), m))
+            Dim verlauf = Assert.Single(Abfrage("SELECT id, empfaenger, tabelle, inhalt FROM mailhistory")).Split("|"c)
+            Assert.Equal({"2", "versicherung_1", "Hallo <Beitragsnehmer Name> aus <Ort>"}, verlauf.Skip(1))
+            Assert.Equal({"3|1|#EMAIL" & verlauf(0), "3|2|#EMAIL" & verlauf(0)}, Abfrage("SELECT `table`, fremdschluessel, notiz FROM notizen ORDER BY fremdschluessel"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Auch Issue 11 Fehler 2: die Sparte der Mailingadresse kommt gefüllt an. Die Mailingliste hat
+    ''' keinen Absender: das Programm meldet es, und der Benutzer trägt ihn im Dialog ein.
+    ''' </summary>
+    <Fact>
+    Public Sub EinzelmailAnMailingadresseMitSparte()
+        Dim betreff = "Mailing-" & Guid.NewGuid().ToString("N")
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("mailingliste_1")
+            ZeileWählen(h, 1)
+            h.Antworten.Enqueue(New Action(Of Form)(Sub(f) CType(f, NOAH.frmEmail).txtSender.Text = "Verband"))
+            MailDialog(h, betreff, "Sparte: ", "Sparte", Anhang())
+            h.Klicken(h.Fenster.btnEmailEinzel)
+
+            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("keine Absenderadresse"))
+            Dim mail = Assert.Single(Mails(betreff))
+            Assert.Contains("To: post@kita.example" & vbLf, mail)
+            Assert.Contains("From: ""Verband"" <noah@localhost>", mail)
+            Assert.Contains("Sparte: Allgemein", mail)
+            Assert.Equal({"1|1|post@kita.example"}, Abfrage("SELECT tabelle = 'mailingliste_1', empfaenger, empfaenger_einzel FROM mailhistory"))
+        End Using
+    End Sub
+
+#End Region
+
+End Class
