@@ -122,8 +122,8 @@ Public Class MailExcelTests
 
             Dim eingang = Mails(betreff)
             Assert.Equal(2, eingang.Count)
-            Assert.Single(eingang, Function(m) m.Contains("To: hans@example.org" & vbLf) AndAlso m.Contains("Hallo Müller aus Köln"))
-            Assert.Single(eingang, Function(m) m.Contains("To: eva@example.org" & vbLf) AndAlso m.Contains("Hallo Schmidt aus München"))
+            Assert.Single(eingang, Function(m) m.Contains(vbLf & "To: hans@example.org" & vbLf) AndAlso m.Contains("Hallo Müller aus Köln"))
+            Assert.Single(eingang, Function(m) m.Contains(vbLf & "To: eva@example.org" & vbLf) AndAlso m.Contains("Hallo Schmidt aus München"))
             Assert.All(eingang, Sub(m) Assert.Contains("filename=" & Path.GetFileName(datei), m))
             Dim verlauf = Assert.Single(Abfrage("SELECT id, empfaenger, tabelle, inhalt FROM mailhistory")).Split("|"c)
             Assert.Equal({"2", "versicherung_1", "Hallo <Beitragsnehmer Name> aus <Ort>"}, verlauf.Skip(1))
@@ -147,10 +147,72 @@ Public Class MailExcelTests
 
             Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("keine Absenderadresse"))
             Dim mail = Assert.Single(Mails(betreff))
-            Assert.Contains("To: post@kita.example" & vbLf, mail)
+            Assert.Contains(vbLf & "To: post@kita.example" & vbLf, mail)
             Assert.Contains("From: ""Verband"" <noah@localhost>", mail)
             Assert.Contains("Sparte: Allgemein", mail)
             Assert.Equal({"1|1|post@kita.example"}, Abfrage("SELECT tabelle = 'mailingliste_1', empfaenger, empfaenger_einzel FROM mailhistory"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MailverlaufZeigtInhaltUndEmpfängerMitDenFilternDesVersands()
+        Using h As New Hauptfenster(daten:=Daten &
+            "INSERT INTO mailhistory (id, datum, betreff, empfaenger, empfaenger_einzel, inhalt, tabelle, filters) VALUES " &
+            "(1, NOW(), 'Rundschreiben', 5, '', 'Beitrag 5 xxEUROxx', 'verband_1', 'ort=Köln;\n'), (2, NOW(), 'Frage', 1, 'weber@example.org', 'Hallo', 'verband_2', 'id=10000003;\n');")
+            h.TabelleÖffnen("versicherung_1")
+            h.Klicken(h.Fenster.btnEmailliste)
+            Dim dg = h.Fenster.dgMailing
+            Assert.Equal({"Frage|weber@example.org", "Rundschreiben|5 Empfänger"},
+                         h.Lesen(Function() dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("betreff").Value & "|" & r.Cells("empfaenger").Value).ToArray()))
+
+            Dim inhalt As String = Nothing
+            h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
+                                                        inhalt = CType(f, NOAH.frmTextView).txtText.Text
+                                                        f.Close()
+                                                    End Sub))
+            ZelleKlicken(h, dg, "inhalt_anzeigen", 1)
+            Assert.Equal("Beitrag 5 €", inhalt)
+
+            h.Ausführen(Sub() h.Fenster.pnlFilters3.Controls.Cast(Of TextBox).Single(Function(t) CStr(t.Tag) = "betreff").Text = "rund")
+            Assert.Equal(1, h.Lesen(Function() dg.Rows.Count))
+            ZelleKlicken(h, dg, "empfängerliste", 0)
+            Assert.True(h.Lesen(Function() h.Fenster.dgView.Visible AndAlso Not dg.Visible))
+            Assert.Equal("Köln", h.Lesen(Function() h.Fenster.pnlFilters.Controls.Cast(Of TextBox).Single(Function(t) CStr(t.Tag) = "ort").Text))
+            Assert.Equal({"Müller GmbH"}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("name").Value)).ToArray()))
+        End Using
+    End Sub
+
+#End Region
+
+#Region "Regeln: Platzhalter"
+
+    ''' <summary>
+    ''' IBAN und BIC bietet der Dialog nur mit dem Recht "Banking" (Slot 2) an; die BIC kommt dann
+    ''' aus der BIC-Liste zur BLZ des Datensatzes, ohne das Recht bleibt sie leer. Die Kopie an die
+    ''' eigene Adresse behält die Platzhalter.
+    ''' </summary>
+    <Theory>
+    <InlineData("11111111", True, "COBADEFFXXX")>
+    <InlineData("11011111", False, "")>
+    Public Sub IbanUndBicNurMitBankingRecht(rechte As String, angeboten As Boolean, bic As String)
+        Dim betreff = "Bank-" & Guid.NewGuid().ToString("N")
+        Using h As New Hauptfenster(rechte:=rechte, daten:=Daten)
+            h.TabelleÖffnen("verband_1")
+            ZeileWählen(h, 0)
+            Dim felder As List(Of String) = Nothing
+            h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
+                                                        Dim m = CType(f, NOAH.frmEmail)
+                                                        felder = m.cmbFields.Items.Cast(Of String).ToList()
+                                                        m.chkSelfsend.Checked = True
+                                                    End Sub))
+            MailDialog(h, betreff, "IBAN <IBAN>, BIC <BIC>, Ort ", "Ort", Anhang())
+            h.Klicken(h.Fenster.btnEmailEinzel)
+
+            Assert.Equal(angeboten, felder.Contains("IBAN") AndAlso felder.Contains("BIC"))
+            Dim eingang = Mails(betreff)
+            Assert.Contains(", BIC " & bic & ", Ort Köln", Assert.Single(eingang, Function(m) m.Contains(vbLf & "To: mueller@example.org" & vbLf)))
+            If angeboten Then Assert.Contains("IBAN DE89370400440532013000,", eingang.First(Function(m) m.Contains(vbLf & "To: mueller@")))
+            Assert.Contains("IBAN <IBAN>, BIC <BIC>, Ort <Ort>", Assert.Single(eingang, Function(m) m.Contains(vbLf & "To: noah@localhost" & vbLf)))
         End Using
     End Sub
 
