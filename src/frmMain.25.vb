@@ -30,6 +30,8 @@ Partial Public Class frmMain
             ' The grid is bound only after the binding source is filled. Its columns must exist
             ' before their headers are offered as mapping choices further down.
             MSExcel.TabelleImportieren(bsXLSImport, Me.txtXLSPfad.Text)
+            ' Mono: das Raster legt seine Spalten nicht neu an, wenn die schon gebundene BindingSource eine neue Tabelle bekommt.
+            Me.dgXLSvorschau.DataSource = Nothing
             Me.dgXLSvorschau.DataSource = Me.bsXLSImport
 
             'Sortieren verhindern

@@ -218,4 +218,84 @@ Public Class MailExcelTests
 
 #End Region
 
+#Region "Excel"
+
+    <Fact>
+    Public Sub ExportSchreibtDieGefilterteAnsichtInEineMappe()
+        Dim vorher = Directory.GetFiles(Path.GetTempPath(), "Mappe-*.xlsx")
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("verband_1")
+            h.Ausführen(Sub() h.Fenster.pnlFilters.Controls.Cast(Of TextBox).Single(Function(t) CStr(t.Tag) = "ort").Text = "Köln")
+            h.Klicken(h.Fenster.btnExport)
+            Dim spalten = h.Lesen(Function() h.Fenster.dgView.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText).ToList())
+
+            Using mappe As New XLWorkbook(Assert.Single(Directory.GetFiles(Path.GetTempPath(), "Mappe-*.xlsx").Except(vorher)))
+                Dim blatt = mappe.Worksheet(1)
+                Assert.Equal(spalten, blatt.Row(1).CellsUsed().Select(Function(z) z.GetString()).ToList())
+                Assert.True(blatt.Cell(1, 1).Style.Font.Bold)
+                Assert.True(blatt.Row(2).IsEmpty())
+                Dim organisation = spalten.IndexOf("Organisation") + 1
+                Assert.Equal("Müller GmbH", blatt.Cell(3, organisation).GetString())
+                Assert.Equal(10000001.0, blatt.Cell(3, spalten.IndexOf("Mitgliedsnr.") + 1).GetDouble())
+                Assert.Equal(3, blatt.LastRowUsed().RowNumber())
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Legt eine Arbeitsmappe mit Kopfzeile und Datenzeilen an (Spalten A, B, …).</summary>
+    Private Shared Function Mappe(ParamArray zeilen As Object()()) As String
+        Dim pfad = Path.Combine(Path.GetTempPath(), "Import-" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".xlsx")
+        Using wb As New XLWorkbook()
+            Dim blatt = wb.Worksheets.Add("Tabelle1")
+            For z = 0 To zeilen.Length - 1
+                For s = 0 To zeilen(z).Length - 1
+                    blatt.Cell(z + 1, s + 1).Value = XLCellValue.FromObject(zeilen(z)(s))
+                Next
+            Next
+            wb.SaveAs(pfad)
+        End Using
+        Return pfad
+    End Function
+
+    ''' <summary>
+    ''' Öffnet den Import, wählt die Datei über "Durchsuchen", lädt die Vorschau, stellt die Importart
+    ''' und die Zuordnungen (Name der Auswahlliste → Eintrag, Name eines Häkchens → True) ein.
+    ''' </summary>
+    Private Shared Sub ImportVorbereiten(h As Hauptfenster, datei As String, art As Integer, zuordnung As Dictionary(Of String, String))
+        h.Klicken(h.Fenster.btnImport)
+        h.Antworten.Enqueue(datei)
+        h.Ausführen(Sub() h.Fenster.btnXLSPfad.PerformClick())
+        h.Ausführen(Sub()
+                        h.Fenster.btnXLSladen.PerformClick()
+                        h.Fenster.cmbImportType.SelectedIndex = art
+                        For Each z In zuordnung
+                            Dim c = h.Fenster.pnlXLSImport.Controls.Find(z.Key, True).Single()
+                            If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = True Else CType(c, ComboBox).SelectedItem = z.Value
+                            Assert.Equal(z.Value, If(TypeOf c Is CheckBox, z.Value, CStr(CType(c, ComboBox).SelectedItem)))
+                        Next
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportMitgliederNachTabellenprüfung()
+        Dim datei = Mappe({"Name", "PLZ", "Ort", "E-Mail", "Eintritt", "IBAN"},
+                          {"Lehmann", "01067", "Dresden", "lehmann@example.org", New Date(2024, 3, 1), "DE89370400440532013000"},
+                          {"Koch", "20095", "Hamburg", "koch@example.org", New Date(2023, 7, 15), "DE89370400440532013000"})
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 0, New Dictionary(Of String, String) From {
+                {"cmbXLSImportPLZ", "Tabellenspalte B"}, {"cmbXLSImportOrt", "Tabellenspalte C"}, {"cmbXLSImportEmail", "Tabellenspalte D"},
+                {"cmbXLSImportEintrittsdatum", "Tabellenspalte E"}, {"chkXLSImportMitgliederIBAN", "True"}, {"cmbXLSImportKonto", "Tabellenspalte F"},
+                {"cmbXLSImportVerband", "Schachclub"}})
+            Assert.Equal(New Object() {"Name", "PLZ"}, h.Lesen(Function() New Object() {h.Fenster.dgXLSvorschau.Rows(0).Cells(0).Value, h.Fenster.dgXLSvorschau.Rows(0).Cells(1).Value}))
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenMitglieder.PerformClick())
+            Assert.Contains(h.Meldungen, Function(m) m.Contains("keine Fehler"))
+            h.Ausführen(Sub() h.Fenster.btnStartImportMitglieder.PerformClick())
+
+            Assert.Equal({"Koch|20095|Hamburg|koch@example.org|2023-07-15|37040044|532013000", "Lehmann|1067|Dresden|lehmann@example.org|2024-03-01|37040044|532013000"},
+                         Abfrage("SELECT name, plz, ort, email, DATE_FORMAT(eintrittsdatum, '%Y-%m-%d'), bank_blz, bank_konto FROM verbandsmitglieder WHERE verband_id = 2 AND name <> 'Weber' ORDER BY name"))
+        End Using
+    End Sub
+
+#End Region
+
 End Class
