@@ -296,6 +296,39 @@ Public Class MailExcelTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ImportBeitragsnehmerNachTabellenprüfung()
+        Dim datei = Mappe({"Mitglied", "Zweck", "Pferde", "Name", "Ort", "Abschluss"},
+                          {10000003, "Pferde Weber", 3, "Weber", "Berlin", New Date(2024, 1, 1)},
+                          {10000001, "Pony Müller", 1, "Müller", "Köln", New Date(2024, 2, 1)})
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 1, New Dictionary(Of String, String) From {
+                {"cmbXLSImportMitgliedsnummer", "Tabellenspalte A"}, {"cmbXLSImportVerwendungszweck", "Tabellenspalte B"}, {"cmbXLSImportGrundwert", "Tabellenspalte C"},
+                {"cmbXLSImportVersicherungsnehmer", "Tabellenspalte D"}, {"cmbXLSImportVNOrt", "Tabellenspalte E"}, {"cmbXLSImportAbschlussdatum", "Tabellenspalte F"},
+                {"cmbXLSImportVersicherungstyp", "Pferdeversicherung"}, {"cmbXLSImportSonderbeitrag", "Nein"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenVersicherungen.PerformClick())
+            Assert.Contains(h.Meldungen, Function(m) m.Contains("keine Fehler"))
+            h.Ausführen(Sub() h.Fenster.btnStartImportVersicherungen.PerformClick())
+
+            Assert.Equal({"10000001|1|Pony Müller|1,00|Müller|Köln|2024-02-01", "10000003|1|Pferde Weber|3,00|Weber|Berlin|2024-01-01"},
+                         Abfrage("SELECT mitglied_id, versicherungs_id, verwendungszweck, grundwert, vn_name, vn_ort, DATE_FORMAT(abschlussdatum, '%Y-%m-%d') FROM versicherungsnehmer WHERE id > 2 ORDER BY mitglied_id"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportMailingadressenNachTabellenprüfung()
+        Dim datei = Mappe({"Adresse", "Land"}, {"a@schule.example", "Bayern"}, {"b@kita.example", "Hessen"})
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 2, New Dictionary(Of String, String) From {
+                {"cmbXLSImportMAdresse", "Tabellenspalte A"}, {"cmbXLSImportMBundesland", "Tabellenspalte B"}, {"cmbXLSImportMSparte", "Allgemein"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenEmail.PerformClick())
+            Assert.Contains(h.Meldungen, Function(m) m.Contains("keine Fehler"))
+            h.Ausführen(Sub() h.Fenster.btnStartImportEmail.PerformClick())
+
+            Assert.Equal({"a@schule.example|C|1", "b@kita.example|H|1"}, Abfrage("SELECT adresse, bundesland, schulform FROM mailingliste WHERE id > 2 ORDER BY adresse"))
+        End Using
+    End Sub
+
 #End Region
 
 End Class
