@@ -331,4 +331,76 @@ Public Class MailExcelTests
 
 #End Region
 
+#Region "Regeln: Excel-Import-Prüfung"
+
+    ''' <summary>
+    ''' Fehlerhafte Zellen der Mitgliedertabelle: die Prüfung meldet ihre Zahl, speichert auf Wunsch
+    ''' die Fehlerliste (je Zelle eine Zeile) und lässt den Import gesperrt.
+    ''' </summary>
+    <Fact>
+    Public Sub PrüfungMitgliederSpeichertFehlerlisteUndSperrtImport()
+        Dim datei = Mappe({"Name", "PLZ", "E-Mail", "IBAN", "Sparte"},
+                          {"Lehmann", "D-123456", "lehmann.example.org", "DE00370400440532013000", "Allgemein"},
+                          {"Koch", "20095", "", "DE89370400440532013000", "Fussball"})
+        Dim liste = Path.Combine(Path.GetTempPath(), "fehlerliste-" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".txt")
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 0, New Dictionary(Of String, String) From {
+                {"cmbXLSImportPLZ", "Tabellenspalte B"}, {"cmbXLSImportEmail", "Tabellenspalte C"}, {"chkXLSImportMitgliederIBAN", "True"},
+                {"cmbXLSImportKonto", "Tabellenspalte D"}, {"cmbXLSImportSparte", "Tabellenspalte E"}})
+            h.Antworten.Enqueue(MsgBoxResult.Yes)
+            h.Antworten.Enqueue(liste)
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenMitglieder.PerformClick())
+
+            Assert.Contains(h.Meldungen, Function(m) m.StartsWith("Die angegebene Tabelle enthält 5 Fehler."))
+            Assert.Equal({"Fehler in Zelle 'E3': Die angegebene Sparte 'Fussball' existiert nicht in NOAHs Spartenliste. Bitte Schreibweise und Existenz der Sparte pruefen.",
+                          "Fehler in Zelle 'B2': Die angegebene Postleitzahl 'D-123456' ist nicht numerisch.",
+                          "Fehler in Zelle 'B2': Die angegebene Postleitzahl 'D-123456' ist zu lang (maximal 5 Ziffern).",
+                          "Fehler in Zelle 'C2': Die angegebene Emailadresse 'lehmann.example.org' ist ungueltig (enthaelt kein @).",
+                          "Fehler in Zelle 'D2': Die angegebene IBAN-Nummer 'DE00370400440532013000' ist ungültig."},
+                         File.ReadAllLines(liste).Where(Function(z) z.StartsWith("Fehler in")).ToArray())
+            Assert.False(h.Lesen(Function() h.Fenster.btnStartImportMitglieder.Enabled))
+        End Using
+    End Sub
+
+    ''' <summary>Für die Mailingliste ist die Adresse Pflicht und das Bundesland muss bekannt sein.</summary>
+    <Fact>
+    Public Sub PrüfungMailingadressenVerlangtAdresseUndBekanntesBundesland()
+        Dim datei = Mappe({"Adresse", "Land"}, {"", "Bayern"}, {"c@d", "Bayernland"}, {"e@f.example", "Hessen"})
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 2, New Dictionary(Of String, String) From {
+                {"cmbXLSImportMAdresse", "Tabellenspalte A"}, {"cmbXLSImportMBundesland", "Tabellenspalte B"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenEmail.PerformClick())
+
+            Assert.Contains(h.Meldungen, Function(m) m.StartsWith("Die angegebene Tabelle enthält 3 Fehler."))
+            Assert.False(h.Lesen(Function() h.Fenster.btnStartImportEmail.Enabled))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Mit "Alte Nr. verwenden" ordnet der Import Beitragsnehmer über die alte Nummer dem Mitglied zu.
+    ''' Jede Änderung der Zuordnung nach der Prüfung sperrt den Import bis zur nächsten Prüfung.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportBeitragsnehmerÜberAlteNummerErstNachNeuerPrüfung()
+        Dim datei = Mappe({"Alt", "Zweck", "Pferde", "Name"}, {"A7", "Pferde Weber", 2, "Weber"})
+        Using h As New Hauptfenster(daten:=Daten & "UPDATE verbandsmitglieder SET old_id = 'A7' WHERE id = 10000003;")
+            ImportVorbereiten(h, datei, 1, New Dictionary(Of String, String) From {
+                {"chkXLSImportAlteNr", "True"}, {"cmbXLSImportMitgliedsnummer", "Tabellenspalte A"}, {"cmbXLSImportVerwendungszweck", "Tabellenspalte B"},
+                {"cmbXLSImportGrundwert", "Tabellenspalte C"}, {"cmbXLSImportVersicherungsnehmer", "Tabellenspalte D"}, {"cmbXLSImportSonderbeitrag", "Nein"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenVersicherungen.PerformClick())
+            Assert.True(h.Lesen(Function() h.Fenster.btnStartImportVersicherungen.Enabled))
+            h.Ausführen(Sub() h.Fenster.cmbXLSImportVNOrt.SelectedItem = "Tabellenspalte D")
+            Assert.False(h.Lesen(Function() h.Fenster.btnStartImportVersicherungen.Enabled))
+            h.Ausführen(Sub()
+                            h.Fenster.cmbXLSImportVNOrt.SelectedIndex = 0
+                            h.Fenster.btnTabellePrüfenVersicherungen.PerformClick()
+                            h.Fenster.btnStartImportVersicherungen.PerformClick()
+                        End Sub)
+
+            Assert.Equal({"10000003|Pferde Weber"}, Abfrage("SELECT mitglied_id, verwendungszweck FROM versicherungsnehmer WHERE id > 2"))
+        End Using
+    End Sub
+
+#End Region
+
 End Class
