@@ -177,7 +177,12 @@ Namespace Global.System.Windows.Forms
             Set(value As Boolean)
                 _enabled = value
                 ' Wie in der Ribbon-Bibliothek geht der Wert an die Einträge; ein danach eingeschalteter bleibt bedienbar.
-                For Each it As RibbonItem In Items : it.Enabled = value : Next
+                For Each it As RibbonItem In Items
+                    it.Enabled = value
+                    If TypeOf it Is RibbonItemGroup Then
+                        For Each kind As RibbonItem In CType(it, RibbonItemGroup).Items : kind.Enabled = value : Next
+                    End If
+                Next
             End Set
         End Property
     End Class
