@@ -1737,7 +1737,6 @@ Partial Class frmMain
         'pnlWaitForWord
         '
         Me.pnlWaitForWord.Controls.Add(Me.GroupBox7)
-        Me.pnlWaitForWord.Controls.Add(Me.GroupBox8)
         Me.pnlWaitForWord.Dock = DockStyle.Fill
         Me.pnlWaitForWord.Name = "pnlWaitForWord"
         Me.pnlWaitForWord.Visible = False
@@ -1766,7 +1765,8 @@ Partial Class frmMain
         Me.GroupBox8.Controls.Add(Me.btnBrowse)
         Me.GroupBox8.Controls.Add(Me.Label183)
         Me.GroupBox8.Controls.Add(Me.btnTestTemplate)
-        Me.GroupBox8.Location = New Point(10, 95)
+        Me.pnlVorlagen.Controls.Add(Me.GroupBox8)
+        Me.GroupBox8.Location = New Point(500, 234)
         Me.GroupBox8.Name = "GroupBox8"
         Me.GroupBox8.Size = New Size(380, 110)
         Me.GroupBox8.Text = "Vorlage testen"

@@ -40,9 +40,12 @@ Public Class BriefeTests
     ''' <summary>Die Gruppe verband_1 öffnen, eine Zeile und die Vorlage Nr. 1 wählen.</summary>
     Private Shared Sub VorlageUndZeileWählen(h As Hauptfenster, zeile As Integer)
         h.TabelleÖffnen("verband_1")
+        ' die Vorlage im Vorlagenmodul wählen, wie der Benutzer es tut
+        h.Klicken(h.Fenster.btnVorlagen)
+        h.Ausführen(Sub() h.Fenster.lvVorlagen.Items(0).Selected = True)
+        Assert.Equal("1", h.Lesen(Function() h.Fenster.lblID3.Text))
+        h.Klicken(h.Fenster.btnVorlagen)
         h.Ausführen(Sub()
-                        ' die Nummer der im Vorlagenmodul gewählten Vorlage, wie VorlageAnsichtHandler sie einträgt
-                        h.Fenster.lblID3.Text = "1"
                         h.Fenster.dgView.ClearSelection()
                         h.Fenster.dgView.Rows(zeile).Selected = True
                     End Sub)
@@ -95,7 +98,7 @@ Public Class BriefeTests
             Dim datei = Path.Combine(Path.GetTempPath(), "noah-vorlage-test.docx")
             File.WriteAllBytes(datei, Vorlage())
             VorlageUndZeileWählen(h, 0)
-            h.Ausführen(Sub() h.Fenster.pnlWaitForWord.Visible = True)
+            h.Klicken(h.Fenster.btnVorlagen)
             h.Antworten.Enqueue(datei)
             h.Ausführen(Sub() h.Fenster.btnBrowse.PerformClick())
             Assert.Equal(datei, h.Lesen(Function() h.Fenster.txtBrowse.Text))
