@@ -125,7 +125,8 @@ Partial Public Class frmMain
                 dgBuchungen.DataSource = bsBuchung
 
                 ' Spalten einrichten
-                dgBuchungen.Columns.RemoveAt(dgBuchungen.Columns("erfolgreich").Index)
+                ' Mono: Columns(Name) unterscheidet Groß-/Kleinschreibung, beim erneuten Öffnen steht hier noch die Spalte "Erfolgreich"
+                dgBuchungen.Columns.RemoveAt(dgBuchungen.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Name.ToLower = "erfolgreich").Index)
                 Dim chkc As New DataGridViewCheckBoxColumn
                 chkc.DataPropertyName = "Erfolgreich"
                 chkc.HeaderText = "Erfolgreich"
