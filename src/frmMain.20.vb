@@ -470,7 +470,8 @@ Partial Public Class frmMain
                             End If
                             ' A box is hidden whenever its column is not displayed, for example
                             ' when scrolled out of view.
-                            ctrl.Visible = dgBuchungen.Columns.Item(ctrl.Tag).Displayed
+                            ' Mono: Displayed is False until the grid has been painted, so the display rectangle decides.
+                            ctrl.Visible = dgBuchungen.GetColumnDisplayRectangle(dgBuchungen.Columns.Item(ctrl.Tag).Index, True).Width > 0
                             If uunerledigt Then Exit For
                         Next
                         headr = hti.ColumnIndex

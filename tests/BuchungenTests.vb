@@ -217,7 +217,9 @@ Public Class BuchungenTests
     Public Sub FilterfelderDesBuchungsverlaufs(spalte As String, text As String, anzahl As Integer)
         Using h As New Hauptfenster(daten:=Verlauf)
             VerlaufÖffnen(h)
-            h.Ausführen(Sub() h.Fenster.pnlFilters2.Controls.Cast(Of TextBox).First(Function(t) CStr(t.Tag) = spalte).Text = text)
+            Dim feld = h.Lesen(Function() h.Fenster.pnlFilters2.Controls.Cast(Of TextBox).First(Function(t) CStr(t.Tag) = spalte))
+            Assert.True(h.Lesen(Function() feld.Visible))
+            h.Ausführen(Sub() feld.Text = text)
             Assert.Equal(anzahl, h.Lesen(Function() h.Fenster.dgBuchungen.Rows.Count))
         End Using
     End Sub
