@@ -3,8 +3,16 @@ Imports NOAH
 Imports NOAH.SEPA
 
 Public Class BankingTests
+    Implements IDisposable
 
     Private Shared ReadOnly P As XNamespace = "urn:iso:std:iso:20022:tech:xsd:pain.008.002.02"
+
+    ''' <summary>Der Speicherdialog des Programms, nach jedem Test wieder eingesetzt (die Buchungstests gehen über ihn).</summary>
+    Private Shared ReadOnly Dialog As Func(Of String, String) = Banking.Speicherort
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Banking.Speicherort = Dialog
+    End Sub
 
 #Region "IBAN, BIC, Zeichensatz, Fälligkeit"
     <Fact>
