@@ -145,6 +145,10 @@ Public Class Hauptfenster
         End Try
         _thread.Join(TimeSpan.FromSeconds(30))
         NOAH.My.MySettings.Default.UpdatePfad = ""
+        ' libgdiplus gibt Schriften im Finalizer frei und verträgt das nicht gleichzeitig mit einem neuen
+        ' Fenster: die Finalizer laufen hier, bevor der nächste Test sein Fenster baut.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 
 End Class
