@@ -100,12 +100,10 @@ Module Settings
         Dim blnRechte(Roles.Admin) As Boolean
         Try
             Using con = Verbindung()
-                Dim cmd As New MySqlCommand("SELECT `value` FROM `system_config` WHERE `name` = @name", con)
-                cmd.Parameters.AddWithValue("@name", "modules_" & Environment.MachineName)
-                Dim wert = cmd.ExecuteScalar()
-                If wert IsNot Nothing Then
-                    For i As Integer = 0 To Math.Min(wert.ToString.Length, Roles.Löschen + 1) - 1
-                        blnRechte(i) = wert.ToString.Substring(i, 1) = "1"
+                Dim wert = ConfigLesen(con, "modules_" & Environment.MachineName)
+                If wert <> "" Then
+                    For i As Integer = 0 To Math.Min(wert.Length, Roles.Löschen + 1) - 1
+                        blnRechte(i) = wert.Substring(i, 1) = "1"
                     Next
                     blnRechte(Roles.Admin) = True
                 End If
