@@ -11,7 +11,7 @@ Namespace Global.System.Windows.Forms
     End Enum
 
     ''' <summary>
-    ''' Collection of tabs, panels or items; every change is reported to its owner, which then
+    ''' Collection of tabs, panels or items; every item added is reported to its owner, which then
     ''' rebuilds what it shows.
     ''' </summary>
     Public Class RibbonCollection(Of T)
@@ -31,21 +31,6 @@ Namespace Global.System.Windows.Forms
 
         Protected Overrides Sub InsertItem(index As Integer, item As T)
             MyBase.InsertItem(index, item)
-            _geändert()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As T)
-            MyBase.SetItem(index, item)
-            _geändert()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            MyBase.RemoveItem(index)
-            _geändert()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
             _geändert()
         End Sub
     End Class
@@ -127,7 +112,6 @@ Namespace Global.System.Windows.Forms
         Friend ReadOnly Kopf As New Button With {.FlatStyle = FlatStyle.Flat, .Height = 22, .Margin = New Padding(2, 2, 0, 0)}
 
         Public ReadOnly Property Panels As RibbonCollection(Of RibbonPanel)
-        Public Property Tag As Object
 
         Public Sub New()
             Panels = New RibbonCollection(Of RibbonPanel)(Sub() If Besitzer IsNot Nothing AndAlso Besitzer.ActiveTab Is Me Then Besitzer.Zeigen())
@@ -152,7 +136,6 @@ Namespace Global.System.Windows.Forms
         Private ReadOnly _fläche As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False, .Location = New System.Drawing.Point(3, 15)}
 
         Public ReadOnly Property Items As RibbonCollection(Of RibbonItem)
-        Public Property Tag As Object
 
         Public Sub New()
             Items = New RibbonCollection(Of RibbonItem)(Sub() RibbonItem.Füllen(_fläche, Items, False))

@@ -11,8 +11,6 @@ Public Class GetFiletypeIcon
     <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
     Public Structure SHFILEINFO
         Public hIcon As IntPtr
-        Public iIcon As Integer
-        Public dwAttributes As Integer
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure

@@ -13,7 +13,7 @@ Namespace Global.Microsoft.Office.Interop.Word
         Property Visible As Boolean
         Sub Activate()
         ReadOnly Property Documents As Documents
-        Sub Quit(Optional SaveChanges As Object = Nothing)
+        Sub Quit()
     End Interface
 
     Public Class ApplicationClass
@@ -36,7 +36,7 @@ Namespace Global.Microsoft.Office.Interop.Word
         End Property
 
         ''' <summary>Beendet Word; hier bleibt nichts offen.</summary>
-        Public Sub Quit(Optional SaveChanges As Object = Nothing) Implements Application.Quit
+        Public Sub Quit() Implements Application.Quit
         End Sub
 
     End Class
@@ -62,8 +62,8 @@ Namespace Global.Microsoft.Office.Interop.Word
 
     Public Interface Document
         ReadOnly Property Content As Range
-        Sub SaveAs2(Optional FileName As Object = Nothing)
-        Sub Close(Optional SaveChanges As Object = Nothing)
+        Sub SaveAs2(FileName As Object)
+        Sub Close()
     End Interface
 
     ''' <summary>
@@ -105,11 +105,11 @@ Namespace Global.Microsoft.Office.Interop.Word
             End Get
         End Property
 
-        Public Sub SaveAs2(Optional FileName As Object = Nothing) Implements Document.SaveAs2
+        Public Sub SaveAs2(FileName As Object) Implements Document.SaveAs2
             Paket.Clone(CStr(FileName)).Dispose()
         End Sub
 
-        Public Sub Close(Optional SaveChanges As Object = Nothing) Implements Document.Close
+        Public Sub Close() Implements Document.Close
             If mPaket IsNot Nothing Then mPaket.Dispose()
             mPaket = Nothing
         End Sub
@@ -196,10 +196,7 @@ Namespace Global.Microsoft.Office.Interop.Word
         ''' auch über Läufe verschiedener Formatierung hinweg: der Ersatz steht im Lauf, in dem der
         ''' Fund beginnt. Gibt an, ob etwas gefunden wurde.
         ''' </summary>
-        Public Function Execute(Optional FindText As Object = Nothing, Optional MatchCase As Object = Nothing, Optional MatchWholeWord As Object = Nothing,
-                                Optional MatchWildcards As Object = Nothing, Optional MatchSoundsLike As Object = Nothing, Optional MatchAllWordForms As Object = Nothing,
-                                Optional Forward As Object = Nothing, Optional Wrap As Object = Nothing, Optional Format As Object = Nothing,
-                                Optional ReplaceWith As Object = Nothing, Optional Replace As Object = Nothing) As Boolean
+        Public Function Execute(FindText As Object, ReplaceWith As Object, Replace As Object) As Boolean
             Dim suche = CStr(FindText)
             Dim ersatz = CStr(ReplaceWith)
             Dim gefunden = False

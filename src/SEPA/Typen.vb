@@ -230,8 +230,6 @@ End Class
 Public Enum SequenceType1Code
     FRST
     RCUR
-    FNAL
-    OOFF
 End Enum
 
 '''<remarks/>
@@ -250,7 +248,6 @@ End Enum
 <Serializable(), XmlType([Namespace]:="urn:iso:std:iso:20022:tech:xsd:pain.008.002.02")>
 Public Enum LocalInstrumentSEPACode
     CORE
-    B2B
 End Enum
 
 '''<remarks/>
