@@ -22,12 +22,13 @@ Namespace TwainLib
 
         Private Const WM_ENTERIDLE As Integer = &H121
 
-        Private mFenster As IntPtr
         Private mSeiten As New List(Of String)
         Private mMeldung As TwainCommand = TwainCommand.Not
 
+        ''' <summary>
+        ''' Die Meldungen kommen über den Nachrichtenfilter des Hauptfensters; das Fenster braucht es nicht.
+        ''' </summary>
         Public Sub Init(hwndp As IntPtr)
-            mFenster = hwndp
         End Sub
 
         ''' <summary>
