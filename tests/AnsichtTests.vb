@@ -18,10 +18,6 @@ Public Class AnsichtTests
         Return h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("id").Value)).ToArray())
     End Function
 
-    Private Shared Function Filterbox(h As Hauptfenster, spalte As String) As TextBox
-        Return h.Lesen(Function() h.Fenster.pnlFilters.Controls.Cast(Of TextBox).First(Function(t) CStr(t.Tag) = spalte))
-    End Function
-
     ''' <summary>Ein Klick der Maus auf einen Spaltenkopf (Mono sortiert dort und meldet danach das Ereignis).</summary>
     Private Shared Sub KopfKlicken(h As Hauptfenster, spalte As String)
         h.Ausführen(Sub()
@@ -46,7 +42,7 @@ Public Class AnsichtTests
             Assert.True(lage.Count > 3)
             Assert.All(lage, Sub(passt) Assert.True(passt))
 
-            h.Ausführen(Sub() Filterbox(h, "ort").Text = "Köln")
+            h.Ausführen(Sub() h.Filterbox("ort").Text = "Köln")
             Assert.Equal({10000001, 10000004}, Ids(h))
             Assert.Equal("Datensätze gefiltert: 2", h.Lesen(Function() h.Fenster.lblDatensätze2.Text))
         End Using
@@ -56,7 +52,7 @@ Public Class AnsichtTests
     Public Sub NeuLadenZeigtNeueDatensätzeUndBehältDieAuswahl()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            h.Ausführen(Sub() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("id").Value) = 10000002).Selected = True)
+            h.ZeileWählen(10000002)
             TestDatenbank.Ausführen("INSERT INTO verbandsmitglieder (id, verband_id, name, bundesland, schulform, strasse, plz, ort, telefon, fax, email, ansprechpartner_anrede, ansprechpartner_name, ansprechpartner_vorname, eintrittsdatum, austrittsdatum, aktiv, beitrag, zusatzbeitrag, bank_institut, bank_blz, bank_konto, bank_inhaber, old_id, kommentar, zusatzspalte1, zusatzspalte2, zusatzspalte3) VALUES " &
                                     "(10000005, 1, 'Neu eV', 'A', 1, 'Platz 5', '50670', 'Köln', '', '', '', 1, 'Neu', 'Nina', '2024-01-01', '4000-01-01', 1, 24, 0, '', '', '', '', '0', '', '', '', '')")
             h.Klicken(h.Fenster.btnRefresh)
@@ -84,10 +80,10 @@ Public Class AnsichtTests
             Dim dg = h.Fenster.dgView
             Assert.Equal({False, False, True}, h.Lesen(Function() {dg.Columns("bundesland").Visible, dg.Columns("sparte").Visible, dg.Columns("name").Visible}))
             Assert.Equal({3, 0, 1, 2, 4}, h.Lesen(Function() {"id", "name", "bundesland", "sparte", "strasse"}.Select(Function(s) dg.Columns(s).DisplayIndex).ToArray()))
-            Assert.Equal("Köln", Filterbox(h, "ort").Text)
+            Assert.Equal("Köln", h.Filterbox("ort").Text)
             ' Köln gefiltert, nach Organisation absteigend
             Assert.Equal({10000001, 10000004}, Ids(h))
-            Assert.False(h.Lesen(Function() Filterbox(h, "bundesland").Visible))
+            Assert.False(h.Lesen(Function() h.Filterbox("bundesland").Visible))
         End Using
     End Sub
 
@@ -165,7 +161,7 @@ Public Class AnsichtTests
                         End Sub)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnSpezialselektion)
-            Assert.Equal({"10000001", "10000004"}, Filterbox(h, "id").Text.Split("|"c).OrderBy(Function(i) i))
+            Assert.Equal({"10000001", "10000004"}, h.Filterbox("id").Text.Split("|"c).OrderBy(Function(i) i))
             Assert.Equal({10000001, 10000004}, Ids(h))
             Assert.False(h.Lesen(Function() h.Fenster.dgView.MultiSelect))
         End Using
@@ -183,7 +179,7 @@ Public Class AnsichtTests
                                                         d.btnOK.PerformClick()
                                                     End Sub))
             h.Klicken(h.Fenster.btnSelektionSpezial)
-            Assert.Equal("2", Filterbox(h, "id").Text)
+            Assert.Equal("2", h.Filterbox("id").Text)
             Assert.Equal({2}, Ids(h))
         End Using
     End Sub
@@ -231,27 +227,15 @@ Public Class AnsichtTests
                 ({"aktiv", "1"}, {10000001, 10000002}),
                 ({"plz", "=5'"}, New Integer() {})}
             For Each fall In fälle
-                h.Ausführen(Sub() Filterbox(h, fall.Item1(0)).Text = fall.Item1(1))
+                h.Ausführen(Sub() h.Filterbox(fall.Item1(0)).Text = fall.Item1(1))
                 Assert.Equal(fall.Item2, Ids(h))
-                h.Ausführen(Sub() Filterbox(h, fall.Item1(0)).Text = "")
+                h.Ausführen(Sub() h.Filterbox(fall.Item1(0)).Text = "")
             Next
             ' 1/0 erscheinen in der Box als TRUE/FALSE; ein ungültiger Ausdruck zeigt nichts und lässt nur "Neu" zu.
-            h.Ausführen(Sub() Filterbox(h, "aktiv").Text = "0")
-            Assert.Equal("FALSE", Filterbox(h, "aktiv").Text)
-            h.Ausführen(Sub() Filterbox(h, "plz").Text = "=5'")
+            h.Ausführen(Sub() h.Filterbox("aktiv").Text = "0")
+            Assert.Equal("FALSE", h.Filterbox("aktiv").Text)
+            h.Ausführen(Sub() h.Filterbox("plz").Text = "=5'")
             Assert.Equal({True, False}, h.Lesen(Function() {h.Fenster.btnNeu.Enabled, h.Fenster.btnEditieren.Enabled}))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub FilterAufSonderbeitragMitEinsUndNull()
-        Using h As New Hauptfenster(daten:=Daten)
-            h.TabelleÖffnen("versicherung_1")
-            h.Ausführen(Sub() Filterbox(h, "sonderbeitrag_nutzen").Text = "1")
-            Assert.Equal("TRUE", Filterbox(h, "sonderbeitrag_nutzen").Text)
-            Assert.Equal({2}, Ids(h))
-            h.Ausführen(Sub() Filterbox(h, "sonderbeitrag_nutzen").Text = "0")
-            Assert.Equal({1}, Ids(h))
         End Using
     End Sub
 

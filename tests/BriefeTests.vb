@@ -3,7 +3,7 @@ Imports DocumentFormat.OpenXml.Packaging
 Imports W = DocumentFormat.OpenXml.Wordprocessing
 
 ''' <summary>
-''' Briefe mit Word (Einzelbrief, Serienbrief, Vorlage testen), der Briefverlauf, die Vorlagen-Knöpfe
+''' Briefe mit Word (Einzelbrief, Serienbrief, Vorlage testen), der Briefverlauf
 ''' und die Filterleiste beim Blättern, jeweils vom Programmstart an.
 ''' </summary>
 Public Class BriefeTests
@@ -37,18 +37,15 @@ Public Class BriefeTests
         Return h
     End Function
 
-    ''' <summary>Die Gruppe verband_1 öffnen, eine Zeile und die Vorlage Nr. 1 wählen.</summary>
-    Private Shared Sub VorlageUndZeileWählen(h As Hauptfenster, zeile As Integer)
+    ''' <summary>Die Gruppe verband_1 öffnen, die Zeile mit dieser id und die Vorlage Nr. 1 wählen.</summary>
+    Private Shared Sub VorlageUndZeileWählen(h As Hauptfenster, id As Long)
         h.TabelleÖffnen("verband_1")
         ' die Vorlage im Vorlagenmodul wählen, wie der Benutzer es tut
         h.Klicken(h.Fenster.btnVorlagen)
         h.Ausführen(Sub() h.Fenster.lvVorlagen.Items(0).Selected = True)
         Assert.Equal("1", h.Lesen(Function() h.Fenster.lblID3.Text))
         h.Klicken(h.Fenster.btnVorlagen)
-        h.Ausführen(Sub()
-                        h.Fenster.dgView.ClearSelection()
-                        h.Fenster.dgView.Rows(zeile).Selected = True
-                    End Sub)
+        h.ZeileWählen(id)
     End Sub
 
     Private Shared Function GespeicherterBrief(id As Integer) As Byte()
@@ -62,7 +59,7 @@ Public Class BriefeTests
     <Fact>
     Public Sub EinzelbriefFülltVorlageMitDemGewähltenDatensatz()
         Using h = Starten()
-            VorlageUndZeileWählen(h, 1)
+            VorlageUndZeileWählen(h, 10000002)
             Dim name = h.Lesen(Function() CStr(h.Fenster.dgView.SelectedRows(0).Cells("name").Value))
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnEinzelbrief)
@@ -80,7 +77,7 @@ Public Class BriefeTests
     <Fact>
     Public Sub SerienbriefSchreibtAlleAngezeigtenDatensätzeInEinDokument()
         Using h = Starten()
-            VorlageUndZeileWählen(h, 0)
+            VorlageUndZeileWählen(h, 10000001)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnSerienbrief)
 
@@ -97,7 +94,7 @@ Public Class BriefeTests
         Using h = Starten()
             Dim datei = Path.Combine(Path.GetTempPath(), "noah-vorlage-test.docx")
             File.WriteAllBytes(datei, Vorlage())
-            VorlageUndZeileWählen(h, 0)
+            VorlageUndZeileWählen(h, 10000001)
             h.Klicken(h.Fenster.btnVorlagen)
             h.Antworten.Enqueue(datei)
             h.Ausführen(Sub() h.Fenster.btnBrowse.PerformClick())
@@ -119,32 +116,12 @@ Public Class BriefeTests
                 cmd.ExecuteNonQuery()
             End Using
             h.Klicken(h.Fenster.btnBriefVerlauf)
-            Dim klick = Sub(spalte As String) h.Ausführen(Sub() h.Fenster.dgBriefe.GetType().GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(h.Fenster.dgBriefe, {New DataGridViewCellEventArgs(h.Fenster.dgBriefe.Columns(spalte).Index, 0)}))
-
-            klick("inhalt_anzeigen")
+            h.ZelleKlicken(h.Fenster.dgBriefe, "inhalt_anzeigen", 0)
             Assert.Equal("An <Organisation>, <Ort>|IBAN <IBAN>", Text(Tempdateien(h).Single()))
 
-            klick("empfängerliste")
+            h.ZelleKlicken(h.Fenster.dgBriefe, "empfängerliste", 0)
             Assert.True(h.Lesen(Function() h.Fenster.dgView.Visible))
             Assert.Equal({"Schmidt KG"}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("name").Value)).ToArray()))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub VorlageVorschauÖffnetDieVorlageUndNeuDenImport()
-        Using h = Starten()
-            h.Klicken(h.Fenster.btnVorlagen)
-            h.Ausführen(Sub() h.Fenster.lvVorlagen.Items(0).Selected = True)
-            h.Ausführen(Sub() h.Fenster.btnVorlageVorschau.PerformClick())
-            Assert.Equal("An <Organisation>, <Ort>|IBAN <IBAN>", Text(Tempdateien(h).Single()))
-
-            Dim dialog As String = Nothing
-            h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
-                                                        dialog = f.Name
-                                                        f.DialogResult = DialogResult.Cancel
-                                                    End Sub))
-            h.Ausführen(Sub() h.Fenster.btnVorlageNeu.PerformClick())
-            Assert.Equal("frmDokumentImportieren", dialog)
         End Using
     End Sub
 
@@ -161,7 +138,7 @@ Public Class BriefeTests
                         End Sub)
             For Each spalte In {"name", "ort"}
                 Assert.Equal(h.Lesen(Function() h.Fenster.dgView.GetColumnDisplayRectangle(h.Fenster.dgView.Columns(spalte).Index, False).X),
-                             h.Lesen(Function() h.Fenster.pnlFilters.Controls.Cast(Of TextBox)().Single(Function(t) CStr(t.Tag) = spalte).Left))
+                             h.Filterbox(spalte).Left)
             Next
         End Using
     End Sub

@@ -32,14 +32,6 @@ Public Class BuchungenTests
                End Sub
     End Function
 
-    ''' <summary>Wählt im Raster genau die Zeile mit dieser id.</summary>
-    Private Shared Sub Wählen(dg As DataGridView, id As Long)
-        dg.ClearSelection()
-        For Each r As DataGridViewRow In dg.Rows
-            If CLng(r.Cells("id").Value) = id Then r.Selected = True : dg.CurrentCell = r.Cells("id")
-        Next
-    End Sub
-
     Private Shared Function Buchungen() As DataTable
         Dim dt As New DataTable
         Using con = TestDatenbank.Verbindung()
@@ -53,7 +45,7 @@ Public Class BuchungenTests
     Public Sub EinzelbuchungSEPASchreibtDateiBuchungMandatUndNotiz()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            h.Ausführen(Sub() Wählen(h.Fenster.dgView, 10000002))
+            h.ZeileWählen(10000002)
             h.Antworten.Enqueue(Quellbank(0, "Beitrag 2025 Müller"))
             h.Antworten.Enqueue(Path.Combine(_ordner, "einzel.xml"))
             h.Antworten.Enqueue(MsgBoxResult.Yes)
@@ -76,7 +68,7 @@ Public Class BuchungenTests
     Public Sub EinzelbuchungDTAUSFürBeitragsnehmer()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("versicherung_1")
-            h.Ausführen(Sub() Wählen(h.Fenster.dgView, 1))
+            h.ZeileWählen(1)
             h.Antworten.Enqueue(Quellbank(1))
             h.Antworten.Enqueue(Path.Combine(_ordner, "einzel.dta"))
             h.Antworten.Enqueue(MsgBoxResult.No)
@@ -147,10 +139,10 @@ Public Class BuchungenTests
     Public Sub BuchungAlsErfolgreichUndAlsErfolglosMitGrundMarkieren()
         Using h As New Hauptfenster(daten:=Verlauf)
             VerlaufÖffnen(h)
+            h.ZeileWählen(2, h.Fenster.dgBuchungen)
+            h.Ausführen(Sub() h.Fenster.AlsErfolgreichMarkierenToolStripMenuItem.PerformClick())
+            h.ZeileWählen(1, h.Fenster.dgBuchungen)
             h.Ausführen(Sub()
-                            Wählen(h.Fenster.dgBuchungen, 2)
-                            h.Fenster.AlsErfolgreichMarkierenToolStripMenuItem.PerformClick()
-                            Wählen(h.Fenster.dgBuchungen, 1)
                             h.Fenster.txtGrund.Text = "Rücklastschrift"
                             GetType(ToolStripControlHost).GetMethod("OnKeyUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(h.Fenster.txtGrund, {New KeyEventArgs(Keys.Enter)})
                         End Sub)
@@ -165,7 +157,7 @@ Public Class BuchungenTests
     Public Sub FehlgeschlageneBuchungWiederholen()
         Using h As New Hauptfenster(daten:=Verlauf)
             VerlaufÖffnen(h)
-            h.Ausführen(Sub() Wählen(h.Fenster.dgBuchungen, 2))
+            h.ZeileWählen(2, h.Fenster.dgBuchungen)
             h.Antworten.Enqueue(Quellbank(1))
             h.Antworten.Enqueue(Path.Combine(_ordner, "wiederholt.dta"))
             h.Ausführen(Sub() h.Fenster.btnBuchungWiederholen.PerformClick())
@@ -201,7 +193,7 @@ Public Class BuchungenTests
     Public Sub VomBuchungsverlaufZumGebuchtenMitgliedSpringen()
         Using h As New Hauptfenster(daten:=Verlauf)
             VerlaufÖffnen(h)
-            h.Ausführen(Sub() Wählen(h.Fenster.dgBuchungen, 3))
+            h.ZeileWählen(3, h.Fenster.dgBuchungen)
             h.Ausführen(Sub() h.Fenster.ZuDiesemEintragInGruppentabelleSpringenToolStripMenuItem.PerformClick())
             Assert.Equal("verband_2", NOAH.Globales.strCurrentlySelected)
             Assert.False(h.Lesen(Function() h.Fenster.dgBuchungen.Visible))
@@ -230,7 +222,7 @@ Public Class BuchungenTests
     Public Sub OhneGläubigerkontoKeineBuchung()
         Using h As New Hauptfenster(daten:=HauptfensterTests.Gruppen)
             h.TabelleÖffnen("verband_1")
-            h.Ausführen(Sub() Wählen(h.Fenster.dgView, 10000001))
+            h.ZeileWählen(10000001)
             h.Klicken(h.Fenster.btnEinzelbuchung)
             Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("noch für keine Mitgliedergruppe ein Bankkonto"))
             Assert.Equal(0, Buchungen().Rows.Count)
@@ -252,7 +244,7 @@ Public Class BuchungenTests
     Public Sub MitgliedOhneSEPAUnterrichtungWirdMitGrundAlsFehlgeschlagenGebucht()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_2")
-            h.Ausführen(Sub() Wählen(h.Fenster.dgView, 10000003))
+            h.ZeileWählen(10000003)
             h.Antworten.Enqueue(Quellbank(0))
             h.Antworten.Enqueue(Path.Combine(_ordner, "weber.xml"))
             h.Antworten.Enqueue(MsgBoxResult.No)

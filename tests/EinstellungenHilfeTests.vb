@@ -206,24 +206,12 @@ Public Class EinstellungenHilfeTests
     <InlineData("btnHandbuch", "Dokumentation.pdf")>
     <InlineData("btnSEPAHandbuch", "SEPAUpdate.pdf")>
     Public Sub HandbuchÖffnetPdfAusDemProgrammordner(knopf As String, datei As String)
-        ' xdg-open dieses Tests vermerkt nur, was es öffnen soll
-        Dim ordner = Path.Combine(Path.GetTempPath(), "js-xdg-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(ordner)
-        Dim protokoll = Path.Combine(ordner, "geoeffnet")
-        File.WriteAllText(Path.Combine(ordner, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & protokoll & ".tmp && mv " & protokoll & ".tmp " & protokoll & vbLf)
-        System.Diagnostics.Process.Start("chmod", "+x " & Path.Combine(ordner, "xdg-open")).WaitForExit()
-        Dim pfad = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", ordner & ":" & pfad)
-        Try
-            Using h As New Hauptfenster()
-                h.Klicken(CType(Element(h, knopf), RibbonButton))
-                Dim geöffnet = Warten(Function() If(File.Exists(protokoll), File.ReadAllText(protokoll).Trim(), Nothing))
-                Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(NOAH.frmMain).Assembly.Location), datei), geöffnet)
-                Assert.StartsWith("%PDF-", File.ReadAllText(geöffnet))
-            End Using
-        Finally
-            Environment.SetEnvironmentVariable("PATH", pfad)
-        End Try
+        Using öffner As New Hauptfenster.Öffner, h As New Hauptfenster()
+            h.Klicken(CType(Element(h, knopf), RibbonButton))
+            Dim geöffnet = öffner.Geöffnet()
+            Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(NOAH.frmMain).Assembly.Location), datei), geöffnet)
+            Assert.StartsWith("%PDF-", File.ReadAllText(geöffnet))
+        End Using
     End Sub
 
     <Fact>
@@ -268,10 +256,7 @@ Public Class EinstellungenHilfeTests
             h.Antworten.Enqueue(CodeAngenommen)
             h.Klicken(h.Fenster.btnLog)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
-            h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
-                                                        f.Controls.OfType(Of TextBox).First().Text = kennung
-                                                        CType(f.AcceptButton, Button).PerformClick()
-                                                    End Sub))
+            h.Antworten.Enqueue(Hauptfenster.Eingabe(kennung))
             MeldungAnklicken(h, "Fehler in SystemLog()")
             Dim text = Mail(kennung)
             Assert.NotNull(text)
@@ -305,6 +290,7 @@ Public Class EinstellungenHilfeTests
         Using h As New Hauptfenster(rechte:=Nothing, daten:=HauptfensterTests.Gruppen)
             Dim f = h.Fenster
             Assert.Equal("000000000111", h.Lesen(Function() String.Concat({f.panDatensatz, f.panAnsicht, f.panBuchung, f.panEmail, f.panSelect, f.panSerienbrief, f.panImportExport, f.panStatistiken, f.panLöschen, f.tabKonfiguration, f.tabZugangsdaten, f.tabLog}.Select(Function(p) If(p.Enabled, "1", "0")))))
+            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("keine Modulberechtigungen"))
             h.Antworten.Enqueue(CodeAngenommen)
             h.Klicken(f.btnModule)
             h.Ausführen(Sub()

@@ -93,6 +93,46 @@ Public Class Hauptfenster
                   End Sub)
     End Sub
 
+    ''' <summary>Wählt im Raster (ohne Angabe dgView) genau die Zeile mit dieser id, wie ein Klick des Benutzers.</summary>
+    Sub ZeileWählen(id As Long, Optional raster As DataGridView = Nothing)
+        Ausführen(Sub()
+                      Dim dg = If(raster, _fenster.dgView)
+                      dg.ClearSelection()
+                      Dim zeile = dg.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("id").Value) = id)
+                      dg.CurrentCell = zeile.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                      zeile.Selected = True
+                  End Sub)
+    End Sub
+
+    ''' <summary>Ein Klick auf den Inhalt einer Zelle (z.B. einen Verweis im Verlauf).</summary>
+    Sub ZelleKlicken(dg As DataGridView, spalte As String, zeile As Integer)
+        Ausführen(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                              Invoke(dg, {New DataGridViewCellEventArgs(dg.Columns(spalte).Index, zeile)}))
+    End Sub
+
+    ''' <summary>Die Filterbox über dieser Spalte der Gruppenansicht.</summary>
+    Function Filterbox(spalte As String) As TextBox
+        Return Lesen(Function() _fenster.pnlFilters.Controls.Cast(Of TextBox).First(Function(t) CStr(t.Tag) = spalte))
+    End Function
+
+    ''' <summary>Antwort auf ein Eingabefenster (InputBox): Text eintragen und OK klicken.</summary>
+    Shared Function Eingabe(text As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim alle = Steuerelemente(f)
+                   alle.OfType(Of TextBox).First().Text = text
+                   alle.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    Private Shared Function Steuerelemente(c As Control) As List(Of Control)
+        Dim liste As New List(Of Control)
+        For Each kind As Control In c.Controls
+            liste.Add(kind)
+            liste.AddRange(Steuerelemente(kind))
+        Next
+        Return liste
+    End Function
+
     ''' <summary>Die Texte der Systemmeldungen, neueste zuerst.</summary>
     Function Systemmeldungen() As List(Of String)
         Return Lesen(Function() AlleTexte(_fenster.SysInfo))
@@ -150,5 +190,37 @@ Public Class Hauptfenster
         GC.Collect()
         GC.WaitForPendingFinalizers()
     End Sub
+
+
+    ''' <summary>Ein xdg-open vorn im PATH, das nur notiert, was es öffnen soll (kein Programm startet).</summary>
+    Friend Class Öffner
+        Implements IDisposable
+
+        ReadOnly ordner As String = Path.Combine(Path.GetTempPath(), "noah-oeffner-" & Guid.NewGuid().ToString("N"))
+        ReadOnly pfad As String = Environment.GetEnvironmentVariable("PATH")
+
+        Sub New()
+            Directory.CreateDirectory(ordner)
+            ' erst ganz schreiben, dann umbenennen: Geöffnet liest nie eine halbe Datei
+            File.WriteAllText(Path.Combine(ordner, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & ordner & "/tmp"" && mv """ & ordner & "/tmp"" """ & ordner & "/geoeffnet""" & vbLf)
+            Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(ordner, "xdg-open") & """").WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", ordner & ":" & pfad)
+        End Sub
+
+        ''' <summary>Der Pfad, den das Programm öffnen ließ (wartet bis zu 20 s).</summary>
+        Function Geöffnet() As String
+            Dim datei = Path.Combine(ordner, "geoeffnet")
+            Dim bis = Date.Now.AddSeconds(20)
+            Do Until File.Exists(datei) OrElse Date.Now > bis
+                Thread.Sleep(100)
+            Loop
+            Return File.ReadAllText(datei)
+        End Function
+
+        Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("PATH", pfad)
+            Directory.Delete(ordner, True)
+        End Sub
+    End Class
 
 End Class

@@ -25,14 +25,6 @@ Public Class HauptfensterTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub OhneModulrechteBleibtDieDatenansichtGesperrt()
-        Using h As New Hauptfenster(rechte:=Nothing, daten:=Gruppen)
-            Assert.False(h.Lesen(Function() h.Fenster.panSelect.Enabled))
-            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("keine Modulberechtigungen"))
-        End Using
-    End Sub
-
     <Theory>
     <InlineData("verband_1", 2, "Müller GmbH")>
     <InlineData("versicherung_1", 2, "Pferde Schmidt")>

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports ClosedXML.Excel
@@ -58,30 +57,6 @@ Public Class MailExcelTests
         Return pfad
     End Function
 
-    Private Shared Sub ZeileWählen(h As Hauptfenster, zeile As Integer)
-        h.Ausführen(Sub()
-                        h.Fenster.dgView.ClearSelection()
-                        h.Fenster.dgView.Rows(zeile).Selected = True
-                    End Sub)
-    End Sub
-
-    Private Shared Function Abfrage(sql As String) As List(Of String)
-        Dim zeilen As New List(Of String)
-        Using con = TestDatenbank.Verbindung()
-            Using r = New MySqlCommand(sql, con).ExecuteReader()
-                While r.Read()
-                    zeilen.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) CStr(r(i).ToString()))))
-                End While
-            End Using
-        End Using
-        Return zeilen
-    End Function
-
-    Private Shared Sub ZelleKlicken(h As Hauptfenster, dg As DataGridView, spalte As String, zeile As Integer)
-        h.Ausführen(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).
-                              Invoke(dg, {New DataGridViewCellEventArgs(dg.Columns(spalte).Index, zeile)}))
-    End Sub
-
 #End Region
 
 #Region "Jobs"
@@ -92,7 +67,7 @@ Public Class MailExcelTests
         Dim datei = Anhang()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            ZeileWählen(h, 1)
+            h.ZeileWählen(10000002)
             MailDialog(h, betreff, "Guten Tag ", "Organisation", datei)
             h.Antworten.Enqueue(MsgBoxResult.Yes)   ' Notiz beim Empfänger anlegen
             h.Klicken(h.Fenster.btnEmailEinzel)
@@ -102,9 +77,9 @@ Public Class MailExcelTests
             Assert.Contains("Guten Tag Schmidt KG", mail)
             Assert.Contains("filename=" & Path.GetFileName(datei), mail)
             Assert.Contains("Inhalt der Anlage", mail)
-            Dim verlauf = Assert.Single(Abfrage("SELECT id, empfaenger, empfaenger_einzel, tabelle, TRIM(TRAILING '\n' FROM filters), inhalt FROM mailhistory")).Split("|"c)
+            Dim verlauf = Assert.Single(TestDatenbank.Zeilen("SELECT id, empfaenger, empfaenger_einzel, tabelle, TRIM(TRAILING '\n' FROM filters), inhalt FROM mailhistory")).Split("|"c)
             Assert.Equal({"1", "schmidt@example.org", "verband_1", "id=10000002;", "Guten Tag <Organisation>"}, verlauf.Skip(1))
-            Assert.Equal({"1|10000002|#EMAIL" & verlauf(0) & "|99"}, Abfrage("SELECT `table`, fremdschluessel, notiz, typ FROM notizen"))
+            Assert.Equal({"1|10000002|#EMAIL" & verlauf(0) & "|99"}, TestDatenbank.Zeilen("SELECT `table`, fremdschluessel, notiz, typ FROM notizen"))
             Assert.True(h.Lesen(Function() h.Fenster.dgMailing.Visible))
         End Using
     End Sub
@@ -125,9 +100,9 @@ Public Class MailExcelTests
             Assert.Single(eingang, Function(m) m.Contains(vbLf & "To: hans@example.org" & vbLf) AndAlso m.Contains("Hallo Müller aus Köln"))
             Assert.Single(eingang, Function(m) m.Contains(vbLf & "To: eva@example.org" & vbLf) AndAlso m.Contains("Hallo Schmidt aus München"))
             Assert.All(eingang, Sub(m) Assert.Contains("filename=" & Path.GetFileName(datei), m))
-            Dim verlauf = Assert.Single(Abfrage("SELECT id, empfaenger, tabelle, inhalt FROM mailhistory")).Split("|"c)
+            Dim verlauf = Assert.Single(TestDatenbank.Zeilen("SELECT id, empfaenger, tabelle, inhalt FROM mailhistory")).Split("|"c)
             Assert.Equal({"2", "versicherung_1", "Hallo <Beitragsnehmer Name> aus <Ort>"}, verlauf.Skip(1))
-            Assert.Equal({"3|1|#EMAIL" & verlauf(0), "3|2|#EMAIL" & verlauf(0)}, Abfrage("SELECT `table`, fremdschluessel, notiz FROM notizen ORDER BY fremdschluessel"))
+            Assert.Equal({"3|1|#EMAIL" & verlauf(0), "3|2|#EMAIL" & verlauf(0)}, TestDatenbank.Zeilen("SELECT `table`, fremdschluessel, notiz FROM notizen ORDER BY fremdschluessel"))
         End Using
     End Sub
 
@@ -140,7 +115,7 @@ Public Class MailExcelTests
         Dim betreff = "Mailing-" & Guid.NewGuid().ToString("N")
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("mailingliste_1")
-            ZeileWählen(h, 1)
+            h.ZeileWählen(2)
             h.Antworten.Enqueue(New Action(Of Form)(Sub(f) CType(f, NOAH.frmEmail).txtSender.Text = "Verband"))
             MailDialog(h, betreff, "Sparte: ", "Sparte", Anhang())
             h.Klicken(h.Fenster.btnEmailEinzel)
@@ -150,7 +125,7 @@ Public Class MailExcelTests
             Assert.Contains(vbLf & "To: post@kita.example" & vbLf, mail)
             Assert.Contains("From: ""Verband"" <noah@localhost>", mail)
             Assert.Contains("Sparte: Allgemein", mail)
-            Assert.Equal({"1|1|post@kita.example"}, Abfrage("SELECT tabelle = 'mailingliste_1', empfaenger, empfaenger_einzel FROM mailhistory"))
+            Assert.Equal({"1|1|post@kita.example"}, TestDatenbank.Zeilen("SELECT tabelle = 'mailingliste_1', empfaenger, empfaenger_einzel FROM mailhistory"))
         End Using
     End Sub
 
@@ -170,14 +145,14 @@ Public Class MailExcelTests
                                                         inhalt = CType(f, NOAH.frmTextView).txtText.Text
                                                         f.Close()
                                                     End Sub))
-            ZelleKlicken(h, dg, "inhalt_anzeigen", 1)
+            h.ZelleKlicken(dg, "inhalt_anzeigen", 1)
             Assert.Equal("Beitrag 5 €", inhalt)
 
             h.Ausführen(Sub() h.Fenster.pnlFilters3.Controls.Cast(Of TextBox).Single(Function(t) CStr(t.Tag) = "betreff").Text = "rund")
             Assert.Equal(1, h.Lesen(Function() dg.Rows.Count))
-            ZelleKlicken(h, dg, "empfängerliste", 0)
+            h.ZelleKlicken(dg, "empfängerliste", 0)
             Assert.True(h.Lesen(Function() h.Fenster.dgView.Visible AndAlso Not dg.Visible))
-            Assert.Equal("Köln", h.Lesen(Function() h.Fenster.pnlFilters.Controls.Cast(Of TextBox).Single(Function(t) CStr(t.Tag) = "ort").Text))
+            Assert.Equal("Köln", h.Filterbox("ort").Text)
             Assert.Equal({"Müller GmbH"}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("name").Value)).ToArray()))
         End Using
     End Sub
@@ -198,7 +173,7 @@ Public Class MailExcelTests
         Dim betreff = "Bank-" & Guid.NewGuid().ToString("N")
         Using h As New Hauptfenster(rechte:=rechte, daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            ZeileWählen(h, 0)
+            h.ZeileWählen(10000001)
             Dim felder As List(Of String) = Nothing
             h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
                                                         Dim m = CType(f, NOAH.frmEmail)
@@ -225,7 +200,7 @@ Public Class MailExcelTests
         Dim vorher = Directory.GetFiles(Path.GetTempPath(), "Mappe-*.xlsx")
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            h.Ausführen(Sub() h.Fenster.pnlFilters.Controls.Cast(Of TextBox).Single(Function(t) CStr(t.Tag) = "ort").Text = "Köln")
+            h.Ausführen(Sub() h.Filterbox("ort").Text = "Köln")
             h.Klicken(h.Fenster.btnExport)
             Dim spalten = h.Lesen(Function() h.Fenster.dgView.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText).ToList())
 
@@ -292,7 +267,7 @@ Public Class MailExcelTests
             h.Ausführen(Sub() h.Fenster.btnStartImportMitglieder.PerformClick())
 
             Assert.Equal({"Koch|20095|Hamburg|koch@example.org|2023-07-15|37040044|532013000", "Lehmann|1067|Dresden|lehmann@example.org|2024-03-01|37040044|532013000"},
-                         Abfrage("SELECT name, plz, ort, email, DATE_FORMAT(eintrittsdatum, '%Y-%m-%d'), bank_blz, bank_konto FROM verbandsmitglieder WHERE verband_id = 2 AND name <> 'Weber' ORDER BY name"))
+                         TestDatenbank.Zeilen("SELECT name, plz, ort, email, DATE_FORMAT(eintrittsdatum, '%Y-%m-%d'), bank_blz, bank_konto FROM verbandsmitglieder WHERE verband_id = 2 AND name <> 'Weber' ORDER BY name"))
         End Using
     End Sub
 
@@ -310,8 +285,8 @@ Public Class MailExcelTests
             Assert.Contains(h.Meldungen, Function(m) m.Contains("keine Fehler"))
             h.Ausführen(Sub() h.Fenster.btnStartImportVersicherungen.PerformClick())
 
-            Assert.Equal({"10000001|1|Pony Müller|1,00|Müller|Köln|2024-02-01", "10000003|1|Pferde Weber|3,00|Weber|Berlin|2024-01-01"},
-                         Abfrage("SELECT mitglied_id, versicherungs_id, verwendungszweck, grundwert, vn_name, vn_ort, DATE_FORMAT(abschlussdatum, '%Y-%m-%d') FROM versicherungsnehmer WHERE id > 2 ORDER BY mitglied_id"))
+            Assert.Equal({"10000001|1|Pony Müller|1.00|Müller|Köln|2024-02-01", "10000003|1|Pferde Weber|3.00|Weber|Berlin|2024-01-01"},
+                         TestDatenbank.Zeilen("SELECT mitglied_id, versicherungs_id, verwendungszweck, grundwert, vn_name, vn_ort, DATE_FORMAT(abschlussdatum, '%Y-%m-%d') FROM versicherungsnehmer WHERE id > 2 ORDER BY mitglied_id"))
         End Using
     End Sub
 
@@ -325,7 +300,7 @@ Public Class MailExcelTests
             Assert.Contains(h.Meldungen, Function(m) m.Contains("keine Fehler"))
             h.Ausführen(Sub() h.Fenster.btnStartImportEmail.PerformClick())
 
-            Assert.Equal({"a@schule.example|C|1", "b@kita.example|H|1"}, Abfrage("SELECT adresse, bundesland, schulform FROM mailingliste WHERE id > 2 ORDER BY adresse"))
+            Assert.Equal({"a@schule.example|C|1", "b@kita.example|H|1"}, TestDatenbank.Zeilen("SELECT adresse, bundesland, schulform FROM mailingliste WHERE id > 2 ORDER BY adresse"))
         End Using
     End Sub
 
@@ -397,7 +372,7 @@ Public Class MailExcelTests
                             h.Fenster.btnStartImportVersicherungen.PerformClick()
                         End Sub)
 
-            Assert.Equal({"10000003|Pferde Weber"}, Abfrage("SELECT mitglied_id, verwendungszweck FROM versicherungsnehmer WHERE id > 2"))
+            Assert.Equal({"10000003|Pferde Weber"}, TestDatenbank.Zeilen("SELECT mitglied_id, verwendungszweck FROM versicherungsnehmer WHERE id > 2"))
         End Using
     End Sub
 

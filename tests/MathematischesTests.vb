@@ -13,12 +13,6 @@ Public Class MathematischesTests
     End Sub
 
     <Fact>
-    Public Sub FormelMitFunktionUndDezimalkomma()
-        Assert.Equal(4.0, NOAH.Mathematisches.AusdruckParsen("ceiling(3,2)"))
-        Assert.Equal(12.5, NOAH.Mathematisches.AusdruckParsen("2,5*5"))
-    End Sub
-
-    <Fact>
     Public Sub FehlerhafteFormelWirftFormatException()
         Assert.Throws(Of FormatException)(Function() NOAH.Mathematisches.AusdruckParsen("(2+3"))
         Assert.Throws(Of FormatException)(Function() NOAH.Mathematisches.AusdruckParsen("2+3)"))

@@ -118,7 +118,7 @@ Public Class NotizenDokumenteTests
 
     <Fact>
     Public Sub DokumentÖffnenSchreibtTempDateiUndÖffnetSie()
-        Using h As New Hauptfenster(daten:=Daten), öffner As New Öffner
+        Using h As New Hauptfenster(daten:=Daten), öffner As New Hauptfenster.Öffner
             h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnDokumente)
             h.Ausführen(Sub()
@@ -239,7 +239,7 @@ Public Class NotizenDokumenteTests
 
     <Fact>
     Public Sub VorlageÖffnenSchreibtTempDateiUndÖffnetSie()
-        Using h As New Hauptfenster(daten:=Daten), öffner As New Öffner
+        Using h As New Hauptfenster(daten:=Daten), öffner As New Hauptfenster.Öffner
             h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnVorlagen)
             h.Ausführen(Sub()
@@ -330,34 +330,5 @@ Public Class NotizenDokumenteTests
         h.Fenster.lvVorlagen.SelectedItems.Clear()
         h.Fenster.lvVorlagen.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = beschreibung).Selected = True
     End Sub
-
-    ''' <summary>Ein xdg-open vorn im PATH, das nur notiert, was es öffnen soll (kein Programm startet).</summary>
-    Private Class Öffner
-        Implements IDisposable
-
-        ReadOnly ordner As String = Path.Combine(Path.GetTempPath(), "noah-oeffner-" & Guid.NewGuid().ToString("N"))
-        ReadOnly pfad As String = Environment.GetEnvironmentVariable("PATH")
-
-        Sub New()
-            Directory.CreateDirectory(ordner)
-            File.WriteAllText(Path.Combine(ordner, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & ordner & "/geoeffnet""" & vbLf)
-            Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(ordner, "xdg-open") & """").WaitForExit()
-            Environment.SetEnvironmentVariable("PATH", ordner & ":" & pfad)
-        End Sub
-
-        Function Geöffnet() As String
-            Dim datei = Path.Combine(ordner, "geoeffnet")
-            Dim ende = Date.Now.AddSeconds(10)
-            Do Until File.Exists(datei) OrElse Date.Now > ende
-                Threading.Thread.Sleep(100)
-            Loop
-            Return File.ReadAllText(datei)
-        End Function
-
-        Sub Dispose() Implements IDisposable.Dispose
-            Environment.SetEnvironmentVariable("PATH", pfad)
-            Directory.Delete(ordner, True)
-        End Sub
-    End Class
 
 End Class

@@ -7,48 +7,6 @@ Public Class StammdatenDatensätzeTests
 
     Private Const Daten As String = HauptfensterTests.Gruppen
 
-    ''' <summary>Wählt im Raster die Zeile mit dieser id, wie ein Klick des Benutzers.</summary>
-    Private Shared Sub ZeileWählen(h As Hauptfenster, id As Integer)
-        h.Ausführen(Sub()
-                        Dim dg = h.Fenster.dgView
-                        Dim zeile = dg.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("id").Value) = id)
-                        dg.CurrentCell = zeile.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
-                        zeile.Selected = True
-                    End Sub)
-    End Sub
-
-    ''' <summary>Antwort auf ein Eingabefenster (InputBox): Text eintragen und OK klicken.</summary>
-    Private Shared Function Eingabe(text As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim alle = Steuerelemente(f)
-                   alle.OfType(Of TextBox).First().Text = text
-                   alle.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
-               End Sub
-    End Function
-
-    Private Shared Function Steuerelemente(c As Control) As List(Of Control)
-        Dim liste As New List(Of Control)
-        For Each kind As Control In c.Controls
-            liste.Add(kind)
-            liste.AddRange(Steuerelemente(kind))
-        Next
-        Return liste
-    End Function
-
-    Private Shared Function Zeile(sql As String) As String
-        Using con = TestDatenbank.Verbindung(), rdr = New MySqlCommand(sql, con).ExecuteReader()
-            If Not rdr.Read() Then Return Nothing
-            Return String.Join("|", Enumerable.Range(0, rdr.FieldCount).Select(Function(i) Text(rdr(i))))
-        End Using
-    End Function
-
-    Private Shared Function Text(wert As Object) As String
-        If TypeOf wert Is DBNull Then Return "NULL"
-        If TypeOf wert Is Date Then Return CDate(wert).ToString("yyyy-MM-dd")
-        If TypeOf wert Is Boolean Then Return If(CBool(wert), "1", "0")
-        Return Convert.ToString(wert, Globalization.CultureInfo.InvariantCulture)
-    End Function
-
     Private Shared ReadOnly Heute As String = Date.Today.ToString("yyyy-MM-dd")
 
 #Region "Abläufe"
@@ -57,17 +15,17 @@ Public Class StammdatenDatensätzeTests
     Public Sub MitgliedBearbeitenÜbernimmtDatenUndDatumAusDemRaster()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            ZeileWählen(h, 10000002)
+            h.ZeileWählen(10000002)
             h.Klicken(h.Fenster.btnEditieren)
             Assert.Equal("01.05.2021", h.Lesen(Function() h.Fenster.dtpEintritt.Text))
-            h.Antworten.Enqueue(Eingabe("DE02 1203 0000 0000 2020 51"))
+            h.Antworten.Enqueue(Hauptfenster.Eingabe("DE02 1203 0000 0000 2020 51"))
             h.Ausführen(Sub()
                             h.Fenster.btnAddIBAN.PerformClick()
                             h.Fenster.txtName.Text = "Schmidt AG"
                             h.Fenster.btnMitgliedSpeichern.PerformClick()
                         End Sub)
             Assert.Equal("Schmidt AG|2021-05-01|4000-01-01|NULL|12030000|202051|1|1",
-                         Zeile("SELECT name, eintrittsdatum, austrittsdatum, sepa_unterrichtung, bank_blz, bank_konto, aktiv, verband_id FROM verbandsmitglieder WHERE id = 10000002"))
+                         TestDatenbank.Zeile("SELECT name, eintrittsdatum, austrittsdatum, sepa_unterrichtung, bank_blz, bank_konto, aktiv, verband_id FROM verbandsmitglieder WHERE id = 10000002"))
             Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("erfolgreich editiert"))
         End Using
     End Sub
@@ -76,19 +34,19 @@ Public Class StammdatenDatensätzeTests
     Public Sub BeitragsnehmerBearbeitenUndKopieren()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("versicherung_1")
-            ZeileWählen(h, 2)
+            h.ZeileWählen(2)
             h.Ausführen(Sub() h.Fenster.btnEdit2.PerformClick())
             h.Ausführen(Sub()
                             h.Fenster.txtVerwendungszweck.Text = "Pferde Schmidt neu"
                             h.Fenster.btnVersicherungSpeichern.PerformClick()
                         End Sub)
-            ZeileWählen(h, 2)
+            h.ZeileWählen(2)
             h.Ausführen(Sub() h.Fenster.btnVersicherungKopieren.PerformClick())
             h.Ausführen(Sub() h.Fenster.btnVersicherungSpeichern.PerformClick())
             Dim erwartet = "Pferde Schmidt neu|10000002|2022-02-01|4000-01-01|1|10.00|Schmidt"
             Dim sql = "SELECT verwendungszweck, mitglied_id, abschlussdatum, enddatum, sonderbeitrag_nutzen, sonderbeitrag_wert, vn_name FROM versicherungsnehmer WHERE id = "
-            Assert.Equal(erwartet, Zeile(sql & "2"))
-            Assert.Equal(erwartet, Zeile(sql & "3"))
+            Assert.Equal(erwartet, TestDatenbank.Zeile(sql & "2"))
+            Assert.Equal(erwartet, TestDatenbank.Zeile(sql & "3"))
         End Using
     End Sub
 
@@ -112,7 +70,7 @@ Public Class StammdatenDatensätzeTests
                             h.Fenster.txtVNName.Text = "Schmidt"
                             h.Fenster.btnVersicherungSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("10000002|1|4000-01-01|2.50|1", Zeile("SELECT mitglied_id, versicherungs_id, enddatum, verwaltungsgebuehr, aktiv FROM versicherungsnehmer WHERE verwendungszweck = 'Pony Schmidt'"))
+            Assert.Equal("10000002|1|4000-01-01|2.50|1", TestDatenbank.Zeile("SELECT mitglied_id, versicherungs_id, enddatum, verwaltungsgebuehr, aktiv FROM versicherungsnehmer WHERE verwendungszweck = 'Pony Schmidt'"))
         End Using
     End Sub
 
@@ -127,19 +85,19 @@ Public Class StammdatenDatensätzeTests
                             h.Fenster.chkEMNewsletter.Checked = True
                             h.Fenster.btnEmailSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("C|1|1", Zeile("SELECT bundesland, schulform, adresse_aktiv FROM mailingliste WHERE adresse = 'neu@verein.example'"))
-            ZeileWählen(h, 2)
+            Assert.Equal("C|1|1", TestDatenbank.Zeile("SELECT bundesland, schulform, adresse_aktiv FROM mailingliste WHERE adresse = 'neu@verein.example'"))
+            h.ZeileWählen(2)
             h.Klicken(h.Fenster.btnEditieren)
             h.Ausführen(Sub()
                             h.Fenster.txtAdresse.Text = "kita@verein.example"
                             h.Fenster.btnEmailSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("kita@verein.example|B", Zeile("SELECT adresse, bundesland FROM mailingliste WHERE id = 2"))
-            ZeileWählen(h, 1)
+            Assert.Equal("kita@verein.example|B", TestDatenbank.Zeile("SELECT adresse, bundesland FROM mailingliste WHERE id = 2"))
+            h.ZeileWählen(1)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnLöschen)
             Assert.Equal(2L, TestDatenbank.Wert("SELECT COUNT(*) FROM mailingliste"))
-            Assert.Null(Zeile("SELECT id FROM mailingliste WHERE id = 1"))
+            Assert.Null(TestDatenbank.Zeile("SELECT id FROM mailingliste WHERE id = 1"))
             Assert.Equal(2, h.Lesen(Function() h.Fenster.dgView.Rows.Count))
         End Using
     End Sub
@@ -148,7 +106,7 @@ Public Class StammdatenDatensätzeTests
     Public Sub MitgliedInAndereGruppeVerschieben()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            ZeileWählen(h, 10000001)
+            h.ZeileWählen(10000001)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Ausführen(Sub() h.Fenster.btnVerschieben.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Schachclub").PerformClick())
             Assert.Equal(2, CInt(TestDatenbank.Wert("SELECT verband_id FROM verbandsmitglieder WHERE id = 10000001")))
@@ -160,7 +118,7 @@ Public Class StammdatenDatensätzeTests
     Public Sub VomBeitragsnehmerZumMitgliedSpringen()
         Using h As New Hauptfenster(daten:=Daten & "UPDATE verbandsmitglieder SET verband_id = 2 WHERE id = 10000002;")
             h.TabelleÖffnen("versicherung_1")
-            ZeileWählen(h, 2)
+            h.ZeileWählen(2)
             h.Ausführen(Sub() h.Fenster.ToolStripMenuItem4.PerformClick())
             Assert.Equal("verband_2", h.Lesen(Function() NOAH.Globales.strCurrentlySelected))
             Assert.Equal({10000002}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("id").Value)).ToArray()))
@@ -171,9 +129,9 @@ Public Class StammdatenDatensätzeTests
     Public Sub SEPAUnterrichtungEinzelnUndFürAlleAngezeigten()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            ZeileWählen(h, 10000002)
+            h.ZeileWählen(10000002)
             h.Klicken(h.Fenster.btnUnterrichtungEinzel)
-            Assert.Equal("NULL|" & Heute, Zeile("SELECT (SELECT sepa_unterrichtung FROM verbandsmitglieder WHERE id = 10000001), (SELECT sepa_unterrichtung FROM verbandsmitglieder WHERE id = 10000002)"))
+            Assert.Equal("NULL|" & Heute, TestDatenbank.Zeile("SELECT (SELECT sepa_unterrichtung FROM verbandsmitglieder WHERE id = 10000001), (SELECT sepa_unterrichtung FROM verbandsmitglieder WHERE id = 10000002)"))
             h.TabelleÖffnen("versicherung_1")
             h.Klicken(h.Fenster.btnUnterrichtungMasse)
             Assert.Equal(2L, TestDatenbank.Wert("SELECT COUNT(*) FROM versicherungsnehmer WHERE sepa_unterrichtung = CURRENT_DATE()"))
@@ -184,10 +142,10 @@ Public Class StammdatenDatensätzeTests
     Public Sub MitgliedEndgültigLöschenNimmtSeineBeitragsnehmerMit()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            ZeileWählen(h, 10000001)
+            h.ZeileWählen(10000001)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnDatensatzLöschenEinzel)
-            Assert.Equal("2|1", Zeile("SELECT (SELECT COUNT(*) FROM verbandsmitglieder), (SELECT COUNT(*) FROM versicherungsnehmer)"))
+            Assert.Equal("2|1", TestDatenbank.Zeile("SELECT (SELECT COUNT(*) FROM verbandsmitglieder), (SELECT COUNT(*) FROM versicherungsnehmer)"))
             Assert.Equal(1, h.Lesen(Function() h.Fenster.dgView.Rows.Count))
         End Using
     End Sub
@@ -217,13 +175,13 @@ Public Class StammdatenDatensätzeTests
     Public Sub ArchivierenSetztHeuteReaktivierenDasKeinDatum(tabelle As String, id As Integer, sqlTabelle As String, datum As String)
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen(tabelle)
-            ZeileWählen(h, id)
+            h.ZeileWählen(id)
             Dim sql = "SELECT aktiv, " & datum & " FROM " & sqlTabelle & " WHERE id = " & id
             h.Klicken(h.Fenster.btnLöschen)
-            Assert.Equal("0|" & Heute, Zeile(sql))
+            Assert.Equal("0|" & Heute, TestDatenbank.Zeile(sql))
             Assert.Equal("Reaktivieren", h.Lesen(Function() h.Fenster.btnLöschen.Text))
             h.Klicken(h.Fenster.btnLöschen)
-            Assert.Equal("1|4000-01-01", Zeile(sql))
+            Assert.Equal("1|4000-01-01", TestDatenbank.Zeile(sql))
         End Using
     End Sub
 
@@ -231,9 +189,9 @@ Public Class StammdatenDatensätzeTests
     Public Sub ArchivierenBehältEinEchtesAustrittsdatum()
         Using h As New Hauptfenster(daten:=Daten & "UPDATE verbandsmitglieder SET austrittsdatum = '2023-06-30' WHERE id = 10000003;")
             h.TabelleÖffnen("verband_2")
-            ZeileWählen(h, 10000003)
+            h.ZeileWählen(10000003)
             h.Ausführen(Sub() h.Fenster.btnArchiv.PerformClick())
-            Assert.Equal("0|2023-06-30", Zeile("SELECT aktiv, austrittsdatum FROM verbandsmitglieder WHERE id = 10000003"))
+            Assert.Equal("0|2023-06-30", TestDatenbank.Zeile("SELECT aktiv, austrittsdatum FROM verbandsmitglieder WHERE id = 10000003"))
         End Using
     End Sub
 
@@ -252,7 +210,7 @@ Public Class StammdatenDatensätzeTests
                             h.Fenster.txtBeitrag.Text = "12,5"
                             h.Fenster.btnMitgliedSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("2|12.50|1|4000-01-01|" & Heute, Zeile("SELECT verband_id, beitrag, aktiv, austrittsdatum, eintrittsdatum FROM verbandsmitglieder WHERE name = 'Neumann'"))
+            Assert.Equal("2|12.50|1|4000-01-01|" & Heute, TestDatenbank.Zeile("SELECT verband_id, beitrag, aktiv, austrittsdatum, eintrittsdatum FROM verbandsmitglieder WHERE name = 'Neumann'"))
         End Using
     End Sub
 
@@ -277,9 +235,9 @@ Public Class StammdatenDatensätzeTests
     Public Sub UngültigeIBANLässtKontoUndBLZStehen()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("versicherung_1")
-            ZeileWählen(h, 1)
+            h.ZeileWählen(1)
             h.Klicken(h.Fenster.btnEditieren)
-            h.Antworten.Enqueue(Eingabe("DE03 1203 0000 0000 2020 51"))
+            h.Antworten.Enqueue(Hauptfenster.Eingabe("DE03 1203 0000 0000 2020 51"))
             h.Ausführen(Sub() h.Fenster.Button1.PerformClick())
             Assert.Contains("Die eingegebene IBAN ist ungültig!", h.Meldungen)
             Assert.Equal("532013000|37040044", h.Lesen(Function() h.Fenster.txtVNKonto.Text & "|" & h.Fenster.txtVNBLZ.Text))
@@ -298,10 +256,10 @@ Public Class StammdatenDatensätzeTests
             "INSERT INTO dokumente (id, `table`, fremdschluessel, sekundaerschluessel, zeitpunkt, extension, typ, beschreibung) VALUES (1, 1, 10000001, 1, NOW(), 'pdf', 0, 'Beitragsnehmer'), (2, 2, 1, 0, NOW(), 'pdf', 1, 'Emailadresse');" &
             "INSERT INTO dokumente_blobs (dokumente_id, file) VALUES (1, 'a'), (2, 'b');")
             h.TabelleÖffnen("versicherung_1")
-            ZeileWählen(h, 1)
+            h.ZeileWählen(1)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnDatensatzLöschenEinzel)
-            Assert.Equal("Emailadresse|Emailadresse|2", Zeile("SELECT (SELECT GROUP_CONCAT(beschreibung) FROM notizen), (SELECT GROUP_CONCAT(beschreibung) FROM dokumente), (SELECT GROUP_CONCAT(dokumente_id) FROM dokumente_blobs)"))
+            Assert.Equal("Emailadresse|Emailadresse|2", TestDatenbank.Zeile("SELECT (SELECT GROUP_CONCAT(beschreibung) FROM notizen), (SELECT GROUP_CONCAT(beschreibung) FROM dokumente), (SELECT GROUP_CONCAT(dokumente_id) FROM dokumente_blobs)"))
         End Using
     End Sub
 

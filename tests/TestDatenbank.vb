@@ -43,6 +43,29 @@ Module TestDatenbank
         End Using
     End Function
 
+    ''' <summary>Die Zeilen einer Abfrage, je Zeile die Spalten mit "|" verbunden (NULL, Datum yyyy-MM-dd, Zahlen invariant).</summary>
+    Friend Function Zeilen(sql As String) As List(Of String)
+        Dim liste As New List(Of String)
+        Using con = Verbindung(), rdr = New MySqlCommand(sql, con).ExecuteReader()
+            While rdr.Read()
+                liste.Add(String.Join("|", Enumerable.Range(0, rdr.FieldCount).Select(Function(i) Text(rdr(i)))))
+            End While
+        End Using
+        Return liste
+    End Function
+
+    ''' <summary>Die erste Zeile einer Abfrage wie bei Zeilen, Nothing ohne Zeile.</summary>
+    Friend Function Zeile(sql As String) As String
+        Return Zeilen(sql).FirstOrDefault()
+    End Function
+
+    Private Function Text(wert As Object) As String
+        If TypeOf wert Is DBNull Then Return "NULL"
+        If TypeOf wert Is Date Then Return CDate(wert).ToString("yyyy-MM-dd")
+        If TypeOf wert Is Boolean Then Return If(CBool(wert), "1", "0")
+        Return Convert.ToString(wert, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Friend Sub Ausführen(sql As String)
         Using con = Verbindung()
             Call New MySqlCommand(sql, con).ExecuteNonQuery()
