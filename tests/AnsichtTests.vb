@@ -239,4 +239,17 @@ Public Class AnsichtTests
         End Using
     End Sub
 
+    ''' <summary>Auch die Flag-Spalte sonderbeitrag_nutzen filtert mit 1/0.</summary>
+    <Fact>
+    Public Sub FilterAufSonderbeitragMitEinsUndNull()
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("versicherung_1")
+            h.Ausführen(Sub() h.Filterbox("sonderbeitrag_nutzen").Text = "1")
+            Assert.Equal("TRUE", h.Filterbox("sonderbeitrag_nutzen").Text)
+            Assert.Equal({2}, Ids(h))
+            h.Ausführen(Sub() h.Filterbox("sonderbeitrag_nutzen").Text = "0")
+            Assert.Equal({1}, Ids(h))
+        End Using
+    End Sub
+
 End Class
