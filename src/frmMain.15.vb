@@ -32,6 +32,9 @@ Partial Public Class frmMain
 
     Private Sub NotizenHandler(sender As System.Object, e As System.EventArgs) Handles btnNotizen.Click, btnNotizenAnsehen1.Click, btnNotizenAnsehen2.Click, btnNotizenAnsehen3.Click
         Try
+            ' Mono: die Einträge des vorigen Datensatzes gehen vor dem Aus-/Einblenden und vor den neuen Gruppen,
+            ' sonst legt die Liste sie nach Gruppen aus, die es nicht mehr gibt (ListView.SetItemLocation).
+            lvNotizen.Items.Clear()
             ' The same handler opens and closes the panel, and the grid and filters are always
             ' shown opposite to it.
             pnlNotizen.Visible = Not pnlNotizen.Visible
@@ -55,7 +58,6 @@ Partial Public Class frmMain
             lvNotizen.Groups.Add("sentletters", "Gesendete Briefe")
             lvNotizen.Groups.Add("sentmails", "Gesendete Emails")
 
-            lvNotizen.Items.Clear()
             dtpDatum.ResetText()
             txtBetreff.Clear()
             txtNachricht.Clear()

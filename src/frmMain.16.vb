@@ -27,6 +27,9 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub DokumenteHandler(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDokumente.Click, btnDokumenteAnsehen1.Click, btnDokumenteAnsehen2.Click, btnDokumenteAnsehen3.Click
         Try
+            ' Mono: die Einträge des vorigen Datensatzes gehen vor dem Aus-/Einblenden und vor den neuen Gruppen,
+            ' sonst legt die Liste sie nach Gruppen aus, die es nicht mehr gibt (ListView.SetItemLocation).
+            lvDokumente.Items.Clear()
             'Dokumentenaufsatz minmieren/maximieren
             pnlDokumente.Visible = Not pnlDokumente.Visible
             dgView.Visible = Not pnlDokumente.Visible
@@ -53,7 +56,6 @@ Partial Public Class frmMain
                 lvDokumente.Groups.Add(Kategorie, Kategorie)
             Next
             'Bereits bestehende Dokumente auslesen
-            lvDokumente.Items.Clear()
             lblTitle2.Text = "Dokumente zu: "
             If pnlDokumente.Visible Then
                 StartLoading("Laden...")

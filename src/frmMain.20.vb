@@ -470,8 +470,7 @@ Partial Public Class frmMain
                             End If
                             ' A box is hidden whenever its column is not displayed, for example
                             ' when scrolled out of view.
-                            ' Mono: Displayed is False until the grid has been painted, so the display rectangle decides.
-                            ctrl.Visible = dgBuchungen.GetColumnDisplayRectangle(dgBuchungen.Columns.Item(ctrl.Tag).Index, True).Width > 0
+                            ctrl.Visible = SpalteGezeigt(dgBuchungen, ctrl.Tag) ' Mono: statt Displayed
                             If uunerledigt Then Exit For
                         Next
                         headr = hti.ColumnIndex

@@ -312,7 +312,7 @@ Partial Public Class frmMain
                         End If
                         ' Boxes of columns that are hidden or scrolled out of view are hidden as
                         ' well.
-                        ctlTB.Visible = dgBriefe.Columns.Item(ctlTB.Tag).Displayed
+                        ctlTB.Visible = SpalteGezeigt(dgBriefe, ctlTB.Tag) ' Mono: statt Displayed
 
                         If found Then Exit For
                     Next

@@ -158,7 +158,7 @@ Partial Public Class frmMain
                             x.Width = dgMailing.Columns(hit.ColumnIndex).Width
                             found = True
                         End If
-                        x.Visible = dgMailing.Columns.Item(x.Tag).Displayed
+                        x.Visible = SpalteGezeigt(dgMailing, x.Tag) ' Mono: statt Displayed
 
                         If found Then
                             Exit For

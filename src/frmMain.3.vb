@@ -50,6 +50,10 @@ Partial Public Class frmMain
             'Filter in der Ansicht leeren
             pnlFilters.Controls.Clear()
 
+            ' Mono: ein waagrecht geblättertes Raster behielte sonst seine Bildlaufposition auf einer Spalte, die die
+            ' neue Tabelle nicht hat, und scheiterte beim Zeichnen; die aktuelle Zelle in der ersten Spalte setzt sie
+            ' zurück (noch zur alten Tabelle, für die die Auswahl ausgewertet wird).
+            If dgView.RowCount > 0 AndAlso dgView.HorizontalScrollingOffset > 0 Then dgView.CurrentCell = dgView.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
             strCurrentlySelected = sender.Tag
 
             Dim strGrundwertName As String = ""
@@ -739,6 +743,16 @@ Partial Public Class frmMain
         End Try
 
 
+    End Sub
+
+    ' Mono: ein Kontrollkästchen zeichnet nur einen echten Boolean-Wert angehakt, nicht den Text "True" der
+    ' Ja/Nein-Zusatzspalten und nicht die Zahl 1 von "Erfolgreich"; diese Zellen zeichnet es daher hier.
+    Private Sub KontrollkästchenZeichnen(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles dgView.CellPainting, dgBuchungen.CellPainting
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse TypeOf e.Value Is Boolean OrElse Not TypeOf sender.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn Then Exit Sub
+        e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+        Dim blnJa As Boolean = {"True", "1"}.Contains(Convert.ToString(e.Value))
+        CheckBoxRenderer.DrawCheckBox(e.Graphics, New Point(e.CellBounds.X + (e.CellBounds.Width - 13) \ 2, e.CellBounds.Y + (e.CellBounds.Height - 13) \ 2), If(blnJa, VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal))
+        e.Handled = True
     End Sub
 
 End Class

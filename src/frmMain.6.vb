@@ -306,10 +306,7 @@ Partial Public Class frmMain
                         Try
                             ' Boxes are shown only for displayed columns. A Tag that names no grid
                             ' column is ignored.
-                            ' Mono: Displayed is False until the grid has been painted and stays True
-                            ' for a scrolled-out column, so the display rectangle decides.
-                            Dim rect As Rectangle = dgView.GetColumnDisplayRectangle(dgView.Columns(txtFilter.Tag).Index, True)
-                            txtFilter.Visible = rect.Width > 0 AndAlso rect.X < dgView.Width
+                            txtFilter.Visible = SpalteGezeigt(dgView, txtFilter.Tag) ' Mono: statt Displayed
                         Catch
                         End Try
                         ' The scan of boxes stops at the matching one. Boxes checked before it
@@ -323,6 +320,17 @@ Partial Public Class frmMain
             SysInfo.AddMessage("Es ist ein Fehler in RedrawFilterboxes() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Whether the named column is on screen, so that its filter box is shown. All four filter strips
+    ''' decide with it.
+    ''' Mono: Displayed is False until the grid has been painted and stays True for a scrolled-out
+    ''' column, so the display rectangle decides.
+    ''' </summary>
+    Private Function SpalteGezeigt(dg As DataGridView, strSpalte As String) As Boolean
+        Dim rect As Rectangle = dg.GetColumnDisplayRectangle(dg.Columns(strSpalte).Index, True)
+        Return rect.Width > 0 AndAlso rect.X < dg.Width
+    End Function
 
 
 #End Region

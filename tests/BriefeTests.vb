@@ -129,16 +129,38 @@ Public Class BriefeTests
     Public Sub FilterleisteFolgtDemBlättern()
         Using h = Starten()
             h.TabelleÖffnen("verband_1")
-            h.Ausführen(Sub()
-                            h.Fenster.Width = 600
-                            ' die waagrechte Bildlaufleiste des Rasters, wie der Benutzer sie zieht
-                            Dim leiste = CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(h.Fenster.dgView), ScrollBar)
-                            leiste.Value = 300
-                            GetType(ScrollBar).GetMethod("OnScroll", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(leiste, {New ScrollEventArgs(ScrollEventType.ThumbPosition, 300)})
-                        End Sub)
+            h.Ausführen(Sub() h.Fenster.Width = 600)
+            h.Blättern(h.Fenster.dgView, 300)
             For Each spalte In {"name", "ort"}
                 Assert.Equal(h.Lesen(Function() h.Fenster.dgView.GetColumnDisplayRectangle(h.Fenster.dgView.Columns(spalte).Index, False).X),
                              h.Filterbox(spalte).Left)
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Mail- und Briefverlauf: jede sichtbare Filterbox liegt über ihrer gezeigten Spalte, jede gezeigte
+    ''' Spalte hat ihre Box, gleich beim Öffnen und nach dem Blättern.</summary>
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub FilterboxenDerVerläufeLiegenÜberIhrenSpalten(mails As Boolean)
+        Using h = Starten()
+            h.TabelleÖffnen("verband_1")
+            h.Ausführen(Sub() h.Fenster.Width = 300)
+            h.Klicken(If(mails, h.Fenster.btnEmailliste, h.Fenster.btnBriefVerlauf))
+            Dim dg = If(mails, h.Fenster.dgMailing, h.Fenster.dgBriefe)
+            Dim leiste = If(mails, h.Fenster.pnlFilters3, h.Fenster.pnlFilters4)
+            ' je Box "Spalte:linker Rand/linker Rand der Spalte", "-" für eine unsichtbare (oder rechts außerhalb
+            ' liegende) Box und eine nicht gezeigte Spalte
+            Dim lage = Function() h.Lesen(Function() leiste.Controls.Cast(Of TextBox).Select(Function(t)
+                                                                                                Dim rect = dg.GetColumnDisplayRectangle(dg.Columns(CStr(t.Tag)).Index, True)
+                                                                                                Return t.Tag & ":" & If(t.Visible AndAlso t.Left < dg.Width, CStr(t.Left), "-") & "/" & If(rect.Width > 0 AndAlso rect.X < dg.Width, CStr(rect.X), "-")
+                                                                                            End Function).ToList())
+            For Each blättern In {False, True}
+                If blättern Then h.Blättern(dg)
+                Dim boxen = lage()
+                Assert.Contains(boxen, Function(b) Not b.EndsWith("/-"))
+                Assert.All(boxen, Sub(b) Assert.Equal(b.Split("/"c)(1), b.Split(":"c, "/"c)(1)))
             Next
         End Using
     End Sub

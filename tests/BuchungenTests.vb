@@ -201,6 +201,34 @@ Public Class BuchungenTests
         End Using
     End Sub
 
+    ''' <summary>Ein gespeichertes Ja erscheint angehakt: in einer Ja/Nein-Zusatzspalte der Gruppe und in "Erfolgreich".</summary>
+    <Fact>
+    Public Sub GespeichertesJaErscheintAngehakt()
+        Using h As New Hauptfenster(daten:=Verlauf & "UPDATE spaltennamen SET feld_typ = 'Boolean' WHERE verbandspalte = 1; UPDATE verbandsmitglieder SET zusatzspalte1 = '1' WHERE id = 10000001;")
+            h.TabelleÖffnen("verband_1")
+            h.Blättern(h.Fenster.dgView)
+            Assert.Equal({True, False}, h.Lesen(Function() Angehakt(h.Fenster.dgView, "zusatzspalte1")))
+            h.Klicken(h.Fenster.btnBuchungsAnsicht)
+            Assert.Equal({False, False, True}, h.Lesen(Function() Angehakt(h.Fenster.dgBuchungen, "Erfolgreich")))
+        End Using
+    End Sub
+
+    ''' <summary>Je Zeile, ob das Kontrollkästchen der Spalte mit Haken gezeichnet ist (dunkle Punkte im Kästchen).</summary>
+    Private Shared Function Angehakt(dg As DataGridView, spalte As String) As Boolean()
+        dg.ClearSelection()
+        Using bild As New Drawing.Bitmap(dg.Width, dg.Height)
+            dg.DrawToBitmap(bild, New Drawing.Rectangle(0, 0, dg.Width, dg.Height))
+            Return dg.Rows.Cast(Of DataGridViewRow).Select(Function(r)
+                                                               Dim zelle = dg.GetCellDisplayRectangle(dg.Columns(spalte).Index, r.Index, True)
+                                                               Dim mitte As New Drawing.Point(zelle.X + zelle.Width \ 2, zelle.Y + zelle.Height \ 2)
+                                                               Return zelle.Width > 0 AndAlso Enumerable.Range(-3, 7).Any(Function(dx) Enumerable.Range(-3, 7).Any(Function(dy)
+                                                                                                                                                               Dim p = bild.GetPixel(mitte.X + dx, mitte.Y + dy)
+                                                                                                                                                               Return CInt(p.R) + p.G + p.B < 200
+                                                                                                                                                           End Function))
+                                                           End Function).ToArray()
+        End Using
+    End Function
+
     <Theory>
     <InlineData("fehlermeldung", "erfolg", 1)>
     <InlineData("fehlermeldung", "!erfolg&!Wider", 1)>

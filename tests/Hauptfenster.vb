@@ -41,6 +41,8 @@ Public Class Hauptfenster
         Dim fehler As Exception = Nothing
         _thread = New Thread(Sub()
                                  Try
+                                     ' wie das Anwendungsframework des Programms (EnableVisualStyles); Mono zeigt Gruppen einer ListView nur damit
+                                     Application.EnableVisualStyles()
                                      _fenster = NOAH.My.MyProject.Forms.frmMain
                                      AddHandler _fenster.Shown, Sub() _bereit.Set()
                                      Dim wächter As New System.Windows.Forms.Timer With {.Interval = 50}
@@ -108,6 +110,16 @@ Public Class Hauptfenster
     Sub ZelleKlicken(dg As DataGridView, spalte As String, zeile As Integer)
         Ausführen(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).
                               Invoke(dg, {New DataGridViewCellEventArgs(dg.Columns(spalte).Index, zeile)}))
+    End Sub
+
+    ''' <summary>Zieht die waagrechte Bildlaufleiste des Rasters auf wert (ohne Angabe ganz nach rechts), wie der Benutzer.</summary>
+    Sub Blättern(dg As DataGridView, Optional wert As Integer = -1)
+        Ausführen(Sub()
+                      Dim leiste = CType(GetType(DataGridView).GetProperty("HorizontalScrollBar", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dg), ScrollBar)
+                      If wert < 0 Then wert = leiste.Maximum - leiste.LargeChange + 1
+                      leiste.Value = wert
+                      GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(leiste, {New ScrollEventArgs(ScrollEventType.ThumbPosition, wert)})
+                  End Sub)
     End Sub
 
     ''' <summary>Die Filterbox über dieser Spalte der Gruppenansicht.</summary>

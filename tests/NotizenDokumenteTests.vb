@@ -89,6 +89,26 @@ Public Class NotizenDokumenteTests
         End Using
     End Sub
 
+    ''' <summary>Einträge, die außer der Reihe ihrer Gruppen kommen (zwei Lastschriften neuer als ein Memo und eine
+    ''' Gesprächsnotiz, zwei Briefe neuer als ein Antrag und ein Vertrag): die Liste öffnen, schließen und wieder öffnen, das Fenster bleibt.</summary>
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub AußerDerGruppenfolgeZweimalÖffnen(notizen As Boolean)
+        Using h As New Hauptfenster(daten:=HauptfensterTests.Gruppen &
+            "INSERT INTO notizen (id, `table`, fremdschluessel, zeitpunkt, notiz, beschreibung, typ) VALUES (1, 1, 10000001, '2026-01-01 09:00', 'x', 'Memo', 1), (2, 1, 10000001, '2026-01-02 09:00', 'x', 'Anruf', 2), " &
+            "(3, 1, 10000001, '2026-01-03 09:00', '#BUCHUNG1', 'Lastschrift 1', 97), (4, 1, 10000001, '2026-01-04 09:00', '#BUCHUNG2', 'Lastschrift 2', 97);" &
+            "INSERT INTO dokumente (id, `table`, fremdschluessel, sekundaerschluessel, zeitpunkt, extension, typ, beschreibung) VALUES (1, 1, 10000001, 0, '2026-01-01 09:00', 'txt', 1, 'Antrag'), (2, 1, 10000001, 0, '2026-01-02 09:00', 'txt', 2, 'Vertrag'), " &
+            "(3, 1, 10000001, 0, '2026-01-03 09:00', 'txt', 5, 'Brief 1'), (4, 1, 10000001, 0, '2026-01-04 09:00', 'txt', 5, 'Brief 2');")
+            h.TabelleÖffnen("verband_1")
+            For Each mal In {1, 2, 3}
+                h.Klicken(If(notizen, h.Fenster.btnNotizen, h.Fenster.btnDokumente))
+            Next
+            Assert.Equal(4, h.Lesen(Function() If(notizen, h.Fenster.lvNotizen, h.Fenster.lvDokumente).Items.Count))
+            Assert.DoesNotContain(h.Systemmeldungen(), Function(m) m.Contains("Fehler in " & If(notizen, "Notizen", "Dokumente") & "Handler"))
+        End Using
+    End Sub
+
     ' ---------------------------------------------------------------- Dokumente
 
     <Theory>
