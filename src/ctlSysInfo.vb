@@ -67,7 +67,7 @@ Public Class ctlSysInfo
             End If
             For Each tbxTemp As TextBox In frm.pnlFilters.Controls
                 If tbxTemp.Tag = "id" Then
-                    tbxTemp.Text = strTag.Split(";")(1)
+                    tbxTemp.Text = "=" & strTag.Split(";")(1).Replace("|", "|=")
                     Exit For
                 End If
             Next

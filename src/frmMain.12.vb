@@ -312,7 +312,7 @@ Partial Public Class frmMain
         Try
             For Each txtTemp As TextBox In pnl.Controls
                 If txtTemp.Tag = "id" Then
-                    txtTemp.Text = intID.ToString
+                    txtTemp.Text = "=" & intID.ToString
                     Exit For
                 End If
             Next

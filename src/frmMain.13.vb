@@ -303,9 +303,9 @@ Partial Public Class frmMain
                     'auslesen der selektion -> anzeigen im spezialfilter
                     Dim strIDs As New System.Text.StringBuilder
                     For Each drwTemp As DataGridViewRow In dgView.SelectedRows
-                        ' Ids are joined with "|", so rows 4, 7 and 9 give "4|7|9|". The Substring
-                        ' below drops the trailing pipe, giving "4|7|9".
-                        strIDs.Append(drwTemp.Cells("id").Value & "|")
+                        ' Ids are joined with "|" as exact matches, so rows 4, 7 and 9 give "=4|=7|=9|".
+                        ' The Substring below drops the trailing pipe, giving "=4|=7|=9".
+                        strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
                     Next
                     ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
                     pnlFilters.Enabled = True
@@ -354,9 +354,9 @@ Partial Public Class frmMain
             'auslesen der selektion -> anzeigen im spezialfilter
             Dim strIDs As New System.Text.StringBuilder
             For Each drwTemp As DataGridViewRow In frmStuff.dgAuswahl.Rows
-                ' Every row of dgAuswahl is taken, not just the selected ones, in the same "a|b|c"
+                ' Every row of dgAuswahl is taken, not just the selected ones, in the same "=a|=b|=c"
                 ' form as the multiselect result.
-                strIDs.Append(drwTemp.Cells("id").Value & "|")
+                strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
             Next
 
             ApplyPermissions(DirectCast(Nothing, RibbonButton), False)

@@ -81,8 +81,11 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <remarks>Handles btnBeitragssummen.Click</remarks>
     Private Sub BeitragssummenAnzeigen(sender As Object, e As EventArgs) Handles btnBeitragssummen.Click
-        ' Uses the default form instance, shown modally.
-        frmBeitragssummen.ShowDialog()
+        ' A new dialog each time, shown modally: a closed one keeps the labels of its last opening,
+        ' and its Load sets only those of its own layout.
+        Using frmSummen As New frmBeitragssummen
+            frmSummen.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>

@@ -120,10 +120,10 @@ Partial Public Class frmMain
             lvVorlagen.Groups.Add(Temp)
 
             'Gruppenansicht ausschalten und Steuerelemente resetten:
-            gbDokumente.Enabled = False
-            dtpDokumenteDatum.ResetText()
-            txtBeschreibung.Clear()
-            cmbKategorie.ResetText()
+            gbVorlage.Enabled = False
+            dtpVorlage.ResetText()
+            txtVorlageBeschreibung.Clear()
+            cmbVorlageKategorie.ResetText()
             EndLoading(FehlerStatus.Laden)
 
         Catch ex As Exception

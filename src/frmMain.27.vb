@@ -152,10 +152,10 @@ Partial Public Class frmMain
                     ' Filter auslesen
                     txtFilter = ""
                     For Each strFilterFeld In strFilterFelder
-                        ' The last entry that starts with the internal name wins. Substring skips
-                        ' the name plus one separator character, so for an internal name abc the
-                        ' entry "abc=x1" yields "x1".
-                        If strFilterFeld.Trim.StartsWith(Globales.strVerbandFelderIntern(x)) Then
+                        ' The last entry whose name before the first "=" is the internal name wins,
+                        ' so "email_aktiv=1" is not read as a filter of email. Substring skips the
+                        ' name plus the "=", so for an internal name abc the entry "abc=x1" yields "x1".
+                        If strFilterFeld.Trim.StartsWith(Globales.strVerbandFelderIntern(x) & "=") Then
                             txtFilter = strFilterFeld.Trim.Substring(Globales.strVerbandFelderIntern(x).Length + 1)
                         End If
                     Next
@@ -225,7 +225,7 @@ Partial Public Class frmMain
                     strFilterFelder = ItemTag.SpaltenFilter.Split(";")
                     txtFilter = ""
                     For Each strFilterFeld In strFilterFelder
-                        If strFilterFeld.Trim.StartsWith(Globales.strVersicherungFelderIntern(x)) Then
+                        If strFilterFeld.Trim.StartsWith(Globales.strVersicherungFelderIntern(x) & "=") Then
                             txtFilter = strFilterFeld.Trim.Substring(Globales.strVersicherungFelderIntern(x).Length + 1)
                         End If
                     Next
@@ -285,7 +285,7 @@ Partial Public Class frmMain
                     strFilterFelder = ItemTag.SpaltenFilter.Split(";")
                     txtFilter = ""
                     For Each strFilterFeld In strFilterFelder
-                        If strFilterFeld.Trim.StartsWith(Globales.strMailingFelderIntern(x)) Then
+                        If strFilterFeld.Trim.StartsWith(Globales.strMailingFelderIntern(x) & "=") Then
                             txtFilter = strFilterFeld.Trim.Substring(Globales.strMailingFelderIntern(x).Length + 1)
                         End If
                     Next

@@ -232,10 +232,10 @@ Partial Public Class frmMain
                 tbFilter.Width = dgView.Columns(intOffset).Width
                 tbFilter.Tag = dgView.Columns(intOffset).Name
                 ' Saved filters take the form "name=value;name=value". Names are matched trimmed
-                ' and case-insensitively, and the first match wins. Text after a second "=" is
-                ' dropped.
+                ' and case-insensitively, and the first match wins. Only the first "=" separates
+                ' name and value, so an exact-match filter "beitrag==80" keeps its "=80".
                 For z = 0 To spaltenfilter.Length - 1
-                    Dim currfilter() As String = spaltenfilter(z).Split("=")
+                    Dim currfilter() As String = spaltenfilter(z).Split({"="c}, 2)
                     If currfilter(0).Trim.ToLower = tbFilter.Tag.ToString.ToLower Then
                         tbFilter.Text = currfilter(1)
                         Exit For

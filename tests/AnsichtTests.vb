@@ -102,6 +102,35 @@ Public Class AnsichtTests
         End Using
     End Sub
 
+    ''' <summary>Ein Profil mit Filter auf Newsletter (email_aktiv) im Editor geöffnet und wieder gespeichert
+    ''' filtert nicht auch e-Mail: angewandt zeigt es die Mitglieder mit Newsletter.</summary>
+    <Fact>
+    Public Sub ProfilMitNewsletterFilterNachSpeichernImEditor()
+        Using h As New Hauptfenster(daten:=Daten & "UPDATE sichtprofile SET spalten_filter = 'email_aktiv=1;' WHERE id = 1;")
+            h.TabelleÖffnen("verband_1")
+            h.Klicken(h.Fenster.btnSichtProfile)
+            h.Ausführen(Sub()
+                            h.Fenster.lvSichtprofile.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Köln").Selected = True
+                            h.Fenster.btnSPSpeichern.PerformClick()
+                        End Sub)
+            Assert.Equal("email_aktiv=1;", CStr(TestDatenbank.Wert("SELECT spalten_filter FROM sichtprofile WHERE id = 1")).Trim())
+            h.Klicken(h.Fenster.btnSichtProfile)
+            h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+            Assert.Equal({10000002, 10000001}, Ids(h))
+        End Using
+    End Sub
+
+    ''' <summary>Ein Profilfilter auf genau einen Wert ("=36", gespeichert "beitrag==36") bleibt beim Anwenden erhalten.</summary>
+    <Fact>
+    Public Sub ProfilMitGenauemFilterZeigtNurDiesenWert()
+        Using h As New Hauptfenster(daten:=Daten & "UPDATE sichtprofile SET spalten_filter = 'beitrag==36;' WHERE id = 1;")
+            h.TabelleÖffnen("verband_1")
+            h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+            Assert.Equal("=36", h.Filterbox("beitrag").Text)
+            Assert.Equal({10000004}, Ids(h))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FehlerhaftesProfilZeigtAlleSpaltenUndWarnt()
         Using h As New Hauptfenster(daten:=Daten & "UPDATE sichtprofile SET sortierung = 'xx' WHERE id = 1;")
@@ -176,15 +205,16 @@ Public Class AnsichtTests
                         End Sub)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnSpezialselektion)
-            Assert.Equal({"10000001", "10000004"}, h.Filterbox("id").Text.Split("|"c).OrderBy(Function(i) i))
+            Assert.Equal({"=10000001", "=10000004"}, h.Filterbox("id").Text.Split("|"c).OrderBy(Function(i) i))
             Assert.Equal({10000001, 10000004}, Ids(h))
             Assert.False(h.Lesen(Function() h.Fenster.dgView.MultiSelect))
         End Using
     End Sub
 
+    ''' <summary>Der gewählte Eintrag 2 wird ein Filter auf genau seine Nummer: Eintrag 12 erscheint nicht mit.</summary>
     <Fact>
     Public Sub SpezialselektionZusammenstellenWirdIdFilter()
-        Using h As New Hauptfenster(daten:=Daten)
+        Using h As New Hauptfenster(daten:=Daten & HauptfensterTests.Eintrag12)
             h.TabelleÖffnen("versicherung_1")
             h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
                                                         Dim d = CType(f, NOAH.frmSpezialselektion)
@@ -194,7 +224,7 @@ Public Class AnsichtTests
                                                         d.btnOK.PerformClick()
                                                     End Sub))
             h.Klicken(h.Fenster.btnSelektionSpezial)
-            Assert.Equal("2", h.Filterbox("id").Text)
+            Assert.Equal("=2", h.Filterbox("id").Text)
             Assert.Equal({2}, Ids(h))
         End Using
     End Sub
@@ -212,6 +242,16 @@ Public Class AnsichtTests
             h.Klicken(h.Fenster.btnBeitragssummen)
             ' Beitrag 2 Pferde * 30 = 60 und Sonderbeitrag 10
             Assert.Equal({"2", "70,00 €", "5,00 €", "3,00 €", "3,00 €"}, summen)
+
+            ' danach die Summen einer Mitgliedergruppe: keine Zeile der Beitragsgruppe bleibt stehen
+            h.TabelleÖffnen("verband_1")
+            h.Antworten.Enqueue(New Action(Of Form)(Sub(f)
+                                                        Dim d = CType(f, NOAH.frmBeitragssummen)
+                                                        summen = {d.lblCount.Text, d.lblSBeitrag.Text, d.lblSVerwaltungsgebühr.Text, d.lblSummeGrundwert.Text, d.lblSSpalte1.Text, CStr(d.lblSVerwaltungsgebühr.Enabled)}
+                                                        d.Button1.PerformClick()
+                                                    End Sub))
+            h.Klicken(h.Fenster.btnBeitragssummen)
+            Assert.Equal({"3", "84,00 €", "0,00 €", "0,00 €", "0,00 €", "False"}, summen)
         End Using
     End Sub
 

@@ -229,6 +229,19 @@ Public Class BuchungenTests
         End Using
     End Function
 
+    ''' <summary>Der Sprung zum gebuchten Beitragseintrag 2 zeigt nur ihn, nicht auch Eintrag 12.</summary>
+    <Fact>
+    Public Sub VomBuchungsverlaufZumGebuchtenBeitragseintragSpringen()
+        Using h As New Hauptfenster(daten:=Daten & HauptfensterTests.Eintrag12 &
+            "INSERT INTO buchungen (id, `table`, fremdschluessel, betrag, verwendungszweck, erfolgreich, fehlermeldung, datum, methode, realkonto, verwaltungsgebuehr, zusatzbeitrag, zielkonto) VALUES (1, 2, 2, 72.5, 'Beitrag 2024', 1, NULL, '2024-02-01', 'SEPA', 'alt', 2.5, 0, 'alt');")
+            h.TabelleÖffnen("versicherung_1")
+            h.Klicken(h.Fenster.btnBuchungsAnsicht)
+            h.ZeileWählen(1, h.Fenster.dgBuchungen)
+            h.Ausführen(Sub() h.Fenster.ZuDiesemEintragInGruppentabelleSpringenToolStripMenuItem.PerformClick())
+            Assert.Equal({2L}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CLng(r.Cells("id").Value)).ToArray()))
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("fehlermeldung", "erfolg", 1)>
     <InlineData("fehlermeldung", "!erfolg&!Wider", 1)>

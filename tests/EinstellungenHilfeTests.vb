@@ -236,14 +236,15 @@ Public Class EinstellungenHilfeTests
 
 #Region "Aktionen der Systemmeldungen"
 
+    ''' <summary>Die Warnung zum abgelaufenen Eintrag 2 öffnet seine Gruppe, gefiltert auf genau ihn (nicht auch Eintrag 12).</summary>
     <Fact>
-    Public Sub AustrittsWarnungÖffnetGruppeMitIdFilter()
-        Using h As New Hauptfenster(daten:=HauptfensterTests.Gruppen & "UPDATE verbandsmitglieder SET austrittsdatum = '2023-12-31' WHERE id = 10000002;")
-            h.TabelleÖffnen("verband_1")
+    Public Sub EnddatumWarnungÖffnetGruppeMitIdFilter()
+        Using h As New Hauptfenster(daten:=HauptfensterTests.Gruppen & HauptfensterTests.Eintrag12 & "UPDATE versicherungsnehmer SET enddatum = '2023-12-31' WHERE id = 2;")
+            h.TabelleÖffnen("versicherung_1")
             h.TabelleÖffnen("verband_2")
-            MeldungAnklicken(h, "deren Austrittsdatum heute oder früher war")
-            Assert.Equal("verband_1", h.Lesen(Function() NOAH.Globales.strCurrentlySelected))
-            Assert.Equal({"10000002"}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("id").Value)).ToArray()))
+            MeldungAnklicken(h, "deren Enddatum heute oder früher war")
+            Assert.Equal("versicherung_1", h.Lesen(Function() NOAH.Globales.strCurrentlySelected))
+            Assert.Equal({"2"}, h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("id").Value)).ToArray()))
         End Using
     End Sub
 

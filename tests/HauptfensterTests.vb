@@ -15,6 +15,11 @@ Public Class HauptfensterTests
         "(2, 1, 10000002, 1, 'Pferde Schmidt', 1, '2022-02-01', '4000-01-01', 1, 2, 'Schmidt', 'Eva', 'Ring 2', '80331', 'München', '', 'eva@example.org', 1, 'Commerzbank', '37040044', '532013000', 'Eva Schmidt', 2.5, 1, 10, 0, '', '', '', '');" &
         "INSERT INTO mailingliste (id, adresse, bundesland, schulform, adresse_aktiv) VALUES (1, 'info@schule.example', 'A', 1, 1), (2, 'post@kita.example', 'B', 1, 1);"
 
+    ''' <summary>Ein Beitragseintrag 12, dessen Nummer die 1 und die 2 enthält (für die Filter auf eine Nummer).</summary>
+    Friend Const Eintrag12 As String =
+        "INSERT INTO versicherungsnehmer (id, versicherungs_id, mitglied_id, sparte, verwendungszweck, grundwert, abschlussdatum, enddatum, aktiv, vn_anrede, vn_name, vn_vorname, vn_strasse, vn_plz, vn_ort, vn_telefon, vn_email, vn_email_aktiv, bank_institut, bank_blz, bank_konto, bank_inhaber, verwaltungsgebuehr, sonderbeitrag_nutzen, sonderbeitrag_wert, zusatzbeitrag, kommentar, zusatzspalte1, zusatzspalte2, zusatzspalte3) VALUES " &
+        "(12, 1, 10000002, 1, 'Pferde Zwölf', 1, '2023-01-01', '4000-01-01', 1, 1, 'Zwölf', 'Zora', 'Weg 12', '80331', 'München', '', 'zora@example.org', 1, 'Commerzbank', '37040044', '532013000', 'Zora Zwölf', 2.5, 0, 0, 0, '', '', '', '');"
+
     <Fact>
     Public Sub StartListetGruppenMitRechtenDieserStation()
         Using h As New Hauptfenster(daten:=Gruppen)

@@ -284,6 +284,9 @@ Public Class NotizenDokumenteTests
                             h.Fenster.btnVorlageSpeichern.PerformClick()
                         End Sub)
             Assert.Equal("Begrüßung neu 2026-02-01 09:30:00 3", TestDatenbank.Wert("SELECT CONCAT_WS(' ', beschreibung, zeitpunkt, typ) FROM vorlagen WHERE id = 1"))
+            ' ein zweites Speichern, ohne die Vorlage neu zu wählen, lässt sie in ihrer Kategorie
+            h.Ausführen(Sub() h.Fenster.btnVorlageSpeichern.PerformClick())
+            Assert.Equal("Begrüßung neu 2026-02-01 09:30:00 3", TestDatenbank.Wert("SELECT CONCAT_WS(' ', beschreibung, zeitpunkt, typ) FROM vorlagen WHERE id = 1"))
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Ausführen(Sub()
                             VorlageWählen(h, "Begrüßung neu")
