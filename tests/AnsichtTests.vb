@@ -18,6 +18,11 @@ Public Class AnsichtTests
         Return h.Lesen(Function() h.Fenster.dgView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("id").Value)).ToArray())
     End Function
 
+    ''' <summary>Wendet das Profil "Köln" über das Menü "Ansichtsprofile" an, wie der Benutzer.</summary>
+    Private Shared Sub ProfilKölnAnwenden(h As Hauptfenster)
+        h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+    End Sub
+
     ''' <summary>Ein Klick der Maus auf einen Spaltenkopf (Mono sortiert dort und meldet danach das Ereignis).</summary>
     Private Shared Sub KopfKlicken(h As Hauptfenster, spalte As String)
         h.Ausführen(Sub()
@@ -91,7 +96,7 @@ Public Class AnsichtTests
     Public Sub AnsichtsprofilAnwendenSetztSpaltenSortierungUndFilter()
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
-            h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+            ProfilKölnAnwenden(h)
             Dim dg = h.Fenster.dgView
             Assert.Equal({False, False, True}, h.Lesen(Function() {dg.Columns("bundesland").Visible, dg.Columns("sparte").Visible, dg.Columns("name").Visible}))
             Assert.Equal({3, 0, 1, 2, 4}, h.Lesen(Function() {"id", "name", "bundesland", "sparte", "strasse"}.Select(Function(s) dg.Columns(s).DisplayIndex).ToArray()))
@@ -115,7 +120,7 @@ Public Class AnsichtTests
                         End Sub)
             Assert.Equal("email_aktiv=1;", CStr(TestDatenbank.Wert("SELECT spalten_filter FROM sichtprofile WHERE id = 1")).Trim())
             h.Klicken(h.Fenster.btnSichtProfile)
-            h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+            ProfilKölnAnwenden(h)
             Assert.Equal({10000002, 10000001}, Ids(h))
         End Using
     End Sub
@@ -125,7 +130,7 @@ Public Class AnsichtTests
     Public Sub ProfilMitGenauemFilterZeigtNurDiesenWert()
         Using h As New Hauptfenster(daten:=Daten & "UPDATE sichtprofile SET spalten_filter = 'beitrag==36;' WHERE id = 1;")
             h.TabelleÖffnen("verband_1")
-            h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+            ProfilKölnAnwenden(h)
             Assert.Equal("=36", h.Filterbox("beitrag").Text)
             Assert.Equal({10000004}, Ids(h))
         End Using
@@ -135,7 +140,7 @@ Public Class AnsichtTests
     Public Sub FehlerhaftesProfilZeigtAlleSpaltenUndWarnt()
         Using h As New Hauptfenster(daten:=Daten & "UPDATE sichtprofile SET sortierung = 'xx' WHERE id = 1;")
             h.TabelleÖffnen("verband_1")
-            h.Klicken(h.Lesen(Function() h.Fenster.btnSichten.DropDownItems.OfType(Of RibbonButton).First(Function(b) b.Text = "Köln")))
+            ProfilKölnAnwenden(h)
             Assert.True(h.Lesen(Function() h.Fenster.dgView.Columns.Cast(Of DataGridViewColumn).All(Function(c) c.Visible AndAlso c.DisplayIndex = c.Index)))
             Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("Tabellensicht war teilweise fehlerhaft"))
         End Using
