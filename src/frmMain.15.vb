@@ -173,6 +173,12 @@ Partial Public Class frmMain
         End Try
     End Sub
 
+    ' Mono: eine gesperrte Box behält den Fokus, und ihr Speichern-Knopf nähme die Leertaste weiter an; der Fokus
+    ' geht wie unter Windows zum nächsten Steuerelement.
+    Private Sub BoxGesperrt(sender As System.Object, e As System.EventArgs) Handles gbNotiz.EnabledChanged, gbVorlage.EnabledChanged, gbDokumente.EnabledChanged
+        If Not sender.Enabled AndAlso sender.ContainsFocus Then Me.SelectNextControl(sender, True, True, True, True)
+    End Sub
+
     Private Sub NotizAnsichtHandler(sender As System.Object, e As System.EventArgs) Handles lvNotizen.SelectedIndexChanged
         Try
             gbNotiz.Text = "Ausgewählte Notiz"

@@ -120,6 +120,11 @@ Partial Public Class frmMain
                 ' Keeps the change listener off while the data source and columns are rebuilt, so
                 ' the rebinding is not handled as user edits.
                 blnDIChange = False
+                ' Mono: das Raster behielte sonst die Spalten der anderen Gruppenart (name statt vn_name); es baut sie
+                ' für die neue Tabelle neu auf, wie dgView im ComboHandler, und die Filterboxen der alten Spalten gehen vorher.
+                pnlFilters2.Controls.Clear()
+                dgBuchungen.DataSource = Nothing
+                dgBuchungen.Columns.Clear()
                 bsBuchung.DataSource = dt
                 bsBuchung.Filter = ""
                 dgBuchungen.DataSource = bsBuchung

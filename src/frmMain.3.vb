@@ -195,7 +195,9 @@ Partial Public Class frmMain
                             End If
                         Next
 
-                        dgView.Columns.RemoveAt(dgView.Columns("zusatzspalte1").Index)
+                        ' Das Kästchen tritt an die Stelle der Textspalte: Ansichtsprofile gehen nach der Spaltennummer.
+                        Dim intSpalte As Integer = dgView.Columns("zusatzspalte1").Index
+                        dgView.Columns.RemoveAt(intSpalte)
 
                         Dim chkSpalte = New DataGridViewCheckBoxColumn
                         chkSpalte.DataPropertyName = "zusatzspalte1"
@@ -204,7 +206,7 @@ Partial Public Class frmMain
                         chkSpalte.DisplayIndex = 1
                         chkSpalte.SortMode = DataGridViewColumnSortMode.Automatic
 
-                        dgView.Columns.Add(chkSpalte)
+                        dgView.Columns.Insert(intSpalte, chkSpalte)
                     End If
 
                     Dim zusatzspalte2 = liZusatzspalten.Where(Function(p) p.intVerbandspalte = 2).First
@@ -237,7 +239,9 @@ Partial Public Class frmMain
                             End If
                         Next
 
-                        dgView.Columns.RemoveAt(dgView.Columns("zusatzspalte2").Index)
+                        ' Das Kästchen tritt an die Stelle der Textspalte: Ansichtsprofile gehen nach der Spaltennummer.
+                        Dim intSpalte As Integer = dgView.Columns("zusatzspalte2").Index
+                        dgView.Columns.RemoveAt(intSpalte)
 
                         Dim chkSpalte = New DataGridViewCheckBoxColumn
                         chkSpalte.DataPropertyName = "zusatzspalte2"
@@ -246,7 +250,7 @@ Partial Public Class frmMain
                         chkSpalte.DisplayIndex = 1
                         chkSpalte.SortMode = DataGridViewColumnSortMode.Automatic
 
-                        dgView.Columns.Add(chkSpalte)
+                        dgView.Columns.Insert(intSpalte, chkSpalte)
                     End If
 
                     Dim zusatzspalte3 = liZusatzspalten.Where(Function(p) p.intVerbandspalte = 3).First
@@ -279,7 +283,9 @@ Partial Public Class frmMain
                             End If
                         Next
 
-                        dgView.Columns.RemoveAt(dgView.Columns("zusatzspalte3").Index)
+                        ' Das Kästchen tritt an die Stelle der Textspalte: Ansichtsprofile gehen nach der Spaltennummer.
+                        Dim intSpalte As Integer = dgView.Columns("zusatzspalte3").Index
+                        dgView.Columns.RemoveAt(intSpalte)
 
                         Dim chkSpalte = New DataGridViewCheckBoxColumn
                         chkSpalte.DataPropertyName = "zusatzspalte3"
@@ -288,7 +294,7 @@ Partial Public Class frmMain
                         chkSpalte.DisplayIndex = 1
                         chkSpalte.SortMode = DataGridViewColumnSortMode.Automatic
 
-                        dgView.Columns.Add(chkSpalte)
+                        dgView.Columns.Insert(intSpalte, chkSpalte)
                     End If
 
                     dgView.ContextMenuStrip = menuVereine
@@ -443,7 +449,9 @@ Partial Public Class frmMain
 
                         Next
 
-                        dgView.Columns.RemoveAt(dgView.Columns("zusatzspalte1").Index)
+                        ' Das Kästchen tritt an die Stelle der Textspalte: Ansichtsprofile gehen nach der Spaltennummer.
+                        Dim intSpalte As Integer = dgView.Columns("zusatzspalte1").Index
+                        dgView.Columns.RemoveAt(intSpalte)
 
                         Dim chkSpalte = New DataGridViewCheckBoxColumn
                         chkSpalte.DataPropertyName = "zusatzspalte1"
@@ -452,7 +460,7 @@ Partial Public Class frmMain
                         chkSpalte.DisplayIndex = 1
                         chkSpalte.SortMode = DataGridViewColumnSortMode.Automatic
 
-                        dgView.Columns.Add(chkSpalte)
+                        dgView.Columns.Insert(intSpalte, chkSpalte)
                     End If
 
                     Dim zusatzspalte2 = liZusatzspalten.Where(Function(p) p.intVersicherungspalte = 2).First
@@ -485,7 +493,9 @@ Partial Public Class frmMain
                             End If
                         Next
 
-                        dgView.Columns.RemoveAt(dgView.Columns("zusatzspalte2").Index)
+                        ' Das Kästchen tritt an die Stelle der Textspalte: Ansichtsprofile gehen nach der Spaltennummer.
+                        Dim intSpalte As Integer = dgView.Columns("zusatzspalte2").Index
+                        dgView.Columns.RemoveAt(intSpalte)
 
                         Dim chkSpalte = New DataGridViewCheckBoxColumn
                         chkSpalte.DataPropertyName = "zusatzspalte2"
@@ -494,7 +504,7 @@ Partial Public Class frmMain
                         chkSpalte.DisplayIndex = 1
                         chkSpalte.SortMode = DataGridViewColumnSortMode.Automatic
 
-                        dgView.Columns.Add(chkSpalte)
+                        dgView.Columns.Insert(intSpalte, chkSpalte)
                     End If
 
                     Dim zusatzspalte3 = liZusatzspalten.Where(Function(p) p.intVersicherungspalte = 3).First
@@ -527,7 +537,9 @@ Partial Public Class frmMain
                             End If
                         Next
 
-                        dgView.Columns.RemoveAt(dgView.Columns("zusatzspalte3").Index)
+                        ' Das Kästchen tritt an die Stelle der Textspalte: Ansichtsprofile gehen nach der Spaltennummer.
+                        Dim intSpalte As Integer = dgView.Columns("zusatzspalte3").Index
+                        dgView.Columns.RemoveAt(intSpalte)
 
                         Dim chkSpalte = New DataGridViewCheckBoxColumn
                         chkSpalte.DataPropertyName = "zusatzspalte3"
@@ -536,7 +548,7 @@ Partial Public Class frmMain
                         chkSpalte.DisplayIndex = 1
                         chkSpalte.SortMode = DataGridViewColumnSortMode.Automatic
 
-                        dgView.Columns.Add(chkSpalte)
+                        dgView.Columns.Insert(intSpalte, chkSpalte)
 
                     End If
 

@@ -125,6 +125,17 @@ Public Class AnsichtTests
         End Using
     End Sub
 
+    ''' <summary>Mit Ja/Nein in Zusatzspalte 3 blendet ein Profil, das nur sie abwählt, genau diese Spalte aus.</summary>
+    <Fact>
+    Public Sub ProfilBlendetDieJaNeinSpalteAus()
+        Using h As New Hauptfenster(daten:=Daten & "UPDATE spaltennamen SET feld_typ = 'Boolean', feld_bezeichnung = 'Vorstand' WHERE verbandspalte = 3;" &
+                                    "UPDATE sichtprofile SET spalten_sichtbar = '111111111111111111111111101111', spalten_reihenfolge = '000102030405060708091011121314151617181920212223242526272829', spalten_filter = '', sortierung = '00-asc' WHERE id = 1;")
+            h.TabelleÖffnen("verband_1")
+            ProfilKölnAnwenden(h)
+            Assert.Equal({"zusatzspalte3"}, h.Lesen(Function() h.Fenster.dgView.Columns.Cast(Of DataGridViewColumn).Where(Function(c) Not c.Visible).Select(Function(c) c.Name).ToArray()))
+        End Using
+    End Sub
+
     ''' <summary>Ein Profilfilter auf genau einen Wert ("=36", gespeichert "beitrag==36") bleibt beim Anwenden erhalten.</summary>
     <Fact>
     Public Sub ProfilMitGenauemFilterZeigtNurDiesenWert()

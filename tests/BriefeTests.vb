@@ -115,6 +115,8 @@ Public Class BriefeTests
                 cmd.Parameters.AddWithValue("@file", Vorlage())
                 cmd.ExecuteNonQuery()
             End Using
+            ' der Verlauf zeigt die Briefe der gewählten Tabelle
+            h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnBriefVerlauf)
             h.ZelleKlicken(h.Fenster.dgBriefe, "inhalt_anzeigen", 0)
             Assert.Equal("An <Organisation>, <Ort>|IBAN <IBAN>", Text(Tempdateien(h).Single()))

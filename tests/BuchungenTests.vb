@@ -201,6 +201,24 @@ Public Class BuchungenTests
         End Using
     End Sub
 
+    ''' <summary>Der Verlauf nach dem der anderen Gruppenart zeigt deren Spalten, und das Blättern behält das Fenster.</summary>
+    <Theory>
+    <InlineData("verband_1", "versicherung_1", "vn_name", "Versicherungsnehmer")>
+    <InlineData("versicherung_1", "verband_1", "name", "Mitglied")>
+    Public Sub VerlaufNachDemDerAnderenGruppenart(erste As String, zweite As String, spalte As String, kopf As String)
+        Using h As New Hauptfenster(daten:=Verlauf & "INSERT INTO buchungen (id, `table`, fremdschluessel, betrag, verwendungszweck, erfolgreich, fehlermeldung, datum, methode, realkonto, verwaltungsgebuehr, zusatzbeitrag, zielkonto) VALUES (4, 2, 1, 62.5, 'Pferde 2024', 1, NULL, '2024-02-01', 'SEPA', 'alt', 2.5, 0, 'alt');")
+            h.TabelleÖffnen(erste)
+            h.Klicken(h.Fenster.btnBuchungsAnsicht)
+            h.Blättern(h.Fenster.dgBuchungen)
+            h.Klicken(h.Fenster.btnBuchungsAnsicht)
+            h.TabelleÖffnen(zweite)
+            h.Klicken(h.Fenster.btnBuchungsAnsicht)
+            h.Blättern(h.Fenster.dgBuchungen)
+            Assert.Equal(kopf, h.Lesen(Function() h.Fenster.dgBuchungen.Columns(spalte).HeaderText))
+            Assert.DoesNotContain(h.Systemmeldungen(), Function(m) m.Contains("Es ist ein Fehler in"))
+        End Using
+    End Sub
+
     ''' <summary>Ein gespeichertes Ja erscheint angehakt: in einer Ja/Nein-Zusatzspalte der Gruppe und in "Erfolgreich".</summary>
     <Fact>
     Public Sub GespeichertesJaErscheintAngehakt()

@@ -37,6 +37,8 @@ Public Class Hauptfenster
         NOAH.Settings.SaveDatabaseSettings("127.0.0.1", "3306", TestDatenbank.Datenbankname, "noah", "noah")
         ' Kein Update-Server im Test: der Aufruf scheitert sofort, wie ohne Internetverbindung.
         NOAH.My.MySettings.Default.UpdatePfad = "127.0.0.1:9/noah"
+        ' Noch keine Tabelle gewählt, wie beim Programmstart (nicht die des vorigen Tests).
+        NOAH.Globales.strCurrentlySelected = ""
 
         Dim fehler As Exception = Nothing
         _thread = New Thread(Sub()
@@ -83,6 +85,20 @@ Public Class Hauptfenster
     ''' <summary>Ein Klick auf einen Knopf der Multifunktionsleiste, wie der Benutzer ihn auslöst.</summary>
     Sub Klicken(knopf As RibbonButton)
         Ausführen(Sub() knopf.OnClick(EventArgs.Empty))
+    End Sub
+
+    ''' <summary>Eine Taste, wie sie beim Steuerelement mit dem Fokus ankommt (ohne Fenstermanager hat das Fenster
+    ''' keinen X-Fokus; die Nachrichten gehen darum wie von Monos X11-Treiber an dessen Fokus).</summary>
+    Sub Taste(taste As Keys)
+        Ausführen(Sub()
+                      Dim xplatui = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+                      Dim msg = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+                      Dim fokus = xplatui.GetMethod("GetFocus", BindingFlags.Static Or BindingFlags.NonPublic).Invoke(Nothing, Nothing)
+                      Dim post = xplatui.GetMethod("PostMessage", BindingFlags.Static Or BindingFlags.NonPublic, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+                      For Each nachricht In {&H100, &H101} ' WM_KEYDOWN, WM_KEYUP
+                          post.Invoke(Nothing, {fokus, [Enum].ToObject(msg, nachricht), New IntPtr(taste), IntPtr.Zero})
+                      Next
+                  End Sub)
     End Sub
 
     ''' <summary>Öffnet eine Gruppe aus der Liste "Tabelle wählen" (Tag z.B. "verband_1").</summary>

@@ -237,6 +237,8 @@ Public Class MailExcelTests
     ''' und die Zuordnungen (Name der Auswahlliste → Eintrag, Name eines Häkchens → True) ein.
     ''' </summary>
     Private Shared Sub ImportVorbereiten(h As Hauptfenster, datei As String, art As Integer, zuordnung As Dictionary(Of String, String))
+        ' der Import ist erst nach der Wahl einer Tabelle frei
+        h.TabelleÖffnen("verband_1")
         h.Klicken(h.Fenster.btnImport)
         h.Antworten.Enqueue(datei)
         h.Ausführen(Sub() h.Fenster.btnXLSPfad.PerformClick())

@@ -70,6 +70,23 @@ Public Class NotizenDokumenteTests
         End Using
     End Sub
 
+    ''' <summary>Die Leertaste auf dem Speichern-Knopf, der nach dem Speichern noch den Fokus hatte, speichert nicht noch einmal.</summary>
+    <Fact>
+    Public Sub LeertasteNachDemSpeichernLässtDieNotiz()
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("verband_1")
+            h.Klicken(h.Fenster.btnNotizen)
+            h.Ausführen(Sub()
+                            NotizWählen(h, "Anruf")
+                            h.Fenster.txtBetreff.Text = "Anruf erledigt"
+                            h.Fenster.btnNotizEditieren.Focus() ' wie beim Klick mit der Maus
+                            h.Fenster.btnNotizEditieren.PerformClick()
+                        End Sub)
+            h.Taste(Keys.Space)
+            Assert.Equal("Anruf erledigt Rückruf", TestDatenbank.Wert("SELECT CONCAT_WS(' ', beschreibung, notiz) FROM notizen WHERE id = 1"))
+        End Using
+    End Sub
+
     ''' <summary>Eine erzeugte Notiz ist schreibgeschützt; ihr Verweis öffnet den Verlauf, gefiltert auf ihre Nummer.</summary>
     <Theory>
     <InlineData("Einladung", "dgMailing", 5)>
