@@ -59,12 +59,10 @@ Public Class AnsichtTests
         Using h As New Hauptfenster(daten:=Daten)
             h.TabelleÖffnen("verband_1")
             h.Blättern(h.Fenster.dgView)
-            Dim bisher = h.Systemmeldungen().Count
             h.TabelleÖffnen("mailingliste_1")
             Assert.Equal({1, 2}, Ids(h))
             Assert.True(h.Lesen(Function() h.Fenster.dgView.Visible))
-            Dim meldungen = h.Systemmeldungen()
-            Assert.DoesNotContain(meldungen.Take(meldungen.Count - bisher), Function(m) m.Contains("Es ist ein Fehler in"))
+            Assert.DoesNotContain(h.Systemmeldungen(), Function(m) m.Contains("Es ist ein Fehler in"))
         End Using
     End Sub
 
