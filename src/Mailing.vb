@@ -258,7 +258,7 @@ Public Class Mailing
         Dim strSMTPServer = "smtp.1und1.de"
         Dim strSMTPUserName = "info@mailer.example"
         Dim strSMTPPort = "25"
-        Dim strSMTPUserPassword = "<SMTP_PASSWORD>"
+        Dim strSMTPUserPassword = My.Settings.FeedbackSMTPPasswort
         Dim strSMTPSenderEmail = "info@mailer.example"
 
         'Adressen einsetzen
@@ -328,7 +328,7 @@ Public Class Mailing
         Dim strSMTPServer = "smtp.1und1.de"
         Dim strSMTPUserName = "info@mailer.example"
         Dim strSMTPPort = "25"
-        Dim strSMTPUserPassword = "<SMTP_PASSWORD>"
+        Dim strSMTPUserPassword = My.Settings.FeedbackSMTPPasswort
         Dim strSMTPSenderEmail = "info@mailer.example"
 
         'Adressen einsetzen

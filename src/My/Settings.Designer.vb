@@ -110,6 +110,15 @@ Namespace My
                 Me("UpdatePfad") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public ReadOnly Property FeedbackSMTPPasswort() As String
+            Get
+                Return CType(Me("FeedbackSMTPPasswort"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
