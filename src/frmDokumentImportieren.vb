@@ -42,9 +42,13 @@ Public Class frmDokumentImportieren
                 Dim arrData(objStream.Length - 1) As Byte
                 ' Die Datei in einer Pufferdatei speichern
                 objStream.Read(arrData, 0, objStream.Length)
+                ' Die Datei wieder freigeben
+                objReader.Close()
 
 
                 con2.Open()
+                ' Eintrag und Inhalt gemeinsam: scheitert der Inhalt, bleibt auch kein Eintrag ohne ihn
+                Dim trEintrag As MySqlTransaction = con2.BeginTransaction()
                 If sTabelle = "0" Then
                     Dim mysqlCommand_ As New MySqlCommand("INSERT INTO `vorlagen` (`id`, `zeitpunkt`, `extension`, `typ`, `beschreibung`) VALUES (" _
                                                    & "'0'" _
@@ -146,6 +150,7 @@ Public Class frmDokumentImportieren
                     mysqlCommand_.ExecuteNonQuery()
                 End If
 
+                trEintrag.Commit()
                 con2.Close()
                 frmMain.SysInfo.AddMessage("Das Dokument/die Vorlage wurde erfolgreich importiert.", Globales.FehlerStatus.OK, "")
                 ' The comparison is case-sensitive, so a file ending in ".DOCX" gets no warning.

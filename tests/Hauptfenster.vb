@@ -220,6 +220,14 @@ Public Class Hauptfenster
     End Sub
 
 
+    ''' <summary>Ob das Programm (dieser Prozess) die Datei noch geöffnet hält.</summary>
+    Shared Function Offen(datei As String) As Boolean
+        Dim find = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("find", "/proc/" & Diagnostics.Process.GetCurrentProcess().Id & "/fd -lname """ & datei & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim ausgabe = find.StandardOutput.ReadToEnd()
+        find.WaitForExit()
+        Return ausgabe.Trim() <> ""
+    End Function
+
     ''' <summary>Ein xdg-open vorn im PATH, das nur notiert, was es öffnen soll (kein Programm startet).</summary>
     Friend Class Öffner
         Implements IDisposable

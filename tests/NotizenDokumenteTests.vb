@@ -149,8 +149,30 @@ Public Class NotizenDokumenteTests
             h.Ausführen(Sub() h.Fenster.AusDateiImportierenToolStripMenuItem.PerformClick())
             Assert.Equal(schlüssel & " 0 pdf 4", TestDatenbank.Wert("SELECT CONCAT_WS(' ', `table`, fremdschluessel, sekundaerschluessel, extension, typ) FROM dokumente WHERE beschreibung = 'Antrag'"))
             Assert.Equal(File.ReadAllBytes(datei), TestDatenbank.Wert("SELECT file FROM dokumente_blobs b JOIN dokumente d ON d.id = b.dokumente_id WHERE beschreibung = 'Antrag'"))
+            Assert.False(Hauptfenster.Offen(datei))
             Assert.Equal(NOAH.Globales.sDokumentkategorien(3), h.Lesen(Function() h.Fenster.lvDokumente.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Antrag").Group.Header))
         End Using
+    End Sub
+
+    ''' <summary>Eine Datei über der Paketgrenze des Servers: der Fehler wird gemeldet, und es bleibt kein Dokument ohne Inhalt.</summary>
+    <Fact>
+    Public Sub ZuGroßesDokumentHinterlässtKeinenEintrag()
+        Dim datei = Path.Combine(Path.GetTempPath(), "noah-gross.pdf")
+        File.WriteAllBytes(datei, New Byte(CInt(TestDatenbank.Wert("SELECT @@max_allowed_packet"))) {})
+        Using h As New Hauptfenster(daten:=Daten)
+            h.TabelleÖffnen("verband_1")
+            h.Klicken(h.Fenster.btnDokumente)
+            h.Antworten.Enqueue(CType(Sub(f As Form)
+                                          Dim dlg = CType(f, NOAH.frmDokumentImportieren)
+                                          dlg.txtPfad.Text = datei
+                                          dlg.txtBeschreibung.Text = "Groß"
+                                          dlg.btnImport.PerformClick()
+                                      End Sub, Action(Of Form)))
+            h.Ausführen(Sub() h.Fenster.AusDateiImportierenToolStripMenuItem.PerformClick())
+            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("Fehler beim Importieren"))
+            Assert.Equal(0L, TestDatenbank.Wert("SELECT COUNT(*) FROM dokumente WHERE beschreibung = 'Groß'"))
+        End Using
+        File.Delete(datei)
     End Sub
 
     <Fact>
