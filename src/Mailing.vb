@@ -114,27 +114,27 @@ Public Class Mailing
 
 
                 'Mail fertigstellen
-                Dim myMail As System.Net.Mail.MailMessage
-                myMail = New System.Net.Mail.MailMessage(myMailAddress, mailAdresse)
+                Using myMail As New System.Net.Mail.MailMessage(myMailAddress, mailAdresse)
 
-                'Mailnachricht vorbereiten (Platzhalter ersetzen.)
-                With myMail
-                    .Body = ReplacePlaceHoldersInMessage(strNachricht, dgview.SelectedRows(0), myConnection)
-                    .Subject = strBetreff
-                    .IsBodyHtml = False
-                    .Priority = System.Net.Mail.MailPriority.Normal
-                    .ReplyTo = myMailAddressAnswerTo
+                    'Mailnachricht vorbereiten (Platzhalter ersetzen.)
+                    With myMail
+                        .Body = ReplacePlaceHoldersInMessage(strNachricht, dgview.SelectedRows(0), myConnection)
+                        .Subject = strBetreff
+                        .IsBodyHtml = False
+                        .Priority = System.Net.Mail.MailPriority.Normal
+                        .ReplyTo = myMailAddressAnswerTo
 
-                End With
+                    End With
 
-                'Anhänge einbinden
-                For Each strAnhang As String In lstAnhänge
-                    ' Entries are file paths, and a missing file throws so the mail counts as not
-                    ' sent.
-                    myMail.Attachments.Add(New System.Net.Mail.Attachment(strAnhang))
-                Next
+                    'Anhänge einbinden
+                    For Each strAnhang As String In lstAnhänge
+                        ' Entries are file paths, and a missing file throws so the mail counts as not
+                        ' sent.
+                        myMail.Attachments.Add(New System.Net.Mail.Attachment(strAnhang))
+                    Next
 
-                mySmtpClient.Send(myMail)
+                    mySmtpClient.Send(myMail)
+                End Using
 
                 ' The pause and DoEvents let the form repaint and handle input, because sending
                 ' blocks the calling thread.
@@ -171,25 +171,25 @@ Public Class Mailing
                     myMailAddressReceiver = New System.Net.Mail.MailAddress(strMailAdresse)
 
                     'Mail fertigstellen
-                    Dim myMail As System.Net.Mail.MailMessage
-                    myMail = New System.Net.Mail.MailMessage(myMailAddress, myMailAddressReceiver)
+                    Using myMail As New System.Net.Mail.MailMessage(myMailAddress, myMailAddressReceiver)
 
-                    'Mailnachricht vorbereiten (Platzhalter ersetzen.)
-                    With myMail
-                        .Body = ReplacePlaceHoldersInMessage(strNachricht, dgview.Rows(i), myConnection)
-                        .Subject = strBetreff
-                        .IsBodyHtml = False
-                        .Priority = System.Net.Mail.MailPriority.Normal
-                        .ReplyTo = myMailAddressAnswerTo
+                        'Mailnachricht vorbereiten (Platzhalter ersetzen.)
+                        With myMail
+                            .Body = ReplacePlaceHoldersInMessage(strNachricht, dgview.Rows(i), myConnection)
+                            .Subject = strBetreff
+                            .IsBodyHtml = False
+                            .Priority = System.Net.Mail.MailPriority.Normal
+                            .ReplyTo = myMailAddressAnswerTo
 
-                    End With
+                        End With
 
-                    'Anhänge einbinden
-                    For Each strAnhang As String In lstAnhänge
-                        myMail.Attachments.Add(New System.Net.Mail.Attachment(strAnhang))
-                    Next
+                        'Anhänge einbinden
+                        For Each strAnhang As String In lstAnhänge
+                            myMail.Attachments.Add(New System.Net.Mail.Attachment(strAnhang))
+                        Next
 
-                    mySmtpClient.Send(myMail)
+                        mySmtpClient.Send(myMail)
+                    End Using
 
                     Threading.Thread.Sleep(50)
 
@@ -211,25 +211,25 @@ Public Class Mailing
             ' outside any Try, so a failure propagates to the caller.
             myMailAddressToSelf = New System.Net.Mail.MailAddress(strSMTPSenderEmail)
 
-            Dim myMailSelf As System.Net.Mail.MailMessage
-            myMailSelf = New System.Net.Mail.MailMessage(myMailAddress, myMailAddressToSelf)
+            Using myMailSelf As New System.Net.Mail.MailMessage(myMailAddress, myMailAddressToSelf)
 
-            'Mailnachricht vorbereiten (ohne Platzhalter ersetzen)
-            With myMailSelf
-                .Body = strNachricht
-                .Subject = strBetreff
-                .IsBodyHtml = False
-                .Priority = System.Net.Mail.MailPriority.Normal
-                .ReplyTo = myMailAddressAnswerTo
+                'Mailnachricht vorbereiten (ohne Platzhalter ersetzen)
+                With myMailSelf
+                    .Body = strNachricht
+                    .Subject = strBetreff
+                    .IsBodyHtml = False
+                    .Priority = System.Net.Mail.MailPriority.Normal
+                    .ReplyTo = myMailAddressAnswerTo
 
-            End With
+                End With
 
-            'Anhänge einbinden
-            For Each strAnhang As String In lstAnhänge
-                myMailSelf.Attachments.Add(New System.Net.Mail.Attachment(strAnhang))
-            Next
+                'Anhänge einbinden
+                For Each strAnhang As String In lstAnhänge
+                    myMailSelf.Attachments.Add(New System.Net.Mail.Attachment(strAnhang))
+                Next
 
-            mySmtpClient.Send(myMailSelf)
+                mySmtpClient.Send(myMailSelf)
+            End Using
             Threading.Thread.Sleep(50)
 
             Application.DoEvents()
