@@ -96,8 +96,8 @@ Partial Public Class frmMain
                     ' The Tag keeps the policy header. Import and scan offer it as the only
                     ' category in this mode.
                     lvDokumente.Tag = "Versicherungsnr. " & i & " - " & versNehmerName
-                    ' The group name "vers" & id is the key the second query matches with
-                    ' StartsWith to reuse this group.
+                    ' The group name "vers" & id is the key the second query matches exactly
+                    ' to reuse this group.
                     lvDokumente.Groups.Add("vers" & i, "Versicherungsnr. " & i & " - " & versNehmerName)
                     cmbKategorie.Items.Add("Versicherungsnr. " & i & " - " & versNehmerName)
                     cmbKategorie.Enabled = False
@@ -184,7 +184,7 @@ Partial Public Class frmMain
                     Dim grpExists As Boolean = False
                     ' Reuses an existing group for this policy, so each policy gets one group.
                     For j As Integer = 0 To lvDokumente.Groups.Count - 1
-                        If lvDokumente.Groups(j).Name.StartsWith("vers" & rdr.Item("sekundaerschluessel")) Then
+                        If lvDokumente.Groups(j).Name = "vers" & rdr.Item("sekundaerschluessel") Then
                             item = New ListViewItem(lvDokumente.Groups(j))
                             grpExists = True
                             Exit For
@@ -213,7 +213,7 @@ Partial Public Class frmMain
                     subitem.Text = pt.Substring(0, pt.Length - 3)
                     subitem.Tag = rdr.Item("extension")
                     item.SubItems.Add(subitem)
-                    If strCurrentlySelected.StartsWith("verband") Or (strCurrentlySelected.StartsWith("versicherung") And item.Group.Name.StartsWith("vers" & i)) Then
+                    If strCurrentlySelected.StartsWith("verband") Or (strCurrentlySelected.StartsWith("versicherung") And item.Group.Name = "vers" & i) Then
                         lvDokumente.Items.Add(item)
                     End If
                 End While

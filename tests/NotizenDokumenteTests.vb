@@ -364,15 +364,33 @@ Public Class NotizenDokumenteTests
         End Using
     End Sub
 
-    ''' <summary>Das Mitglied sieht seine eigenen Dokumente nach Kategorie und die seiner Einträge je Eintrag.</summary>
+    ''' <summary>Dazu ein Dokument des Mitglieds 10000001 zum Beitragseintrag 12, dessen Nehmer vor dem des Eintrags 1 steht.</summary>
+    Const DokumentZuEintrag12 As String = Daten & HauptfensterTests.Eintrag12 &
+        "UPDATE versicherungsnehmer SET vn_name = 'Adler' WHERE id = 12;" &
+        "INSERT INTO dokumente (id, `table`, fremdschluessel, sekundaerschluessel, zeitpunkt, extension, typ, beschreibung) VALUES (3, 1, 10000001, 12, '2026-02-03 09:30', 'txt', 0, 'Adlerpass');"
+
+    ''' <summary>Das Mitglied sieht seine eigenen Dokumente nach Kategorie und die seiner Einträge je Eintrag, auch wenn
+    ''' der Eintrag 12 vor dem Eintrag 1 gelesen wird.</summary>
     <Fact>
     Public Sub MitgliedZeigtDokumenteNachKategorieUndEintrag()
-        Using h As New Hauptfenster(daten:=Daten)
+        Using h As New Hauptfenster(daten:=DokumentZuEintrag12)
             h.TabelleÖffnen("verband_1")
             h.Klicken(h.Fenster.btnDokumente)
             Dim gruppen = h.Lesen(Function() h.Fenster.lvDokumente.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.Text, Function(i) i.Group.Header))
             Assert.Equal(NOAH.Globales.sDokumentkategorien(1), gruppen("Vertrag"))
             Assert.Equal("Versicherungsnr. 1 - Müller, Hans", gruppen("Pferdepass"))
+            Assert.Equal("Versicherungsnr. 12 - Adler, Zora", gruppen("Adlerpass"))
+        End Using
+    End Sub
+
+    ''' <summary>Ein Beitragseintrag zeigt nur seine eigenen Dokumente, nicht die des Eintrags 12 desselben Mitglieds.</summary>
+    <Fact>
+    Public Sub BeitragseintragZeigtNurSeineDokumente()
+        Using h As New Hauptfenster(daten:=DokumentZuEintrag12)
+            h.TabelleÖffnen("versicherung_1")
+            h.ZeileWählen(1)
+            h.Klicken(h.Fenster.btnDokumente)
+            Assert.Equal({"Pferdepass"}, h.Lesen(Function() h.Fenster.lvDokumente.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()))
         End Using
     End Sub
 
