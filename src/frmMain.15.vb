@@ -31,6 +31,7 @@ Partial Public Class frmMain
 #Region "NOTIZEN"
 
     Private Sub NotizenHandler(sender As System.Object, e As System.EventArgs) Handles btnNotizen.Click, btnNotizenAnsehen1.Click, btnNotizenAnsehen2.Click, btnNotizenAnsehen3.Click
+        Dim SQLconnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";" & "Port=" & sPort & ";" & "User Id=" & sUsername & ";" & "Password=" & sPasswort & ";Compress=true")
         Try
             ' Mono: die Einträge des vorigen Datensatzes gehen vor dem Aus-/Einblenden und vor den neuen Gruppen,
             ' sonst legt die Liste sie nach Gruppen aus, die es nicht mehr gibt (ListView.SetItemLocation).
@@ -65,7 +66,6 @@ Partial Public Class frmMain
             gbNotiz.Enabled = False
             If pnlNotizen.Visible Then
                 StartLoading("Laden...")
-                Dim SQLconnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";" & "Port=" & sPort & ";" & "User Id=" & sUsername & ";" & "Password=" & sPasswort & ";Compress=true")
                 SQLconnection.Open()
                 Dim cmdNotizen As MySqlCommand
                 Dim drNotizen As MySqlDataReader
@@ -169,6 +169,7 @@ Partial Public Class frmMain
                 EndLoading(FehlerStatus.Laden)
             End If
         Catch ex As Exception
+            SQLconnection.Close()
             SysInfo.AddMessage("Es ist ein Fehler in NotizenHandler() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf + ex.Message + vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

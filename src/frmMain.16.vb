@@ -26,6 +26,7 @@ Partial Public Class frmMain
     ''' DokumentLöschen).
     ''' </summary>
     Private Sub DokumenteHandler(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDokumente.Click, btnDokumenteAnsehen1.Click, btnDokumenteAnsehen2.Click, btnDokumenteAnsehen3.Click
+        Dim conn As MySqlConnection = New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             ' Mono: die Einträge des vorigen Datensatzes gehen vor dem Aus-/Einblenden und vor den neuen Gruppen,
             ' sonst legt die Liste sie nach Gruppen aus, die es nicht mehr gibt (ListView.SetItemLocation).
@@ -59,7 +60,6 @@ Partial Public Class frmMain
             lblTitle2.Text = "Dokumente zu: "
             If pnlDokumente.Visible Then
                 StartLoading("Laden...")
-                Dim conn As MySqlConnection = New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
                 conn.Open()
                 Dim conn2 As MySqlConnection = New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
                 Dim rdr As MySqlDataReader
@@ -231,6 +231,7 @@ Partial Public Class frmMain
                 EndLoading(FehlerStatus.Laden)
             End If
         Catch ex As Exception
+            conn.Close()
             SysInfo.AddMessage("Es ist ein Fehler in DokumenteHandler() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

@@ -8,11 +8,11 @@ Partial Public Class frmMain
 #Region "Dokumente"
 
     Private Sub DokumentSpeichern(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDokumentSpeichern.Click
+        Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             StartLoading("Speichern...")
 
             Dim cmd As MySqlCommand
-            Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
 
             con.Open()
             ' Entries starting with "Versicherungsnr." link the document to a policy number. All
@@ -50,6 +50,7 @@ Partial Public Class frmMain
             DokumenteHandler(btnDokumente, e)
 
         Catch ex As Exception
+            con.Close()
             SysInfo.AddMessage("Es ist ein Fehler in DokumentSpeichern() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

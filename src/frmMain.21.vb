@@ -156,6 +156,7 @@ Partial Public Class frmMain
     End Function
 
     Private Sub BriefeVerlauf(sender As System.Object, e As System.EventArgs) Handles btnBriefVerlauf.Click
+        Dim selectionCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             ' The letter grid is toggled first. Every other visibility and the button state are
             ' derived from its new value.
@@ -174,7 +175,6 @@ Partial Public Class frmMain
                 Dim lboxAdapter As MySqlDataAdapter
                 Dim strSQL As String
                 Dim lboxCommand As MySqlCommand
-                Dim selectionCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 selectionCon.Open()
                 ' Newest letters come first. empfaenger becomes text such as "12 Empfänger", so an
                 ' "=12" filter on it matches nothing, while a plain "12" does.
@@ -250,6 +250,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
+            selectionCon.Close()
             SysInfo.AddMessage("Es ist ein Fehler in BriefeVerlauf() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

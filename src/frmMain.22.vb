@@ -11,6 +11,7 @@ Partial Public Class frmMain
 
 #Region "Vorlagen"
     Private Sub VorlagenHandler(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnVorlagen.Click
+        Dim dbConnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             'Vorlagen anzeigen:
             pnlVorlagen.Visible = Not (pnlVorlagen.Visible)
@@ -43,7 +44,6 @@ Partial Public Class frmMain
 
             'DB-Abfrage vorbereiten:
             StartLoading("Laden...")
-            Dim dbConnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             dbConnection.Open()
             Dim dbCommand As MySqlCommand
             ' Icons are rebuilt from the extensions currently in the table, so stale keys are
@@ -127,6 +127,7 @@ Partial Public Class frmMain
             EndLoading(FehlerStatus.Laden)
 
         Catch ex As Exception
+            dbConnection.Close()
             SysInfo.AddMessage("Es ist ein Fehler in VorlagenHandler() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug)
         End Try
     End Sub

@@ -14,6 +14,7 @@ Partial Public Class frmMain
 
 #Region "HandleMenus und Mailing"
     Private Sub MailingVerlauf(sender As Object, e As EventArgs) Handles btnEmailliste.Click
+        Dim myConnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             ' Each click switches between the mailing history and the main grid with its filters.
             dgMailing.Visible = Not dgMailing.Visible
@@ -25,7 +26,6 @@ Partial Public Class frmMain
             If dgMailing.Visible Then
                 ApplyPermissions(btnEmailliste, False)
                 StartLoading("Laden...")
-                Dim myConnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 myConnection.Open()
                 ' empfaenger holds the recipient count. A count of 1 shows empfaenger_einzel
                 ' instead, and any other count is shown as, for example, "25 Empfänger".
@@ -101,6 +101,7 @@ Partial Public Class frmMain
                 UpdateViewWithFieldsAndFilters()
             End If
         Catch ex As Exception
+            myConnection.Close()
             SysInfo.AddMessage("Es ist ein Fehler in MailingVerlauf() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub
