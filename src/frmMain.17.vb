@@ -77,6 +77,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub BuchungsAnsicht(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuchungsAnsicht.Click
+        Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             ' This toggle must come first. Every following visibility is derived from the new
             ' value of dgBuchungen.Visible.
@@ -96,7 +97,6 @@ Partial Public Class frmMain
                 StartLoading("Laden...")
 
                 Dim cmd As MySqlCommand
-                Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
 
                 con.Open()
                 ' A "verband" selection reads bookings with table = '1' joined to members.
@@ -183,6 +183,7 @@ Partial Public Class frmMain
                 UpdateViewWithFieldsAndFilters()
             End If
         Catch ex As Exception
+            con.Close()
             SysInfo.AddMessage("Es ist ein Fehler in BuchungsAnsicht() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

@@ -15,22 +15,25 @@ Partial Public Class frmMain
     ''' "verband" or "versicherung". Any other prefix shows the dialog but generates nothing.
     ''' </summary>
     Private Sub Massenbuchung(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMassenbuchung.Click
+        ' This one connection is shared by every query in the method and by the Banking
+        ' lookups that receive it; Finally closes it on every way out.
+        Dim DBCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
 
             Dim KontoAuswahl As String = strCurrentlySelected.Split("_").First
 
             'SEPA/DTA-Datum lesen
             Dim ziel As New frmQuellbank
-            ' This one connection is shared by every query in the method and by the Banking
-            ' lookups that receive it.
-            Dim DBCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             DBCon.Open()
             ' Tabelle Konten lesen und im Zielformular ze.cmb_Banken füllen
-            Dim SQuery As New MySqlCommand("SELECT T1.`bank_institut`, T1.`bezeichnung`, T2.`name` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", DBCon)
+            Dim SQuery As New MySqlCommand("SELECT T1.`id`, T1.`bank_institut`, T1.`bezeichnung`, T2.`name` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", DBCon)
             Dim DBReader As MySqlDataReader = SQuery.ExecuteReader
+            ' Die Konto-ids in der Reihenfolge der Einträge
+            Dim kontoIDs As New List(Of Integer)
 
             While DBReader.Read = True
                 ziel.cmbBanken.Items.Add(DBReader.Item("name") & " - " & DBReader.Item("bezeichnung") & " - " & DBReader.Item("bank_institut"))
+                kontoIDs.Add(DBReader.Item("id"))
             End While
             ' Connector/NET allows only one open reader per connection, so the reader must be
             ' closed before the next command runs.
@@ -67,9 +70,8 @@ Partial Public Class frmMain
             If ziel.ShowDialog = Windows.Forms.DialogResult.OK Then
                 StartLoading("Generieren...")
 
-                ' Combo items were added ordered by ascending id, so index 0 maps to id 1. This
-                ' mapping holds only while the konten ids run 1, 2, 3 without gaps.
-                Dim iKonto As Integer = ziel.cmbBanken.SelectedIndex + 1
+                ' The id of the chosen entry, read with it above; konten ids may have gaps.
+                Dim iKonto As Integer = kontoIDs(ziel.cmbBanken.SelectedIndex)
 
                 Dim iTyp As Integer
                 ' CInt throws if the part after the last "_" is not numeric, and the outer handler
@@ -383,6 +385,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Any unexpected exception ends up here and is logged as a bug with its stack trace.
             SysInfo.AddMessage("Es ist ein Fehler in Massenbuchung() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
+        Finally
+            DBCon.Close()
         End Try
     End Sub
 

@@ -25,6 +25,9 @@ Partial Public Class frmMain
         Dim cmd As MySqlCommand
         Dim sql As MySqlDataReader
 
+        'DB-Connection erzeugen
+        Dim mySqlConn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";" & _
+                                             "User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             ' The table prefix is the text before the first underscore, e.g. "versicherung_x"
             ' gives "versicherung". Without an underscore the whole string is used.
@@ -33,19 +36,17 @@ Partial Public Class frmMain
             'Bankdaten des Verbandes holen
             Dim formQuellbank As New frmQuellbank
 
-            'DB-Connection erzeugen
-            Dim mySqlConn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";" & _
-                                                 "User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
-
             'Verbindung öffnen und Daten lesen
             mySqlConn.Open()
-            ' The inner join lists only accounts that belong to an association. ORDER BY id fixes
-            ' the combo box order that the id lookup after the dialog depends on.
-            cmd = New MySqlCommand("SELECT T1.`bank_institut`, T1.`bezeichnung`, T2.`name`, T2.`jahresbeitrag` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", mySqlConn)
+            ' The inner join lists only accounts that belong to an association. Each entry's id is
+            ' kept in kontoIDs for the lookup after the dialog.
+            cmd = New MySqlCommand("SELECT T1.`id`, T1.`bank_institut`, T1.`bezeichnung`, T2.`name`, T2.`jahresbeitrag` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", mySqlConn)
             sql = cmd.ExecuteReader
+            Dim kontoIDs As New List(Of Integer)
 
             While sql.Read
                 formQuellbank.cmbBanken.Items.Add(sql.Item("name") & " - " & sql.Item("bezeichnung") & " - " & sql.Item("bank_institut"))
+                kontoIDs.Add(sql.Item("id"))
             End While
             sql.Close()
 
@@ -91,10 +92,8 @@ Partial Public Class frmMain
 
                 StartLoading("Generieren...")
 
-                ' The combo box index plus one is used directly as `konten`.`id`. This relies on
-                ' the list filled above holding the accounts in `id` order with ids running 1, 2,
-                ' 3 and so on.
-                Dim selected As Integer = formQuellbank.cmbBanken.SelectedIndex + 1
+                ' The `konten`.`id` of the chosen entry; ids may have gaps.
+                Dim selected As Integer = kontoIDs(formQuellbank.cmbBanken.SelectedIndex)
 
                 'Daten holen
                 cmd = New MySqlCommand("SELECT `bank_konto`, `bank_inhaber`, `bank_blz`, `sepa_idnummer` FROM `konten` WHERE `id` = '" & selected & "'", mySqlConn)
@@ -415,6 +414,8 @@ Partial Public Class frmMain
             ' Every unexpected exception ends up here and is reported with its stack trace at Bug
             ' severity.
             SysInfo.AddMessage("Es ist ein Fehler in EinzelBuchung() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
+        Finally
+            mySqlConn.Close()
         End Try
     End Sub
 

@@ -48,7 +48,7 @@ Partial Public Class frmMain
 
             If updateresponse.Contains("-noupdate") = False Then
                 Dim myReq As New Net.WebClient
-                Dim strResponse As String = myReq.DownloadString("http://" & strUpdateUrl & "/getfilelist.php?from=" & My.Application.Info.Version.ToString & "&noinc=true")
+                Dim strResponse As String = myReq.DownloadString("https://" & strUpdateUrl & "/getfilelist.php?from=" & My.Application.Info.Version.ToString & "&noinc=true")
                 Dim iVersionStart As Integer = strResponse.IndexOf("<to_version>")
                 Dim iVersionEnde As Integer = strResponse.IndexOf("</to_version>")
                 Dim strNewVersion As String = strResponse.Substring(iVersionStart + 12, iVersionEnde - iVersionStart - 12)
@@ -65,15 +65,15 @@ Partial Public Class frmMain
 
         End Try
 
+        Dim myConn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             StartLoading("Update BICs...")
 
-            Dim myConn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             myConn.Open()
             Dim lastbicupdatecheck = CType(New MySqlCommand("SELECT CAST(`value` AS DATE) FROM `system_config` WHERE `name` = 'last_bic_update'", myConn).ExecuteScalar(), System.Nullable(Of Date))
             myConn.Close()
 
-            Dim strUrl = "http://" & strUpdateUrl & "/getbiclist.php?lastupdate="
+            Dim strUrl = "https://" & strUpdateUrl & "/getbiclist.php?lastupdate="
             If lastbicupdatecheck Is Nothing Then
                 strUrl &= "1970-01-01"
             Else
@@ -133,6 +133,7 @@ Partial Public Class frmMain
                 SysInfo.AddMessage("Die BIC-Liste wurde erfolgreich aktualisiert.", FehlerStatus.OK, "")
             End If
         Catch ex As Exception
+            myConn.Close()
             SysInfo.AddMessage("Es ist ein Fehler beim Update der BIC-Liste aufgetreten. Dies kann z.B. durch eine Störung der Internetverbindung verursacht werden. Sie können normal mit NOAH arbeiten. NOAH versucht beim nächsten Programmstart ein erneutes Update.", FehlerStatus.Warnung, "")
         End Try
         Try
@@ -148,7 +149,7 @@ Partial Public Class frmMain
             FakeLoad()
 
             Try
-                Dim myConn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
+                myConn = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 myConn.Open()
                 Dim com = New MySqlCommand("SELECT COUNT(*) AS cnt FROM `update_texts` WHERE `name` = @name", myConn)
                 com.Parameters.AddWithValue("@name", System.Environment.MachineName)

@@ -8,20 +8,23 @@ Partial Public Class frmMain
 #End Region
 
     Private Sub BuchungWiederholen(sender As System.Object, e As System.EventArgs) Handles btnBuchungWiederholen.Click
+        Dim sqlconn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             'Quellkonto (zu bebucht) auswählen
             Dim fBank As New frmQuellbank
-            Dim sqlconn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             sqlconn.Open()
 
-            ' ORDER BY id keeps the combo entries in id order, which the position-to-id mapping
-            ' after the dialog relies on.
-            Dim sql As New MySqlCommand("SELECT T1.`bank_institut`, T1.`bezeichnung`, T2.`name`, T2.`jahresbeitrag` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", sqlconn)
+            ' ORDER BY id keeps the combo entries in id order; each entry's id is kept in
+            ' kontoIDs for the lookup after the dialog.
+            Dim sql As New MySqlCommand("SELECT T1.`id`, T1.`bank_institut`, T1.`bezeichnung`, T2.`name`, T2.`jahresbeitrag` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", sqlconn)
 
             Dim rSQL As MySqlDataReader = sql.ExecuteReader
+            ' Die Konto-ids in der Reihenfolge der Einträge
+            Dim kontoIDs As New List(Of Integer)
 
             While rSQL.Read
                 fBank.cmbBanken.Items.Add(rSQL.Item("name") & " - " & rSQL.Item("bezeichnung") & " - " & rSQL.Item("bank_institut"))
+                kontoIDs.Add(rSQL.Item("id"))
                 ' The amount shown is that of the selected booking; setting it again on later rows
                 ' changes nothing.
                 fBank.txtBetrag.Text = dgBuchungen.SelectedRows(0).Cells("betrag").Value
@@ -41,9 +44,8 @@ Partial Public Class frmMain
 
 
                 Dim selected_id_verbandskonto As Integer
-                ' The account id is taken as list position plus one, so this only finds the chosen
-                ' account while konten ids run 1, 2, 3 and so on, in the order loaded above.
-                selected_id_verbandskonto = fBank.cmbBanken.SelectedIndex + 1
+                ' The id of the chosen entry, read with it above; konten ids may have gaps.
+                selected_id_verbandskonto = kontoIDs(fBank.cmbBanken.SelectedIndex)
 
                 ' Selektierte Konto aus Datenbank abrufen
                 sql = New MySqlCommand("SELECT `bank_konto`, `bank_inhaber`, `bank_blz`, `sepa_idnummer` FROM `konten` WHERE `id` = ?id", sqlconn)
@@ -190,17 +192,19 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             SysInfo.AddMessage("Es ist ein Fehler in BuchungWiederholen() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
+        Finally
+            sqlconn.Close()
         End Try
 
     End Sub
 
     Private Sub AlleBuchungenWiederholen(sender As System.Object, e As System.EventArgs) Handles btnAlleBuchungenWiederholen.Click
+        Dim sqlconn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             'Quellkonto (zu bebucht) auswählen
             Dim fBank As New frmQuellbank
-            Dim sqlconn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             sqlconn.Open()
-            Dim sql As New MySqlCommand("SELECT T1.`bank_institut`, T1.`bezeichnung`, T2.`name`, T2.`jahresbeitrag` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", sqlconn)
+            Dim sql As New MySqlCommand("SELECT T1.`id`, T1.`bank_institut`, T1.`bezeichnung`, T2.`name`, T2.`jahresbeitrag` FROM `konten` T1, `verbaende` T2 WHERE T2.id = T1.verband_id ORDER BY T1.`id` ASC", sqlconn)
 
             ' "div" stands for varying values; amount and purpose come from each booking, so these
             ' fields are disabled.
@@ -212,9 +216,12 @@ Partial Public Class frmMain
             fBank.lblVerwendungszweck.Enabled = False
             fBank.txtVerwendungszweck.Text = "div"
             Dim rSQL As MySqlDataReader = sql.ExecuteReader
+            ' Die Konto-ids in der Reihenfolge der Einträge
+            Dim kontoIDs As New List(Of Integer)
 
             While rSQL.Read
                 fBank.cmbBanken.Items.Add(rSQL.Item("name") & " - " & rSQL.Item("bezeichnung") & " - " & rSQL.Item("bank_institut"))
+                kontoIDs.Add(rSQL.Item("id"))
             End While
             rSQL.Close()
 
@@ -227,7 +234,7 @@ Partial Public Class frmMain
                 StartLoading("Generieren...")
 
                 Dim selected_id_verbandskonto As Integer
-                selected_id_verbandskonto = fBank.cmbBanken.SelectedIndex + 1
+                selected_id_verbandskonto = kontoIDs(fBank.cmbBanken.SelectedIndex)
 
                 ' Selektierte Konto aus Datenbank abrufen
                 sql = New MySqlCommand("SELECT `bank_konto`, `bank_inhaber`, `bank_blz`, `sepa_idnummer` FROM `konten` WHERE `id` = ?id", sqlconn)
@@ -354,6 +361,8 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             SysInfo.AddMessage("Es ist ein Fehler in AlleBuchungenWiederholen() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
+        Finally
+            sqlconn.Close()
         End Try
 
     End Sub

@@ -86,56 +86,61 @@ Partial Public Class frmMain
 
     Private Sub ZuEintragInGruppentabelleSpringen(sender As Object, e As System.EventArgs) Handles ZuDiesemEintragInGruppentabelleSpringenToolStripMenuItem.Click
         Dim selectionCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
-        selectionCon.Open()
+        Try
+            selectionCon.Open()
 
-        ' This needs a selected booking row. The key is read before the view switches. It is the
-        ' id in verbandsmitglieder or in versicherungsnehmer, depending on the current selection.
-        Dim intFremdschluessel As Integer = CInt(dgBuchungen.SelectedRows(0).Cells("fremdschluessel").Value)
+            ' This needs a selected booking row. The key is read before the view switches. It is the
+            ' id in verbandsmitglieder or in versicherungsnehmer, depending on the current selection.
+            Dim intFremdschluessel As Integer = CInt(dgBuchungen.SelectedRows(0).Cells("fremdschluessel").Value)
 
-        'Zur Buchungsansicht springen
-        BuchungsAnsicht(btnBuchungsAnsicht, Nothing)
+            'Zur Buchungsansicht springen
+            BuchungsAnsicht(btnBuchungsAnsicht, Nothing)
 
-        ' The prefix of strCurrentlySelected decides which table the group id comes from. Dropdown
-        ' items are tagged "verband_<id>" or "versicherung_<id>". If no row matches, ExecuteScalar
-        ' returns Nothing and CInt turns it into 0.
-        If strCurrentlySelected.StartsWith("verband") Then
-            Dim strVerbandID As Integer = CInt((New MySqlCommand("SELECT verband_id FROM verbandsmitglieder WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
+            ' The prefix of strCurrentlySelected decides which table the group id comes from. Dropdown
+            ' items are tagged "verband_<id>" or "versicherung_<id>". If no row matches, ExecuteScalar
+            ' returns Nothing and CInt turns it into 0.
+            If strCurrentlySelected.StartsWith("verband") Then
+                Dim strVerbandID As Integer = CInt((New MySqlCommand("SELECT verband_id FROM verbandsmitglieder WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
 
-            'Aktuelles Panel filtern
-            For Each it As RibbonItem In cmbSelect.DropDownItems
-                If it.Tag = "verband_" & strVerbandID Then
-                    ' Clicking the item loads that group. Only after that does FilterID narrow it
-                    ' down to the entry. If no item matches, the group is not switched, but
-                    ' FilterID still runs.
-                    CType(it, RibbonButton).OnClick(Nothing)
-                    cmbSelect.Text = it.Text
-                    Exit For
-                End If
-            Next
+                'Aktuelles Panel filtern
+                For Each it As RibbonItem In cmbSelect.DropDownItems
+                    If it.Tag = "verband_" & strVerbandID Then
+                        ' Clicking the item loads that group. Only after that does FilterID narrow it
+                        ' down to the entry. If no item matches, the group is not switched, but
+                        ' FilterID still runs.
+                        CType(it, RibbonButton).OnClick(Nothing)
+                        cmbSelect.Text = it.Text
+                        Exit For
+                    End If
+                Next
 
-            'Den Fremdschlüssel zum Ursprungseintrag suchen
-            FilterID(intFremdschluessel, pnlFilters)
+                'Den Fremdschlüssel zum Ursprungseintrag suchen
+                FilterID(intFremdschluessel, pnlFilters)
 
-        ElseIf strCurrentlySelected.StartsWith("versicherung") Then
-            Dim strVersicherungID As Integer = CInt((New MySqlCommand("SELECT versicherungs_id FROM versicherungsnehmer WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
+            ElseIf strCurrentlySelected.StartsWith("versicherung") Then
+                Dim strVersicherungID As Integer = CInt((New MySqlCommand("SELECT versicherungs_id FROM versicherungsnehmer WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
 
-            'Aktuelles Panel filtern
-            For Each it As RibbonItem In cmbSelect.DropDownItems
-                If it.Tag = "versicherung_" & strVersicherungID Then
-                    CType(it, RibbonButton).OnClick(Nothing)
-                    cmbSelect.Text = it.Text
-                    Exit For
-                End If
-            Next
+                'Aktuelles Panel filtern
+                For Each it As RibbonItem In cmbSelect.DropDownItems
+                    If it.Tag = "versicherung_" & strVersicherungID Then
+                        CType(it, RibbonButton).OnClick(Nothing)
+                        cmbSelect.Text = it.Text
+                        Exit For
+                    End If
+                Next
 
-            'Den Fremdschlüssel zum Ursprungseintrag suchen
-            FilterID(intFremdschluessel, pnlFilters)
-        End If
+                'Den Fremdschlüssel zum Ursprungseintrag suchen
+                FilterID(intFremdschluessel, pnlFilters)
+            End If
 
-        'Auf die Startseite umschalten
-        Ribbon1.ActiveTab = Ribbon1.Tabs(0)
+            'Auf die Startseite umschalten
+            Ribbon1.ActiveTab = Ribbon1.Tabs(0)
 
-        selectionCon.Close()
+            selectionCon.Close()
+        Catch ex As Exception
+            selectionCon.Close()
+            SysInfo.AddMessage("Es ist ein Fehler in ZuEintragInGruppentabelleSpringen() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
+        End Try
     End Sub
 
     ''' <summary>

@@ -10,12 +10,12 @@ Partial Public Class frmMain
     ''' updated and the catch reports the error.
     ''' </summary>
     Private Sub UnterrichtenKnopfMasse(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnterrichtungMasse.Click
+        Dim myConn As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             ' Only two prefixes are handled. Any other value of strCurrentlySelected, including an
             ' empty one, writes nothing and shows no message.
             If strCurrentlySelected.StartsWith("verband") Then
                 StartLoading("Speichern...")
-                Dim myConn As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
                 Dim myCmd As MySqlCommand
                 myConn.Open()
                 For Each dgRow In dgView.Rows
@@ -32,7 +32,6 @@ Partial Public Class frmMain
                 SysInfo.AddMessage("Das SEPA-Unterrichtungsdatum wurde für alle Mitglieder erfolgreich geändert.", FehlerStatus.OK, "")
             ElseIf strCurrentlySelected.StartsWith("versicherung") Then
                 StartLoading("Speichern...")
-                Dim myConn As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
                 Dim myCmd As MySqlCommand
                 myConn.Open()
                 For Each dgRow In dgView.Rows
@@ -47,6 +46,7 @@ Partial Public Class frmMain
                 SysInfo.AddMessage("Das SEPA-Unterrichtungsdatum wurde für alle Beitragsgruppenmitglieder erfolgreich geändert.", FehlerStatus.OK, "")
             End If
         Catch ex As Exception
+            myConn.Close()
             SysInfo.AddMessage("Es ist ein Fehler in UnterrichtenKnopfHandler() aufgetreten. Fehlerbeschreibung:" & ControlChars.NewLine & ControlChars.NewLine & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

@@ -8,9 +8,10 @@ Imports NOAH
 Public Class BuchungenTests
     Implements IDisposable
 
-    ''' <summary>Gruppen mit Gläubigerkonto des Turnvereins, BIC-Liste und Unterrichtungsdaten (nicht für Weber).</summary>
+    ''' <summary>Gruppen mit Gläubigerkonto 2 des Turnvereins, BIC-Liste und Unterrichtungsdaten (nicht für Weber). Das Konto 1
+    ''' gehört zu keiner Gruppe mehr und wird nicht angeboten.</summary>
     Friend Const Daten As String = HauptfensterTests.Gruppen &
-        "INSERT INTO konten (id, verband_id, bezeichnung, bank_institut, bank_inhaber, bank_konto, bank_blz, sepa_idnummer) VALUES (1, 1, 'Beitragskonto', 'Deutsche Bank', 'Turnverein e.V.', '1234567', '10070000', 'DE98ZZZ09999999999');" &
+        "INSERT INTO konten (id, verband_id, bezeichnung, bank_institut, bank_inhaber, bank_konto, bank_blz, sepa_idnummer) VALUES (1, 9, 'Altkonto', 'Commerzbank', 'Aufgelöst e.V.', '7654321', '37040044', 'DE98ZZZ00000000001'), (2, 1, 'Beitragskonto', 'Deutsche Bank', 'Turnverein e.V.', '1234567', '10070000', 'DE98ZZZ09999999999');" &
         "INSERT INTO bicliste (bankleitzahl, bic, country) VALUES ('37040044', 'COBADEFFXXX', 'DE'), ('10070000', 'DEUTDEBBXXX', 'DE');" &
         "UPDATE verbandsmitglieder SET sepa_unterrichtung = '2024-01-15' WHERE id <> 10000003;" &
         "UPDATE versicherungsnehmer SET sepa_unterrichtung = '2024-01-15';"
@@ -56,6 +57,7 @@ Public Class BuchungenTests
             Assert.Contains("<IBAN>DE89370400440532013000</IBAN>", xml)
             Assert.Contains("<InstdAmt Ccy=""EUR"">29.00</InstdAmt>", xml)
             Assert.Contains("<Ustrd>Beitrag 2025 Mueller</Ustrd>", xml)
+            Assert.Contains("DE98ZZZ09999999999", xml)
             Dim b = Buchungen().Rows(0)
             Assert.Equal({"1", "10000002", "29,00", "1", "SEPA", "5,00"}, {b("table"), b("fremdschluessel"), b("betrag"), b("erfolgreich"), b("methode"), b("zusatzbeitrag")}.Select(Function(o) CStr(o)).ToArray())
             Assert.Equal(1L, CLng(TestDatenbank.Wert("SELECT COUNT(*) FROM buchungen_mandate WHERE mandat_id = 10000002 AND iban = 'DE89370400440532013000'")))
@@ -102,6 +104,7 @@ Public Class BuchungenTests
             ' Mit gespeichertem Mandat Folgelastschrift, sonst Erstlastschrift
             Assert.Equal("10000001", seq("RCUR"))
             Assert.Equal("10000002", seq("FRST"))
+            Assert.Contains("DE98ZZZ09999999999", xml.ToString())
             Assert.Equal({"10000001 24,00 1", "10000002 29,00 1"}, Buchungen().Rows.Cast(Of DataRow).Select(Function(r) r("fremdschluessel") & " " & r("betrag") & " " & r("erfolgreich")).OrderBy(Function(s) s).ToArray())
             Assert.Equal(2L, CLng(TestDatenbank.Wert("SELECT COUNT(*) FROM buchungen_mandate")))
             Assert.Equal(2L, CLng(TestDatenbank.Wert("SELECT COUNT(*) FROM notizen WHERE typ = 97 AND notiz LIKE '#BUCHUNG%'")))
@@ -182,6 +185,7 @@ Public Class BuchungenTests
             Dim xml = File.ReadAllText(Path.Combine(_ordner, "alle.xml"))
             Assert.Contains("<EndToEndId>10000002</EndToEndId>", xml)
             Assert.DoesNotContain("10000003", xml)
+            Assert.Contains("DE98ZZZ09999999999", xml)
             Dim b = Buchungen()
             Assert.Equal("1", CStr(b.Rows(1)("erfolgreich")))
             Assert.Equal("0 Es ist kein Datum der SEPA-Unterrichtung (Mandat) eingetragen.", b.Rows(2)("erfolgreich") & " " & b.Rows(2)("fehlermeldung"))

@@ -23,7 +23,8 @@ Public Class Hauptfenster
 
     ''' <param name="rechte">Zeile modules_&lt;Station&gt; (acht 0/1), Nothing: keine Rechte gespeichert.</param>
     ''' <param name="daten">Testdaten, die vor dem Start in die Datenbank geschrieben werden.</param>
-    Public Sub New(Optional rechte As String = "11111111", Optional daten As String = Nothing)
+    ''' <param name="updatepfad">Update-Server (Vorgabe: keiner; der Aufruf scheitert sofort, wie ohne Internetverbindung).</param>
+    Public Sub New(Optional rechte As String = "11111111", Optional daten As String = Nothing, Optional updatepfad As String = "127.0.0.1:9/noah")
         TestDatenbank.NeuAnlegen()
         If rechte IsNot Nothing Then
             Using con = TestDatenbank.Verbindung()
@@ -35,8 +36,7 @@ Public Class Hauptfenster
         End If
         If daten IsNot Nothing Then TestDatenbank.Ausführen(daten)
         NOAH.Settings.SaveDatabaseSettings("127.0.0.1", "3306", TestDatenbank.Datenbankname, "noah", "noah")
-        ' Kein Update-Server im Test: der Aufruf scheitert sofort, wie ohne Internetverbindung.
-        NOAH.My.MySettings.Default.UpdatePfad = "127.0.0.1:9/noah"
+        NOAH.My.MySettings.Default.UpdatePfad = updatepfad
         ' Noch keine Tabelle gewählt, wie beim Programmstart (nicht die des vorigen Tests).
         NOAH.Globales.strCurrentlySelected = ""
 

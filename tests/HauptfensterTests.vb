@@ -30,6 +30,34 @@ Public Class HauptfensterTests
         End Using
     End Sub
 
+    ''' <summary>Die BIC-Liste kommt nur über HTTPS: ein Update-Server, der unverschlüsselt antwortet, ändert sie nicht.</summary>
+    <Fact>
+    Public Sub BicListeNurÜberHttps()
+        Dim server As New Net.HttpListener
+        server.Prefixes.Add("http://127.0.0.1:18078/")
+        server.Start()
+        Dim antworten As New Threading.Thread(Sub()
+                                                  Try
+                                                      Do
+                                                          Dim ctx = server.GetContext()
+                                                          Dim inhalt = If(ctx.Request.Url.AbsolutePath.EndsWith("getfilelist.php"),
+                                                                        "<to_version>" & GetType(NOAH.frmMain).Assembly.GetName().Version.ToString() & "</to_version>",
+                                                                        "<biclist><map><blz>37040044</blz><bic>ABCDDEFFXXX</bic><country>DE</country></map></biclist>")
+                                                          Dim bytes = Text.Encoding.UTF8.GetBytes(inhalt)
+                                                          ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                                                          ctx.Response.Close()
+                                                      Loop
+                                                  Catch
+                                                  End Try
+                                              End Sub) With {.IsBackground = True}
+        antworten.Start()
+        Using h As New Hauptfenster(daten:=Gruppen, updatepfad:="127.0.0.1:18078/noah")
+            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("Fehler beim Update der BIC-Liste"))
+            Assert.Equal(0L, CLng(TestDatenbank.Wert("SELECT COUNT(*) FROM bicliste")))
+        End Using
+        server.Close()
+    End Sub
+
     <Theory>
     <InlineData("verband_1", 2, "Müller GmbH")>
     <InlineData("versicherung_1", 2, "Pferde Schmidt")>
