@@ -12,6 +12,8 @@ Partial Public Class frmMain
     ''' error is reported through SysInfo instead of being raised to the caller.
     ''' </summary>
     Private Sub VersicherungenEditieren(sender As Object, e As EventArgs) Handles btnVersicherungenEditieren.Click
+            ' Verbindung zur Datenbank herstellen
+            Dim dbConnection As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             StartLoading("Laden...")
             ' Only the insurance panel stays visible. All other views and filter panels are
@@ -33,8 +35,6 @@ Partial Public Class frmMain
             ' Counts the rows read so far and numbers the save buttons.
             Dim c As Integer = 0
 
-            ' Verbindung zur Datenbank herstellen
-            Dim dbConnection As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
             dbConnection.Open()
             ' Columns are read by name, so the table needs name, id, grundwert_name,
             ' grundwert_einheit, formel, verwaltungsgebuehr, absender and signatur. Their order
@@ -294,6 +294,7 @@ Partial Public Class frmMain
 
             EndLoading(NOAH.Globales.FehlerStatus.Laden)
         Catch ex As Exception
+            dbConnection.Close()
             SysInfo.AddMessage("Es ist ein Fehler in VersicherungenEditieren() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
         End Try
     End Sub

@@ -268,6 +268,7 @@ Partial Public Class frmMain
     ''' switches the view to that association's list, then puts the member id into the id filter.
     ''' </summary>
     Private Sub MitgliedVonVersicherung(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem4.Click
+        Dim con As MySqlConnection = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             StartLoading("Laden...")
 
@@ -275,7 +276,6 @@ Partial Public Class frmMain
             intMitgliedID = CInt(dgView.SelectedRows(0).Cells("mitglied_id").Value)
 
             Dim cmd As MySqlCommand
-            Dim con As MySqlConnection = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             con.Open()
             cmd = New MySqlCommand("SELECT `verband_id` FROM `verbandsmitglieder` WHERE `id` = @id LIMIT 1;", con)
             ' The id is passed as a string parameter.
@@ -304,6 +304,7 @@ Partial Public Class frmMain
                 End If
             Next
         Catch ex As Exception
+            con.Close()
             SysInfo.AddMessage("Es ist ein Fehler in MitgliedVonVersicherung() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

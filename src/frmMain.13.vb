@@ -25,6 +25,8 @@ Partial Public Class frmMain
 
 #Region "Vereinsspartenverwaltung (jeweils edit und add)"
     Private Sub SpartenEditieren(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSparten.Click
+        Dim MyConnection As MySqlConnection
+        MyConnection = New MySql.Data.MySqlClient.MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             ' The loading control is shown before the panels switch. EndLoading is reached only on
             ' success.
@@ -44,10 +46,8 @@ Partial Public Class frmMain
             btnVereine.Style = RibbonButtonStyle.Normal
             lstSparten.Items.Clear()
             'open a cursor
-            Dim MyConnection As MySqlConnection
             Dim MyCommand As MySqlCommand
             Dim objReader As MySqlDataReader
-            MyConnection = New MySql.Data.MySqlClient.MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             MyConnection.Open()
 
 
@@ -94,6 +94,7 @@ Partial Public Class frmMain
 
             EndLoading(FehlerStatus.Laden)
         Catch ex As Exception
+            MyConnection.Close()
             SysInfo.AddMessage("Es ist ein Fehler in SpartenEditieren() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug)
 
         End Try

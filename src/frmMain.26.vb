@@ -256,6 +256,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DatensatzLöschenEinzel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDatensatzLöschenEinzel.Click
+        Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             If MsgBox("Warnung!" & vbNewLine & vbNewLine & _
                       "Die Verwendung der Löschfunktion wird ausdrücklich nicht empfohlen!" & vbNewLine & _
@@ -266,7 +267,6 @@ Partial Public Class frmMain
                       "unwiederbringlich gelöscht. Sollten diesem Datensatz auch noch Einträge in den Beitragsgruppen zugeordnet sein, werden diese " & _
                       "und die dort angehängten Dokumente, Notizen, Emails, und Buchungen ebenfalls unwiederbringlich gelöscht!" & vbNewLine & _
                       vbNewLine & "Wollen Sie wirklich fortfahren?", MsgBoxStyle.YesNo, "Warnung!") = MsgBoxResult.Yes Then
-                Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 con.Open()
                 ' Only the first selected row is deleted. With no row selected, SelectedRows(0)
                 ' throws and the Catch below reports it.
@@ -289,11 +289,13 @@ Partial Public Class frmMain
                 Next
             End If
         Catch ex As Exception
+            con.Close()
             SysInfo.AddMessage("Es ist ein Fehler in DatensatzLöschenEinzel() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug)
         End Try
     End Sub
 
     Private Sub DatensatzLöschenMasse(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDatensatzLöschenMasse.Click
+        Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             ' The loading indicator starts before the confirmation. Answering No still reaches
             ' EndLoading(FehlerStatus.OK) below, and an exception ends it with
@@ -309,7 +311,6 @@ Partial Public Class frmMain
                       "noch Einträge in den Beitragsgruppen zugeordnet sein, werden diese " & _
                       "und die dort angehängten Dokumente, Notizen, Emails, und Buchungen ebenfalls unwiederbringlich gelöscht!" & vbNewLine & _
                       vbNewLine & "Wollen Sie wirklich fortfahren?", MsgBoxStyle.YesNo, "Warnung!") = MsgBoxResult.Yes Then
-                Dim con As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 con.Open()
                 ' Every row currently in the grid is deleted, so the active filter decides the
                 ' scope. Rows hidden by the filter are not in the grid and stay untouched.
@@ -353,6 +354,7 @@ Partial Public Class frmMain
             End If
             EndLoading(FehlerStatus.OK)
         Catch ex As Exception
+            con.Close()
             EndLoading(FehlerStatus.Fehler)
             SysInfo.AddMessage("Es ist ein Fehler in DatensatzLöschenMasse() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug)
         End Try

@@ -5,6 +5,7 @@ Partial Public Class frmMain
 
     'Lädt alle Daten für das Feld, was man bearbeiten will in einer Linie in die TextBoxes
     Private Sub NeuUndEditieren(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNeu.Click, btnEditieren.Click, btnEdit.Click, btnEdit2.Click, btnEdit3.Click
+        Dim myConnection As New MySqlConnection("Database=" + Globales.sDatenbank + ";Data Source=" + Globales.sHost + ";Port=" + Globales.sPort + ";User Id=" + Globales.sUsername + ";Password=" + Globales.sPasswort + ";Compress=true")
         Try
             StartLoading("Laden...")
 
@@ -21,7 +22,6 @@ Partial Public Class frmMain
             cmbSchulform2.Items.Clear()
             cmbVSSparte.Items.Clear()
 
-            Dim myConnection As New MySqlConnection("Database=" + Globales.sDatenbank + ";Data Source=" + Globales.sHost + ";Port=" + Globales.sPort + ";User Id=" + Globales.sUsername + ";Password=" + Globales.sPasswort + ";Compress=true")
             Dim cmd As New MySqlCommand("SELECT bezeichnung FROM sparten ORDER BY id ASC", myConnection)
             Dim reader As MySqlDataReader
 
@@ -445,6 +445,7 @@ Partial Public Class frmMain
             End If
             EndLoading(Globales.FehlerStatus.Laden)
         Catch ex As Exception
+            myConnection.Close()
             ' Every failure above, including conversion errors and missing rows or controls, ends
             ' here as a Bug message with the message text and stack trace.
             SysInfo.AddMessage("Es ist ein Fehler in NeuUndEditieren() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")

@@ -56,6 +56,7 @@ Partial Public Class frmMain
     ''' sender and signature be edited and lists its bank accounts.
     ''' </summary>
     Private Sub VereineEditieren(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVereineEditieren.Click
+        Dim myConn As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             StartLoading("Laden...")
             dgView.Visible = False
@@ -77,7 +78,6 @@ Partial Public Class frmMain
 
             tcVereine.TabPages.Clear()
             Dim intCount As Integer = 0
-            Dim myConn As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
             myConn.Open()
             ' All accounts are read once, before the groups, and matched to each group in memory.
             ' Within a group's list box they appear in ascending account id order.
@@ -254,6 +254,7 @@ Partial Public Class frmMain
             myConn.Close()
             EndLoading(FehlerStatus.Laden)
         Catch ex As Exception
+            myConn.Close()
             SysInfo.AddMessage("Es ist ein Fehler in VereineEditieren() aufgetreten. Fehlerbeschreibung:" & ControlChars.NewLine & ControlChars.NewLine & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

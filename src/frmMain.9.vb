@@ -100,11 +100,11 @@ Partial Public Class frmMain
 	''' selected in the list.
 	''' </summary>
 	Private Sub KontoSpeichern(ByVal sender As Object, ByVal e As EventArgs)
+		Dim MyConnection As MySql.Data.MySqlClient.MySqlConnection = New MySql.Data.MySqlClient.MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
 		Try
 			Dim intVereinIndex As Integer = tcVereine.SelectedIndex
 			' The button's parent control carries the association id in its Tag.
 			Dim thisVerbandID As Integer = CType(sender, Button).Parent.Tag
-			Dim MyConnection As MySql.Data.MySqlClient.MySqlConnection = New MySql.Data.MySqlClient.MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
 
 			If CType(sender, Button).Text = "Hinzufügen" Then
 				Dim editKonto As New frmKontoEditieren
@@ -193,6 +193,7 @@ Partial Public Class frmMain
 				End If
 			End If
 		Catch ex As Exception
+			MyConnection.Close()
 			SysInfo.AddMessage("Es ist ein Fehler in KontoSpeichern() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
 		End Try
 	End Sub

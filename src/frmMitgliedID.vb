@@ -5,24 +5,29 @@ Public Class frmMitgliedID
     Private Sub MitgliederlisteLaden(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         frmMain.StartLoading("Laden...")
         Dim MySQL_Verbindung As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
-        MySQL_Verbindung.Open()
+        Try
+            MySQL_Verbindung.Open()
 
-        Dim MySQL_Kommando As New MySqlCommand("SELECT `id`, `name` FROM `verbandsmitglieder` WHERE `aktiv` != '0' ORDER BY `id` ASC", MySQL_Verbindung)
-        Dim MySQL_Adapter As New MySqlDataAdapter(MySQL_Kommando)
+            Dim MySQL_Kommando As New MySqlCommand("SELECT `id`, `name` FROM `verbandsmitglieder` WHERE `aktiv` != '0' ORDER BY `id` ASC", MySQL_Verbindung)
+            Dim MySQL_Adapter As New MySqlDataAdapter(MySQL_Kommando)
 
-        Dim Mitgliederliste As New DataTable
-        MySQL_Adapter.Fill(Mitgliederliste)
+            Dim Mitgliederliste As New DataTable
+            MySQL_Adapter.Fill(Mitgliederliste)
 
-        bsMitglieder.DataSource = Mitgliederliste
-        dgMitglieder.DataSource = bsMitglieder
+            bsMitglieder.DataSource = Mitgliederliste
+            dgMitglieder.DataSource = bsMitglieder
 
-        ' The grid generates its columns from the SELECT field names, so renaming them in the
-        ' query breaks these lookups.
-        dgMitglieder.Columns("id").HeaderText = "Mitgliedsnr."
-        dgMitglieder.Columns("name").HeaderText = "Name"
-        MySQL_Verbindung.Close()
+            ' The grid generates its columns from the SELECT field names, so renaming them in the
+            ' query breaks these lookups.
+            dgMitglieder.Columns("id").HeaderText = "Mitgliedsnr."
+            dgMitglieder.Columns("name").HeaderText = "Name"
+            MySQL_Verbindung.Close()
 
-        frmMain.EndLoading(FehlerStatus.Laden)
+            frmMain.EndLoading(FehlerStatus.Laden)
+        Catch ex As Exception
+            MySQL_Verbindung.Close()
+            frmMain.SysInfo.AddMessage("Es ist ein Fehler in MitgliederlisteLaden() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
+        End Try
     End Sub
 
     Private Sub Auswahl(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgMitglieder.SelectionChanged
