@@ -280,6 +280,7 @@ Partial Public Class frmMain
 #Region "Events der Buttons"
 
     Private Sub VersicherungstypSpeichern(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim conn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             Dim tmpOldIndex = Me.tcVersicherungen.SelectedIndex
             ' The save button's Tag is converted to a tab index. On the new-group form the Tag is
@@ -304,8 +305,10 @@ Partial Public Class frmMain
                     End If
                 End If
                 StartLoading("Speichern...")
-                Dim conn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 conn.Open()
+                ' Both statements run in one transaction; an error before the Commit leaves both
+                ' undone when the Catch closes the connection.
+                Dim trans As MySqlTransaction = conn.BeginTransaction()
                 Dim cmd As MySqlCommand
                 Dim versid As Integer
                 ' The button name tells the two save modes apart. "versicherung_neu" inserts a new
@@ -323,8 +326,9 @@ Partial Public Class frmMain
                     ' 7.50.
                     cmd = New MySqlCommand("UPDATE `versicherungsnehmer` SET `verwaltungsgebuehr` = ?vwneu, `last_sync` = NOW() WHERE `verwaltungsgebuehr` = ?vwalt AND versicherungs_id = ?vid;", conn)
                     ' Fee text uses a decimal comma, so "12,50" becomes "12.50" before it is
-                    ' compared with the stored value in the database.
-                    cmd.Parameters.AddWithValue("?vwneu", VWGebOld.Replace(",", "."))
+                    ' compared with the stored value in the database; the typed fee also loses its
+                    ' thousands points ("1.234,50").
+                    cmd.Parameters.AddWithValue("?vwneu", VWGebOld.Replace(".", "").Replace(",", "."))
                     cmd.Parameters.AddWithValue("?vwalt", VWGebold_tag.Replace(",", "."))
                     cmd.Parameters.AddWithValue("?vid", CStr(versid))
                     cmd.ExecuteNonQuery()
@@ -340,12 +344,13 @@ Partial Public Class frmMain
                 ' The formula is stored with decimal points as well, so "0,5*x" is written as
                 ' "0.5*x".
                 cmd.Parameters.AddWithValue("?val5", CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVFormel", False).First(), TextBox).Text.Replace(",", "."))
-                cmd.Parameters.AddWithValue("?val6", CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Text.Replace(",", "."))
+                cmd.Parameters.AddWithValue("?val6", CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Text.Replace(".", "").Replace(",", "."))
                 cmd.Parameters.AddWithValue("?val7", CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtEmailsignatur", False).First(), TextBox).Text)
                 cmd.Parameters.AddWithValue("?val10", CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtEmailabsender", False).First(), TextBox).Text)
                 ' In edit mode this second command writes the group row after the member fees are
-                ' already changed. The two statements do not share a transaction.
+                ' already changed; the Commit makes both lasting together.
                 cmd.ExecuteNonQuery()
+                trans.Commit()
                 conn.Close()
 
                 RefreshCombobox()
@@ -362,6 +367,7 @@ Partial Public Class frmMain
                 Me.tcVersicherungen.SelectedIndex = tmpOldIndex
             End If
         Catch ex As Exception
+            conn.Close()
             SysInfo.AddMessage("Es ist ein Fehler in VersicherungstypSpeichern() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, Globales.FehlerStatus.Bug, "")
         End Try
     End Sub

@@ -130,6 +130,8 @@ Partial Public Class frmMain
 
             End If
         Else
+            ' When nothing is selected, the method leaves before the dialog opens.
+            If lstSparten.SelectedIndex = -1 Then Exit Sub
             Dim frm As New frmSparteEditieren
             frm.txtBezeichnung.Text = CType(lstSparten.SelectedItem, String)
             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -138,13 +140,16 @@ Partial Public Class frmMain
                     MyConnection.Open()
                     Dim MyCommand2 As New MySqlCommand("UPDATE sparten SET bezeichnung = ?val1 WHERE id = ?val2", MyConnection)
                     MyCommand2.Parameters.AddWithValue("?val1", CType(frm.txtBezeichnung.Text, String))
-                    ' The id comes from list position, so index 0 maps to id 1 and index 2 to id
-                    ' 3. This holds only while the sparten ids run 1, 2, 3… without gaps, in the
-                    ' same ORDER BY id ASC order used to fill lstSparten.
-                    MyCommand2.Parameters.AddWithValue("?val2", CType(lstSparten.SelectedIndex + 1, Integer))
+                    ' The id is read at the list position: index n is the (n+1)-th row in the same
+                    ' ORDER BY id ASC order used to fill lstSparten, so ids with gaps still give
+                    ' the selected row.
+                    MyCommand = New MySqlCommand("SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?offset", MyConnection)
+                    MyCommand.Parameters.AddWithValue("?offset", lstSparten.SelectedIndex)
+                    Dim intID As Integer = CType(MyCommand.ExecuteScalar, Integer)
+                    MyCommand2.Parameters.AddWithValue("?val2", intID)
                     MyCommand2.ExecuteNonQuery()
                     SysInfo.AddMessage("Editieren der Sparte erfolgreich!", FehlerStatus.OK)
-                    SystemLogEntry("Sparte '" & CType(lstSparten.SelectedIndex + 1, Integer) & "' editiert")
+                    SystemLogEntry("Sparte '" & intID & "' editiert")
                 Catch ex As Exception
                     SysInfo.AddMessage("Fehler beim Editieren der Sparte!" & vbNewLine & ex.Message, FehlerStatus.Fehler)
                 Finally
@@ -154,22 +159,27 @@ Partial Public Class frmMain
         End If
 
         ' The list is reloaded after every click, even when the dialog was cancelled or the save
-        ' failed. This part sits outside any Try, so a database error here reaches the caller.
+        ' failed. A database error here is reported like the others.
         StartLoading("Laden...")
         lstSparten.Items.Clear()
-        MyConnection.Open()
-        MyCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT bezeichnung FROM sparten ORDER BY id ASC", MyConnection)
+        Try
+            MyConnection.Open()
+            MyCommand = New MySql.Data.MySqlClient.MySqlCommand("SELECT bezeichnung FROM sparten ORDER BY id ASC", MyConnection)
 
-        objReader = MyCommand.ExecuteReader
-        'Feld tag Boolean Integer String
+            objReader = MyCommand.ExecuteReader
+            'Feld tag Boolean Integer String
 
-        While objReader.Read()
-            lstSparten.Items.Add(objReader.Item("bezeichnung"))
-        End While
+            While objReader.Read()
+                lstSparten.Items.Add(objReader.Item("bezeichnung"))
+            End While
 
 
-        MyConnection.Close()
-        EndLoading(FehlerStatus.Laden)
+            MyConnection.Close()
+            EndLoading(FehlerStatus.Laden)
+        Catch ex As Exception
+            MyConnection.Close()
+            SysInfo.AddMessage("Es ist ein Fehler in SparteSpeichern() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug)
+        End Try
 
     End Sub
 

@@ -119,21 +119,26 @@ Partial Public Class frmMain
 
             'Verbindung zur Datenbank herstellen
             Dim mySQLConnection As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
-            mySQLConnection.Open()
+            Try
+                mySQLConnection.Open()
 
-            'SQL-Statement der Datenbank übergeben
-            Dim command As New MySqlCommand("UPDATE verbandsmitglieder SET verband_id = ?val1 WHERE id = ?val2", mySQLConnection)
-            command.Parameters.AddWithValue("?val1", intZielgruppe)
-            command.Parameters.AddWithValue("?val2", intMitgliedID)
-            command.ExecuteNonQuery()
-            ' The connection is closed before the table reload, which opens its own access.
-            mySQLConnection.Close()
+                'SQL-Statement der Datenbank übergeben
+                Dim command As New MySqlCommand("UPDATE verbandsmitglieder SET verband_id = ?val1 WHERE id = ?val2", mySQLConnection)
+                command.Parameters.AddWithValue("?val1", intZielgruppe)
+                command.Parameters.AddWithValue("?val2", intMitgliedID)
+                command.ExecuteNonQuery()
+                ' The connection is closed before the table reload, which opens its own access.
+                mySQLConnection.Close()
 
-            'Tabelle "aktualisieren"
-            TabelleNeuLaden(sender, e)
+                'Tabelle "aktualisieren"
+                TabelleNeuLaden(sender, e)
 
-            'Information ins Hauptfeld schreiben
-            SysInfo.AddMessage("Mitglied '" & intMitgliedID & "' wurde erfolgreich in die Gruppe '" & sender.Text & "' verschoben", Globales.FehlerStatus.OK, "")
+                'Information ins Hauptfeld schreiben
+                SysInfo.AddMessage("Mitglied '" & intMitgliedID & "' wurde erfolgreich in die Gruppe '" & sender.Text & "' verschoben", Globales.FehlerStatus.OK, "")
+            Catch ex As Exception
+                mySQLConnection.Close()
+                SysInfo.AddMessage("Es ist ein Fehler in MitgliedVerschieben() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
+            End Try
             'Bearbeitung der Sektion MitgliedVerschieben beendet
 
         End If

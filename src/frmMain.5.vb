@@ -13,6 +13,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub MitgliedSpeichern(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMitgliedSpeichern.Click
 
+        Dim connSave As MySqlConnection = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
             If PrüfeMitgliedForm() Then
 
@@ -31,7 +32,6 @@ Partial Public Class frmMain
                     lstVorhandeneWerte.Add(objFilter)
                 Next
 
-                Dim connSave As MySqlConnection = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 connSave.Open()
                 Dim cmdSave As MySqlCommand
 
@@ -47,13 +47,13 @@ Partial Public Class frmMain
                     ' order. The id is sent as 0 and the real number is read back from
                     ' LastInsertedId. `aktiv` becomes 1 only when the entry date is now or
                     ' earlier, so a future entry date starts the member as 0.
-                    cmdSave = New MySqlCommand("INSERT INTO `verbandsmitglieder` (`id`, `name`, `eintrittsdatum`, `bundesland`, `schulform`, `strasse`, `plz`, `ort`, `telefon`, `fax`, `email`, `ansprechpartner_name`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `old_id`, `last_sync`, `verband_id`, `aktiv`, `austrittsdatum`, `beitrag`, `zusatzbeitrag`,`ansprechpartner_vorname`, `ansprechpartner_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`, `email_aktiv`, `sepa_unterrichtung`) VALUES (?val01, ?val02, ?val03, ?val04, ?val05, ?val06, ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, NOW(), ?val18, '" & iAktiv & "', ?val20, ?val19, ?val21, ?val22, ?val23, ?val24, ?val25, ?val26, ?val27, ?val28, ?val29);", connSave)
+                    cmdSave = New MySqlCommand("INSERT INTO `verbandsmitglieder` (`id`, `name`, `eintrittsdatum`, `bundesland`, `schulform`, `strasse`, `plz`, `ort`, `telefon`, `fax`, `email`, `ansprechpartner_name`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `old_id`, `last_sync`, `verband_id`, `aktiv`, `austrittsdatum`, `beitrag`, `zusatzbeitrag`,`ansprechpartner_vorname`, `ansprechpartner_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`, `email_aktiv`, `sepa_unterrichtung`) VALUES (?val01, ?val02, ?val03, ?val04, (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val05), ?val06, ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, NOW(), ?val18, '" & iAktiv & "', ?val20, ?val19, ?val21, ?val22, ?val23, ?val24, ?val25, ?val26, ?val27, ?val28, ?val29);", connSave)
                     iMitgliedsnr = 0
                     btnSpeichern = btnNeu
                 Else
                     ' On edit, `aktiv` is not recomputed from the dates; it is taken from
                     ' txtName.Tag converted with CInt.
-                    cmdSave = New MySqlCommand("UPDATE `verbandsmitglieder` SET `name` = ?val02, `eintrittsdatum` = ?val03, `bundesland` = ?val04, `schulform` = ?val05, `strasse` = ?val06, `plz` = ?val07, `ort` = ?val08, `telefon` = ?val09, `fax` = ?val10, `email` = ?val11, `ansprechpartner_name` = ?val12, `bank_institut` = ?val13, `bank_blz` = ?val14, `bank_konto` = ?val15, `bank_inhaber` = ?val16, `old_id` = ?val17, `last_sync` = NOW(), `verband_id` = ?val18, `aktiv` = '" & CInt(txtName.Tag) & "', `austrittsdatum` = ?val20, `beitrag` = ?val19, `zusatzbeitrag` = ?val21, `ansprechpartner_vorname` = ?val22, `ansprechpartner_anrede` = ?val23, `kommentar` = ?val24, `zusatzspalte1` = ?val25, `zusatzspalte2` = ?val26, `zusatzspalte3` = ?val27, `email_aktiv` = ?val28, `sepa_unterrichtung` = ?val29 WHERE `id` = ?val01", connSave)
+                    cmdSave = New MySqlCommand("UPDATE `verbandsmitglieder` SET `name` = ?val02, `eintrittsdatum` = ?val03, `bundesland` = ?val04, `schulform` = (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val05), `strasse` = ?val06, `plz` = ?val07, `ort` = ?val08, `telefon` = ?val09, `fax` = ?val10, `email` = ?val11, `ansprechpartner_name` = ?val12, `bank_institut` = ?val13, `bank_blz` = ?val14, `bank_konto` = ?val15, `bank_inhaber` = ?val16, `old_id` = ?val17, `last_sync` = NOW(), `verband_id` = ?val18, `aktiv` = '" & CInt(txtName.Tag) & "', `austrittsdatum` = ?val20, `beitrag` = ?val19, `zusatzbeitrag` = ?val21, `ansprechpartner_vorname` = ?val22, `ansprechpartner_anrede` = ?val23, `kommentar` = ?val24, `zusatzspalte1` = ?val25, `zusatzspalte2` = ?val26, `zusatzspalte3` = ?val27, `email_aktiv` = ?val28, `sepa_unterrichtung` = ?val29 WHERE `id` = ?val01", connSave)
                     ' The text is converted to Integer implicitly, so a non-numeric member number
                     ' throws and is reported by the Catch.
                     iMitgliedsnr = txtMitgliedsnr.Text
@@ -67,9 +67,10 @@ Partial Public Class frmMain
                 ' The selected index picks the letter from sEchtesAlphabet. The check above
                 ' ensures an entry is selected.
                 cmdSave.Parameters.AddWithValue("?val04", sEchtesAlphabet(cmbBundesland.SelectedIndex).ToUpper) ' Bundesland
-                ' The combo index is zero-based and stored one higher, so the first Schulform
-                ' entry is saved as 1. Validation guarantees the index is not -1 here.
-                cmdSave.Parameters.AddWithValue("?val05", cmbSchulform.SelectedIndex + 1) ' Schulform
+                ' The combo lists the sparten in id order, so the statement stores the id of the row
+                ' at the combo index; ids with gaps still give the chosen Schulform. Validation
+                ' guarantees the index is not -1 here.
+                cmdSave.Parameters.AddWithValue("?val05", cmbSchulform.SelectedIndex) ' Schulform
                 cmdSave.Parameters.AddWithValue("?val06", txtStraße.Text) ' Straße
                 cmdSave.Parameters.AddWithValue("?val07", txtPLZ.Text) ' PLZ
                 cmdSave.Parameters.AddWithValue("?val08", txtOrt.Text) 'Ort
@@ -83,11 +84,12 @@ Partial Public Class frmMain
                 cmdSave.Parameters.AddWithValue("?val16", txtInhaber.Text) ' Inhaber
                 cmdSave.Parameters.AddWithValue("?val17", txtAlteID.Text) ' Alte VerbandsId
                 cmdSave.Parameters.AddWithValue("?val18", txtMitgliedsnr.Tag) ' Verbands ID (immer gleich)
-                ' German decimal comma becomes a dot for SQL, e.g. "12,50" is sent as "12.50". The
-                ' Zusatzbeitrag and Double columns do the same.
-                cmdSave.Parameters.AddWithValue("?val19", txtBeitrag.Text.Replace(",", ".")) ' Beitrag
+                ' German notation becomes SQL notation: thousands points are dropped and the decimal
+                ' comma becomes a dot, e.g. "1.234,50" is sent as "1234.50". The Zusatzbeitrag does the
+                ' same; Double columns only turn the comma into a dot.
+                cmdSave.Parameters.AddWithValue("?val19", txtBeitrag.Text.Replace(".", "").Replace(",", ".")) ' Beitrag
                 cmdSave.Parameters.AddWithValue("?val20", deDatumZuSQLDatum(dtpAustritt.Text)) ' Austrittsdatum
-                cmdSave.Parameters.AddWithValue("?val21", txtZusatzbeitrag.Text.Replace(",", ".")) ' Zusatzbeitrag
+                cmdSave.Parameters.AddWithValue("?val21", txtZusatzbeitrag.Text.Replace(".", "").Replace(",", ".")) ' Zusatzbeitrag
                 cmdSave.Parameters.AddWithValue("?val22", txtAnsprechpartnerVorname.Text) 'Ansprechpartner Vorname
                 cmdSave.Parameters.AddWithValue("?val23", cmbAnrede.SelectedIndex) ' Ansprechpartneranrede
                 ' The euro sign is stored as the text xxEUROxx, so stored comments never contain
@@ -168,6 +170,7 @@ Partial Public Class frmMain
 
             End If
         Catch ex As Exception
+            connSave.Close()
             SysInfo.AddMessage("Es ist ein Fehler in MitgliedSpeichern() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
 
@@ -297,22 +300,22 @@ Partial Public Class frmMain
     ''' updated. Unlike the member save, no form check runs first.
     ''' </summary>
     Private Sub EmailSpeichern(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnEmailSpeichern.Click
+        Dim connSave As MySqlConnection = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
 
             StartLoading("Speichern...")
 
-            Dim connSave As MySqlConnection = New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             connSave.Open()
             Dim cmdSave As MySqlCommand
             Dim iMailID As Integer
             Dim btnSpeichern As RibbonButton
             If txtMailID.Text = "" Then
                 ' As with members, the id is sent as 0 for a new address.
-                cmdSave = New MySqlCommand("INSERT INTO `mailingliste` (`id`, `adresse`, `bundesland`, `schulform`, `adresse_aktiv`) VALUES (?val01, ?val02, ?val03, ?val04, ?val05);", connSave)
+                cmdSave = New MySqlCommand("INSERT INTO `mailingliste` (`id`, `adresse`, `bundesland`, `schulform`, `adresse_aktiv`) VALUES (?val01, ?val02, ?val03, (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val04), ?val05);", connSave)
                 iMailID = 0
                 btnSpeichern = btnNeu
             Else
-                cmdSave = New MySqlCommand("UPDATE `mailingliste` SET `adresse` = ?val02, `bundesland` = ?val03, `schulform` = ?val04, `adresse_aktiv` = ?val05 WHERE `id` = ?val01", connSave)
+                cmdSave = New MySqlCommand("UPDATE `mailingliste` SET `adresse` = ?val02, `bundesland` = ?val03, `schulform` = (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val04), `adresse_aktiv` = ?val05 WHERE `id` = ?val01", connSave)
                 iMailID = txtMailID.Text
                 btnSpeichern = btnEditieren
             End If
@@ -321,7 +324,7 @@ Partial Public Class frmMain
             cmdSave.Parameters.AddWithValue("?val01", iMailID) ' ID oder 0
             cmdSave.Parameters.AddWithValue("?val02", txtAdresse.Text) ' Adresse
             cmdSave.Parameters.AddWithValue("?val03", sEchtesAlphabet(cmbBundesland2.SelectedIndex).ToUpper) ' Bundesland
-            cmdSave.Parameters.AddWithValue("?val04", cmbSchulform2.SelectedIndex + 1) ' Schulform
+            cmdSave.Parameters.AddWithValue("?val04", cmbSchulform2.SelectedIndex) ' Schulform (id at the combo index, as above)
             cmdSave.Parameters.AddWithValue("?val05", chkEMNewsletter.Checked)  ' Newsletterflag
 
             'SQL ausführen
@@ -348,6 +351,7 @@ Partial Public Class frmMain
             Next
 
         Catch ex As Exception
+            connSave.Close()
             SysInfo.AddMessage("Es ist ein Fehler in EmailSpeichern() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
 

@@ -8,6 +8,7 @@ Partial Public Class frmMain
 
 #Region "Versicherungsverwaltung - versicherungspanel.vb"
     Private Sub VersicherungSpeichern(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVersicherungSpeichern.Click
+        Dim videsblm As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             ' Validation runs before the connection is opened, so a failed check leaves the
             ' database untouched.
@@ -26,7 +27,6 @@ Partial Public Class frmMain
             Next
 
             'Verbindung zum SQL-Server herstellen
-            Dim videsblm As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
             videsblm.Open()            'Datenbankverbindung öffnen
 
             Dim Befehl As MySqlCommand
@@ -40,12 +40,12 @@ Partial Public Class frmMain
                 ' A contract is active only if its Abschlussdatum is not in the future. This is
                 ' set on INSERT only, and the UPDATE leaves aktiv unchanged.
                 If dtpAbschlussdatum.Value <= Now Then intAktiv = 1
-                Befehl = New MySqlCommand("INSERT INTO `versicherungsnehmer` (`id`, `verwendungszweck`, `grundwert`, `abschlussdatum`, `mitglied_id`, `versicherungs_id`, `last_sync`, `aktiv`, `vn_name`, `vn_strasse`, `vn_plz`, `vn_ort`, `vn_telefon`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `verwaltungsgebuehr`, `sonderbeitrag_nutzen`, `sonderbeitrag_wert`, `vn_email`, `enddatum`, `zusatzbeitrag`, `vn_vorname`, `vn_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`, `sparte`, `vn_email_aktiv`, `sepa_unterrichtung`)VALUES (?val01, ?val02, ?val03, ?val04, ?val05, ?val06, NOW(), '" & intAktiv & "', ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, ?val18, ?val19, ?val20, ?val21, ?val22, ?val23, ?val24, ?val25, ?val26, ?val27, ?val30, ?val31, ?val32)", videsblm)
+                Befehl = New MySqlCommand("INSERT INTO `versicherungsnehmer` (`id`, `verwendungszweck`, `grundwert`, `abschlussdatum`, `mitglied_id`, `versicherungs_id`, `last_sync`, `aktiv`, `vn_name`, `vn_strasse`, `vn_plz`, `vn_ort`, `vn_telefon`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `verwaltungsgebuehr`, `sonderbeitrag_nutzen`, `sonderbeitrag_wert`, `vn_email`, `enddatum`, `zusatzbeitrag`, `vn_vorname`, `vn_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`, `sparte`, `vn_email_aktiv`, `sepa_unterrichtung`)VALUES (?val01, ?val02, ?val03, ?val04, ?val05, ?val06, NOW(), '" & intAktiv & "', ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, ?val18, ?val19, ?val20, ?val21, ?val22, ?val23, ?val24, ?val25, ?val26, ?val27, (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val30), ?val31, ?val32)", videsblm)
                 versicherungsID = 0
                 btnAktion = btnNeu
             Else
                 'Alte Versicherung editieren
-                Befehl = New MySqlCommand("UPDATE `versicherungsnehmer` SET `verwendungszweck` = ?val02, `grundwert` = ?val03, `abschlussdatum` = ?val04, `mitglied_id` = ?val05, `versicherungs_id` = ?val06, `last_sync` = NOW(), `sparte` = ?val30, `vn_name` = ?val07, `vn_strasse` = ?val08, `vn_plz` = ?val09, `vn_ort` = ?val10, `vn_telefon` = ?val11, `bank_institut` = ?val12, `bank_blz` = ?val13, `bank_konto` = ?val14, `bank_inhaber` = ?val15, `verwaltungsgebuehr` = ?val16, `sonderbeitrag_nutzen` = ?val17, `sonderbeitrag_wert` = ?val18, `vn_email` = ?val19, `enddatum` = ?val20, `zusatzbeitrag` = ?val21, `vn_vorname` = ?val22, `vn_anrede` = ?val23, `kommentar` = ?val24, `zusatzspalte1` = ?val25, `zusatzspalte2` = ?val26, `zusatzspalte3` = ?val27, `vn_email_aktiv` = ?val31, `sepa_Unterrichtung` = ?val32 WHERE `id` = ?val01", videsblm)
+                Befehl = New MySqlCommand("UPDATE `versicherungsnehmer` SET `verwendungszweck` = ?val02, `grundwert` = ?val03, `abschlussdatum` = ?val04, `mitglied_id` = ?val05, `versicherungs_id` = ?val06, `last_sync` = NOW(), `sparte` = (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val30), `vn_name` = ?val07, `vn_strasse` = ?val08, `vn_plz` = ?val09, `vn_ort` = ?val10, `vn_telefon` = ?val11, `bank_institut` = ?val12, `bank_blz` = ?val13, `bank_konto` = ?val14, `bank_inhaber` = ?val15, `verwaltungsgebuehr` = ?val16, `sonderbeitrag_nutzen` = ?val17, `sonderbeitrag_wert` = ?val18, `vn_email` = ?val19, `enddatum` = ?val20, `zusatzbeitrag` = ?val21, `vn_vorname` = ?val22, `vn_anrede` = ?val23, `kommentar` = ?val24, `zusatzspalte1` = ?val25, `zusatzspalte2` = ?val26, `zusatzspalte3` = ?val27, `vn_email_aktiv` = ?val31, `sepa_Unterrichtung` = ?val32 WHERE `id` = ?val01", videsblm)
                 versicherungsID = CInt(txtVersicherungsID.Text)
                 btnAktion = btnEditieren
             End If
@@ -56,8 +56,9 @@ Partial Public Class frmMain
             ' ?val29 are not used.
             Befehl.Parameters.AddWithValue("?val01", versicherungsID)
             Befehl.Parameters.AddWithValue("?val02", txtVerwendungszweck.Text)
-            ' German decimal comma becomes a point for SQL, e.g. "12,50" is sent as "12.50".
-            Befehl.Parameters.AddWithValue("?val03", txtGrundwert.Text.Replace(",", "."))
+            ' German notation becomes SQL notation: thousands points are dropped and the decimal
+            ' comma becomes a point, e.g. "1.234,50" is sent as "1234.50". The amounts below do the same.
+            Befehl.Parameters.AddWithValue("?val03", txtGrundwert.Text.Replace(".", "").Replace(",", "."))
             Befehl.Parameters.AddWithValue("?val04", Mathematisches.deDatumZuSQLDatum(dtpAbschlussdatum.Text))
             Befehl.Parameters.AddWithValue("?val05", mitgliedsnr2)
             ' The Tag, not the Text, carries the value for versicherungs_id. The Text is the row
@@ -72,12 +73,12 @@ Partial Public Class frmMain
             Befehl.Parameters.AddWithValue("?val13", txtVNBLZ.Text)
             Befehl.Parameters.AddWithValue("?val14", txtVNKonto.Text)
             Befehl.Parameters.AddWithValue("?val15", txtVNInhaber.Text)
-            Befehl.Parameters.AddWithValue("?val16", txtGebühr.Text.Replace(",", "."))
+            Befehl.Parameters.AddWithValue("?val16", txtGebühr.Text.Replace(".", "").Replace(",", "."))
             Befehl.Parameters.AddWithValue("?val17", chkSonderbeitrag.Checked)
-            Befehl.Parameters.AddWithValue("?val18", txtSonderbeitrag.Text.Replace(",", "."))
+            Befehl.Parameters.AddWithValue("?val18", txtSonderbeitrag.Text.Replace(".", "").Replace(",", "."))
             Befehl.Parameters.AddWithValue("?val19", txtVNEmail.Text)
             Befehl.Parameters.AddWithValue("?val20", Mathematisches.deDatumZuSQLDatum(dtpEnddatum.Text))
-            Befehl.Parameters.AddWithValue("?val21", txtVZusatzbeitrag.Text.Replace(",", "."))
+            Befehl.Parameters.AddWithValue("?val21", txtVZusatzbeitrag.Text.Replace(".", "").Replace(",", "."))
             Befehl.Parameters.AddWithValue("?val22", txtVNVorname.Text)
             Befehl.Parameters.AddWithValue("?val23", cmbVNAnrede.SelectedIndex)
             ' The euro sign is stored as the marker xxEUROxx, in Kommentar and in text extra
@@ -106,9 +107,10 @@ Partial Public Class frmMain
             Else
                 Befehl.Parameters.AddWithValue("?val27", txtVZusatzspalte3.Text.Replace("€", "xxEUROxx"))
             End If
-            ' The combo index is zero-based and the stored Sparte one-based: index 0 is saved as
-            ' 1. The check requires a selection, so this is at least 1.
-            Befehl.Parameters.AddWithValue("?val30", cmbVSSparte.SelectedIndex + 1)
+            ' The combo lists the sparten in id order, so the statement stores the id of the row at
+            ' the combo index; ids with gaps still give the chosen Sparte. The check requires a
+            ' selection, so the index is at least 0.
+            Befehl.Parameters.AddWithValue("?val30", cmbVSSparte.SelectedIndex)
             Befehl.Parameters.AddWithValue("?val31", chkVNNewsletter.Checked)
             ' The picker text 01.01.4000 is stored as NULL rather than as a date.
             If dtpVNSEPAUnterrichtung.Text <> "01.01.4000" Then
@@ -164,6 +166,7 @@ Partial Public Class frmMain
 
 
         Catch ex As Exception
+            videsblm.Close()
             ' Any failure is reported here, including conversion errors and SQL errors.
             SysInfo.AddMessage("Es ist ein Fehler in VersicherungSpeichern() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try

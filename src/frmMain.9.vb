@@ -59,8 +59,8 @@ Partial Public Class frmMain
 					' theirs.
 					MyCommand = New MySqlCommand("UPDATE `verbandsmitglieder` SET `beitrag` = ?neu, `last_sync` = NOW() WHERE `beitrag` = ?alt AND verband_id = ?vid;", MyConnection)
 					' Decimal commas become points to match SQL notation, for example "12,50"
-					' becomes "12.50".
-					MyCommand.Parameters.AddWithValue("?neu", strNeuerBeitrag.Replace(",", "."))
+					' becomes "12.50"; the typed fee also loses its thousands points ("1.234,50").
+					MyCommand.Parameters.AddWithValue("?neu", strNeuerBeitrag.Replace(".", "").Replace(",", "."))
 					MyCommand.Parameters.AddWithValue("?alt", strAlterBeitrag.Replace(",", "."))
 					MyCommand.Parameters.AddWithValue("?vid", intVID)
 					MyCommand.ExecuteNonQuery()
@@ -68,7 +68,7 @@ Partial Public Class frmMain
 					MyCommand.Parameters.AddWithValue("?val1", intVID)
 				End If
 				MyCommand.Parameters.AddWithValue("?val2", tcVereine.TabPages(CInt(CType(sender, Button).Tag)).Controls.Find("txtVName", False).First.Text)
-				MyCommand.Parameters.AddWithValue("?val7", tcVereine.TabPages(CInt(CType(sender, Button).Tag)).Controls.Find("txtVJahresbeitrag", False).First.Text.Replace(",", "."))
+				MyCommand.Parameters.AddWithValue("?val7", tcVereine.TabPages(CInt(CType(sender, Button).Tag)).Controls.Find("txtVJahresbeitrag", False).First.Text.Replace(".", "").Replace(",", "."))
 				MyCommand.Parameters.AddWithValue("?val9", tcVereine.TabPages(CInt(CType(sender, Button).Tag)).Controls.Find("txtVEmailsignatur", False).First.Text)
 				MyCommand.Parameters.AddWithValue("?val10", tcVereine.TabPages(CInt(CType(sender, Button).Tag)).Controls.Find("txtVEmailabsender", False).First.Text)
 				MyCommand.ExecuteNonQuery()

@@ -9,11 +9,14 @@ Public Class StammdatenDatensätzeTests
 
     Private Shared ReadOnly Heute As String = Date.Today.ToString("yyyy-MM-dd")
 
+    ''' <summary>Eine zweite Sparte mit id 3: die ids haben eine Lücke, die zweite Zeile der Auswahl ist id 3.</summary>
+    Private Const SparteMitLücke As String = "INSERT INTO sparten (id, bezeichnung) VALUES (3, 'Jugend');"
+
 #Region "Abläufe"
 
     <Fact>
     Public Sub MitgliedBearbeitenÜbernimmtDatenUndDatumAusDemRaster()
-        Using h As New Hauptfenster(daten:=Daten)
+        Using h As New Hauptfenster(daten:=Daten & SparteMitLücke & "UPDATE verbandsmitglieder SET schulform = 3 WHERE id = 10000002;")
             h.TabelleÖffnen("verband_1")
             h.ZeileWählen(10000002)
             h.Klicken(h.Fenster.btnEditieren)
@@ -24,15 +27,15 @@ Public Class StammdatenDatensätzeTests
                             h.Fenster.txtName.Text = "Schmidt AG"
                             h.Fenster.btnMitgliedSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("Schmidt AG|2021-05-01|4000-01-01|NULL|12030000|202051|1|1",
-                         TestDatenbank.Zeile("SELECT name, eintrittsdatum, austrittsdatum, sepa_unterrichtung, bank_blz, bank_konto, aktiv, verband_id FROM verbandsmitglieder WHERE id = 10000002"))
+            Assert.Equal("Schmidt AG|2021-05-01|4000-01-01|NULL|12030000|202051|1|1|3",
+                         TestDatenbank.Zeile("SELECT name, eintrittsdatum, austrittsdatum, sepa_unterrichtung, bank_blz, bank_konto, aktiv, verband_id, schulform FROM verbandsmitglieder WHERE id = 10000002"))
             Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("erfolgreich editiert"))
         End Using
     End Sub
 
     <Fact>
     Public Sub BeitragsnehmerBearbeitenUndKopieren()
-        Using h As New Hauptfenster(daten:=Daten)
+        Using h As New Hauptfenster(daten:=Daten & SparteMitLücke & "UPDATE versicherungsnehmer SET sparte = 3 WHERE id = 2;")
             h.TabelleÖffnen("versicherung_1")
             h.ZeileWählen(2)
             h.Ausführen(Sub() h.Fenster.btnEdit2.PerformClick())
@@ -43,8 +46,8 @@ Public Class StammdatenDatensätzeTests
             h.ZeileWählen(2)
             h.Ausführen(Sub() h.Fenster.btnVersicherungKopieren.PerformClick())
             h.Ausführen(Sub() h.Fenster.btnVersicherungSpeichern.PerformClick())
-            Dim erwartet = "Pferde Schmidt neu|10000002|2022-02-01|4000-01-01|1|10.00|Schmidt"
-            Dim sql = "SELECT verwendungszweck, mitglied_id, abschlussdatum, enddatum, sonderbeitrag_nutzen, sonderbeitrag_wert, vn_name FROM versicherungsnehmer WHERE id = "
+            Dim erwartet = "Pferde Schmidt neu|10000002|2022-02-01|4000-01-01|1|10.00|Schmidt|3"
+            Dim sql = "SELECT verwendungszweck, mitglied_id, abschlussdatum, enddatum, sonderbeitrag_nutzen, sonderbeitrag_wert, vn_name, sparte FROM versicherungsnehmer WHERE id = "
             Assert.Equal(erwartet, TestDatenbank.Zeile(sql & "2"))
             Assert.Equal(erwartet, TestDatenbank.Zeile(sql & "3"))
         End Using
@@ -66,17 +69,17 @@ Public Class StammdatenDatensätzeTests
             h.Ausführen(Sub()
                             h.Fenster.txtVerwendungszweck.Text = "Pony Schmidt"
                             h.Fenster.txtGrundwert.Text = "1"
-                            h.Fenster.txtGebühr.Text = "2,5"
+                            h.Fenster.txtGebühr.Text = "1.002,5"
                             h.Fenster.txtVNName.Text = "Schmidt"
                             h.Fenster.btnVersicherungSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("10000002|1|4000-01-01|2.50|1", TestDatenbank.Zeile("SELECT mitglied_id, versicherungs_id, enddatum, verwaltungsgebuehr, aktiv FROM versicherungsnehmer WHERE verwendungszweck = 'Pony Schmidt'"))
+            Assert.Equal("10000002|1|4000-01-01|1002.50|1", TestDatenbank.Zeile("SELECT mitglied_id, versicherungs_id, enddatum, verwaltungsgebuehr, aktiv FROM versicherungsnehmer WHERE verwendungszweck = 'Pony Schmidt'"))
         End Using
     End Sub
 
     <Fact>
     Public Sub EmailadresseAnlegenBearbeitenUndLöschen()
-        Using h As New Hauptfenster(daten:=Daten)
+        Using h As New Hauptfenster(daten:=Daten & SparteMitLücke & "UPDATE mailingliste SET schulform = 3 WHERE id = 2;")
             h.TabelleÖffnen("mailingliste_1")
             h.Klicken(h.Fenster.btnNeu)
             h.Ausführen(Sub()
@@ -92,7 +95,7 @@ Public Class StammdatenDatensätzeTests
                             h.Fenster.txtAdresse.Text = "kita@verein.example"
                             h.Fenster.btnEmailSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("kita@verein.example|B", TestDatenbank.Zeile("SELECT adresse, bundesland FROM mailingliste WHERE id = 2"))
+            Assert.Equal("kita@verein.example|B|3", TestDatenbank.Zeile("SELECT adresse, bundesland, schulform FROM mailingliste WHERE id = 2"))
             h.ZeileWählen(1)
             h.Antworten.Enqueue(MsgBoxResult.Yes)
             h.Klicken(h.Fenster.btnLöschen)
@@ -207,10 +210,10 @@ Public Class StammdatenDatensätzeTests
             Assert.Equal(0L, TestDatenbank.Wert("SELECT COUNT(*) FROM verbandsmitglieder WHERE name = 'Neumann'"))
             Assert.True(h.Lesen(Function() h.Fenster.pnlMitgliedEditieren.Visible))
             h.Ausführen(Sub()
-                            h.Fenster.txtBeitrag.Text = "12,5"
+                            h.Fenster.txtBeitrag.Text = "1.012,5"
                             h.Fenster.btnMitgliedSpeichern.PerformClick()
                         End Sub)
-            Assert.Equal("2|12.50|1|4000-01-01|" & Heute, TestDatenbank.Zeile("SELECT verband_id, beitrag, aktiv, austrittsdatum, eintrittsdatum FROM verbandsmitglieder WHERE name = 'Neumann'"))
+            Assert.Equal("2|1012.50|1|4000-01-01|" & Heute, TestDatenbank.Zeile("SELECT verband_id, beitrag, aktiv, austrittsdatum, eintrittsdatum FROM verbandsmitglieder WHERE name = 'Neumann'"))
         End Using
     End Sub
 
