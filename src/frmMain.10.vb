@@ -12,8 +12,8 @@ Partial Public Class frmMain
     ''' error is reported through SysInfo instead of being raised to the caller.
     ''' </summary>
     Private Sub VersicherungenEditieren(sender As Object, e As EventArgs) Handles btnVersicherungenEditieren.Click
-            ' Verbindung zur Datenbank herstellen
-            Dim dbConnection As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
+        ' Verbindung zur Datenbank herstellen
+        Dim dbConnection As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             StartLoading("Laden...")
             ' Only the insurance panel stays visible. All other views and filter panels are
