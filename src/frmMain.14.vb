@@ -334,6 +334,8 @@ Partial Public Class frmMain
                     dgView.Visible = True
                     pnlFilters.Visible = True
                 End If
+                ' Closing the page restores the default permissions.
+                ApplyPermissions(Nothing, False)
             End If
 
 

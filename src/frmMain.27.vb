@@ -16,6 +16,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub SichtprofileVerwalten(sender As Object, e As EventArgs) Handles btnSichtProfile.Click
 
+        Dim MySqlCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
 
             StartLoading("Laden...")
@@ -34,7 +35,6 @@ Partial Public Class frmMain
             lvSichtprofile.Groups.Clear()
             lvSichtprofile.Items.Clear()
 
-            Dim MySqlCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             MySqlCon.Open()
 
             ' The groups have to exist before the items are read, because each item is assigned to
@@ -90,6 +90,7 @@ Partial Public Class frmMain
             EndLoading(FehlerStatus.Laden)
 
         Catch ex As Exception
+            MySqlCon.Close()
             SysInfo.AddMessage("Es ist ein Fehler in SichtprofileVerwalten() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
 
@@ -432,11 +433,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SichtprofilLöschen(sender As Object, e As EventArgs) Handles btnSPLöschen.Click
+        Dim MySqlCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
 
             If MsgBox("Wollen Sie dieses Ansichtsprofil wirklich löschen? Dies kann nicht rückgängig gemacht werden.", MsgBoxStyle.YesNo, "Ansichtsprofil löschen") = MsgBoxResult.Yes Then
                 StartLoading("Löschen...")
-                Dim MySqlCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
                 MySqlCon.Open()
                 Dim SQLComDeleteSichtprofil As New MySqlCommand("DELETE FROM `sichtprofile` WHERE id = @id", MySqlCon)
                 SQLComDeleteSichtprofil.Parameters.AddWithValue("@id", CType(lvSichtprofile.SelectedItems(0), SichtProfil).ID)
@@ -449,6 +450,7 @@ Partial Public Class frmMain
                 EndLoading(FehlerStatus.OK)
             End If
         Catch ex As Exception
+            MySqlCon.Close()
             SysInfo.AddMessage("Es ist ein Fehler SichtprofilLöschen() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
     End Sub

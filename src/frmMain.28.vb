@@ -61,6 +61,7 @@ Partial Public Class frmMain
         If frm.ShowDialog() = DialogResult.OK Then
 
 
+            Dim DB As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
             Try
                 Dim blnSichtSaved(1) As Boolean
                 Dim intSortSaved(1) As Integer
@@ -109,7 +110,6 @@ Partial Public Class frmMain
                 EndLoading(Globales.FehlerStatus.OK)
 
                 'Erzeuge neues Item 
-                Dim DB As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
                 DB.Open()
                 ' Takes the highest id saved under this machine's name as the profile just
                 ' written, so it relies on that row being the newest for this station.
@@ -149,6 +149,8 @@ Partial Public Class frmMain
                 End If
             Catch ex As Exception
                 SysInfo.AddMessage("Es ist ein Fehler in NeuesAnsichtsprofilAnlegen() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
+            Finally
+                DB.Close()
             End Try
 
         End If

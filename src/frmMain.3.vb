@@ -24,6 +24,7 @@ Partial Public Class frmMain
 
         StartLoading("Laden...")
 
+        Dim Verbindung As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
 
             Me.bsDatensatz.RemoveFilter()
@@ -58,7 +59,6 @@ Partial Public Class frmMain
 
             Dim strGrundwertName As String = ""
 
-            Dim Verbindung As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
             Verbindung.Open()
 
             Dim liZusatzspalten As New List(Of Zusatzspalte)
@@ -751,6 +751,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
+            Verbindung.Close()
             SysInfo.AddMessage("Es ist ein Fehler in ComboHandler() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
         End Try
 

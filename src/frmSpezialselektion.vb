@@ -13,60 +13,65 @@ Public Class frmSpezialselektion
         ' ------ Verbindungsaufbau
         Dim strConnectionString As String = "Database=" + Globales.sDatenbank + ";Data Source=" + Globales.sHost + ";Port=" + Globales.sPort + ";User Id=" + Globales.sUsername + ";Password=" + Globales.sPasswort + ";Compress=true"
         Dim Verbindung As MySqlConnection = New MySqlConnection(strConnectionString)
-        Verbindung.Open()
+        Try
+            Verbindung.Open()
 
-        ' The ID is the text after the last underscore, so "verband_12" yields "12". If neither
-        ' prefix matches, both grids stay empty.
-        If Globales.strCurrentlySelected.StartsWith("verband") Then
-            ' ------- Datenbestand für die Tabelle "verbandsmitglieder" laden
-            Dim strVerbandID As String = Globales.strCurrentlySelected.Split("_"c).Last
-            Dim Kommando As New MySqlCommand("SELECT `id`, `ort`, `name` FROM `verbandsmitglieder` WHERE `verband_id` = @id ORDER BY `id` ASC", Verbindung)
-            Kommando.Parameters.AddWithValue("@id", strVerbandID)
-            Dim DataAdapter As MySqlDataAdapter = New MySqlDataAdapter(Kommando)
-            Dim DataTable As DataTable = New DataTable
-            DataAdapter.Fill(DataTable)
-            ' The grid is bound through the BindingSource so that the Filter set in Filtern
-            ' applies to it.
-            Me.bsDatenbestand.DataSource = DataTable
-            Me.dgDatenbestand.DataSource = Me.bsDatenbestand
-            Me.dgDatenbestand.Columns("id").HeaderText = "Mitgliedsnr."
-            Me.dgDatenbestand.Columns("ort").HeaderText = "Ort"
-            Me.dgDatenbestand.Columns("name").HeaderText = "Name"
+            ' The ID is the text after the last underscore, so "verband_12" yields "12". If neither
+            ' prefix matches, both grids stay empty.
+            If Globales.strCurrentlySelected.StartsWith("verband") Then
+                ' ------- Datenbestand für die Tabelle "verbandsmitglieder" laden
+                Dim strVerbandID As String = Globales.strCurrentlySelected.Split("_"c).Last
+                Dim Kommando As New MySqlCommand("SELECT `id`, `ort`, `name` FROM `verbandsmitglieder` WHERE `verband_id` = @id ORDER BY `id` ASC", Verbindung)
+                Kommando.Parameters.AddWithValue("@id", strVerbandID)
+                Dim DataAdapter As MySqlDataAdapter = New MySqlDataAdapter(Kommando)
+                Dim DataTable As DataTable = New DataTable
+                DataAdapter.Fill(DataTable)
+                ' The grid is bound through the BindingSource so that the Filter set in Filtern
+                ' applies to it.
+                Me.bsDatenbestand.DataSource = DataTable
+                Me.dgDatenbestand.DataSource = Me.bsDatenbestand
+                Me.dgDatenbestand.Columns("id").HeaderText = "Mitgliedsnr."
+                Me.dgDatenbestand.Columns("ort").HeaderText = "Ort"
+                Me.dgDatenbestand.Columns("name").HeaderText = "Name"
 
-            ' The selection columns use the same names as the source columns, because Hinzufügen
-            ' copies cells by these names.
-            dgAuswahl.Columns.Clear()
-            dgAuswahl.Columns.Add("id", "Mitgliedsnr.")
-            dgAuswahl.Columns.Add("ort", "Ort")
-            dgAuswahl.Columns.Add("name", "Name")
-        ElseIf Globales.strCurrentlySelected.StartsWith("versicherung") Then
-            ' ------- Datenbestand für die Tabelle "versicherungsnehmer" laden
-            Dim strVersicherungID As String = Globales.strCurrentlySelected.Split("_"c).Last
-            ' CONCAT joins the two columns as "Name, Vorname". MySQL returns NULL if either column
-            ' is NULL.
-            Dim Kommando As New MySqlCommand("SELECT `id`, CONCAT(`vn_name`, ', ', `vn_vorname`) AS vn_name, `vn_ort`, `verwendungszweck` FROM `versicherungsnehmer` WHERE `versicherungs_id` = @id ORDER BY `id` ASC", Verbindung)
-            Kommando.Parameters.AddWithValue("@id", strVersicherungID)
-            Dim DataAdapter As MySqlDataAdapter = New MySqlDataAdapter(Kommando)
-            Dim DataTable As DataTable = New DataTable
-            DataAdapter.Fill(DataTable)
-            Me.bsDatenbestand.DataSource = DataTable
-            Me.dgDatenbestand.DataSource = Me.bsDatenbestand
-            Me.dgDatenbestand.Columns("id").HeaderText = "Versicherungsnr."
-            Me.dgDatenbestand.Columns("vn_ort").HeaderText = "VN Ort"
-            Me.dgDatenbestand.Columns("vn_name").HeaderText = "VN Name"
-            Me.dgDatenbestand.Columns("verwendungszweck").HeaderText = "Verwendungszweck"
+                ' The selection columns use the same names as the source columns, because Hinzufügen
+                ' copies cells by these names.
+                dgAuswahl.Columns.Clear()
+                dgAuswahl.Columns.Add("id", "Mitgliedsnr.")
+                dgAuswahl.Columns.Add("ort", "Ort")
+                dgAuswahl.Columns.Add("name", "Name")
+            ElseIf Globales.strCurrentlySelected.StartsWith("versicherung") Then
+                ' ------- Datenbestand für die Tabelle "versicherungsnehmer" laden
+                Dim strVersicherungID As String = Globales.strCurrentlySelected.Split("_"c).Last
+                ' CONCAT joins the two columns as "Name, Vorname". MySQL returns NULL if either column
+                ' is NULL.
+                Dim Kommando As New MySqlCommand("SELECT `id`, CONCAT(`vn_name`, ', ', `vn_vorname`) AS vn_name, `vn_ort`, `verwendungszweck` FROM `versicherungsnehmer` WHERE `versicherungs_id` = @id ORDER BY `id` ASC", Verbindung)
+                Kommando.Parameters.AddWithValue("@id", strVersicherungID)
+                Dim DataAdapter As MySqlDataAdapter = New MySqlDataAdapter(Kommando)
+                Dim DataTable As DataTable = New DataTable
+                DataAdapter.Fill(DataTable)
+                Me.bsDatenbestand.DataSource = DataTable
+                Me.dgDatenbestand.DataSource = Me.bsDatenbestand
+                Me.dgDatenbestand.Columns("id").HeaderText = "Versicherungsnr."
+                Me.dgDatenbestand.Columns("vn_ort").HeaderText = "VN Ort"
+                Me.dgDatenbestand.Columns("vn_name").HeaderText = "VN Name"
+                Me.dgDatenbestand.Columns("verwendungszweck").HeaderText = "Verwendungszweck"
 
-            dgAuswahl.Columns.Clear()
-            dgAuswahl.Columns.Add("id", "Mitgliedsnr.")
-            dgAuswahl.Columns.Add("vn_ort", "VN Ort")
-            dgAuswahl.Columns.Add("vn_name", "VN Name")
-            dgAuswahl.Columns.Add("verwendungszweck", "Verwendungszweck")
-        End If
+                dgAuswahl.Columns.Clear()
+                dgAuswahl.Columns.Add("id", "Mitgliedsnr.")
+                dgAuswahl.Columns.Add("vn_ort", "VN Ort")
+                dgAuswahl.Columns.Add("vn_name", "VN Name")
+                dgAuswahl.Columns.Add("verwendungszweck", "Verwendungszweck")
+            End If
 
-        ' ------ Verbindungsabbau
-        Verbindung.Close()
+            ' ------ Verbindungsabbau
+            Verbindung.Close()
 
-        frmMain.EndLoading(Globales.FehlerStatus.Laden)
+            frmMain.EndLoading(Globales.FehlerStatus.Laden)
+        Catch ex As Exception
+            Verbindung.Close()
+            frmMain.SysInfo.AddMessage("Es ist ein Fehler in DatenbestandLaden() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
+        End Try
     End Sub
 
     Private Sub Hinzufügen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
@@ -88,7 +93,8 @@ Public Class frmSpezialselektion
             End If
         Next
 
-        btnOK.Enabled = True
+        ' As in Entfernen, OK needs at least one row in the selection.
+        btnOK.Enabled = Me.dgAuswahl.RowCount > 0
     End Sub
 
     Private Sub Entfernen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click

@@ -92,6 +92,9 @@ Public Class EinstellungenHilfeTests
                         End Sub)
             Assert.Null(Config("modules_KASSE2"))
             Assert.Equal("Anzahl gesamt: 1", h.Lesen(Function() h.Fenster.lblCount.Text))
+            ' Schließen über den Knopf stellt die Rechte dieser Station wieder her wie die anderen Seiten
+            h.Klicken(h.Fenster.btnModule)
+            Assert.True(h.Lesen(Function() h.Fenster.btnEinstellungen.Enabled AndAlso h.Fenster.btnNotizen.Enabled AndAlso h.Fenster.cmbSelect.Enabled))
         End Using
     End Sub
 
