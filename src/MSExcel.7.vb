@@ -142,11 +142,15 @@ Partial Public Class MSExcel
 
 #Region "Allgmeine"
 
+    ''' <summary>
+    ''' Ends the Excel instances of this session that show no window, as the ones started by the
+    ''' import and left behind after Quit; the user's Excel windows and a shown export stay open.
+    ''' </summary>
     Public Shared Sub AlleExcelProzesseKillen()
-        Dim allProcesses() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessesByName("EXCEL.EXE")
+        Dim allProcesses() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessesByName("EXCEL")
         For Each proc As System.Diagnostics.Process In allProcesses
             Try
-                proc.Kill()
+                If proc.MainWindowHandle = IntPtr.Zero AndAlso proc.SessionId = System.Diagnostics.Process.GetCurrentProcess.SessionId Then proc.Kill()
             Catch ex As Exception
             End Try
         Next
