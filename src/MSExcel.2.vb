@@ -16,6 +16,7 @@ Partial Public Class MSExcel
 
         Dim lReport As New List(Of MSExcel.FehlerReport)
         Dim xlsApp As Excel.Application = CreateObject("Excel.Application")
+        Try
         Dim xlsWBook As Excel.Workbook = xlsApp.Workbooks.Open(strPfad)
         ' Only the first worksheet is checked; any other sheets in the workbook are ignored.
         Dim xlsWsheet As Excel._Worksheet = CType(xlsWBook.Worksheets.Item(1), _Worksheet)
@@ -535,13 +536,15 @@ Partial Public Class MSExcel
             Next
         End If
 
-        ' Closing and quitting run only when every check above completes; an exception earlier
-        ' leaves this path unreached.
+        ' The workbook is closed here when every check above completes; Excel is quit in any
+        ' case, also after an exception.
         xlsWBook.Close()
+        Finally
         xlsApp.Workbooks.Close()
         xlsApp.Quit()
 
         AlleExcelProzesseKillen()
+        End Try
 
         ' Reports follow the order of the checks: column by column, then row by row, so one cell
         ' can appear more than once.

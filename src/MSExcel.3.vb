@@ -25,6 +25,7 @@ Partial Public Class MSExcel
         Dim cmbSpalte As ComboBox
         Dim bValue As Boolean
 
+        Try
         xlMappe = xlAnwendung.Workbooks.Open(strPfad)
         ' Only the first worksheet is checked, and the index is 1-based.
         XlBlatt = xlMappe.Worksheets(1)
@@ -579,13 +580,16 @@ Partial Public Class MSExcel
             Next
         End If
 
-        ' The workbook is closed before the application quits. AlleExcelProzesseKillen then runs
-        ' after Quit, matching its call before Excel was started.
+        ' The workbook is closed before the application quits; Excel is quit in any case, also
+        ' after an exception. AlleExcelProzesseKillen then runs after Quit, matching its call
+        ' before Excel was started.
         xlMappe.Close()
+        Finally
         xlAnwendung.Workbooks.Close()
         xlAnwendung.Quit()
 
         AlleExcelProzesseKillen()
+        End Try
 
         Return xlsFehler
 

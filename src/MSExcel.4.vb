@@ -20,6 +20,7 @@ Partial Public Class MSExcel
 
         'Excel mit früh-spätem Binding als Application starten
         exlAnwendung = DirectCast(CreateObject("Excel.Application", ""), Excel.Application)
+        Try
         exlMappe = exlAnwendung.Workbooks.Open(strPfad)
         exlTabelle = exlMappe.Worksheets(1)
 
@@ -111,9 +112,11 @@ Partial Public Class MSExcel
 
         Next
         exlMappe.Close()
+        Finally
         exlAnwendung.Workbooks.Close()
         exlAnwendung.Quit()
         AlleExcelProzesseKillen()
+        End Try
         Return lstFehlerliste
     End Function
 

@@ -58,35 +58,38 @@ Partial Public Class MSExcel
 
         Dim appExcel As Excel.Application = CreateObject("Excel.Application")
 
-        Dim bookExcelNeu As Excel.Workbook = appExcel.Workbooks.Open(strPfad)
-        Dim sheetNeu As Excel._Worksheet = bookExcelNeu.Worksheets.Item(1)
+        Try
+            Dim bookExcelNeu As Excel.Workbook = appExcel.Workbooks.Open(strPfad)
+            Dim sheetNeu As Excel._Worksheet = bookExcelNeu.Worksheets.Item(1)
 
-        Dim dtbNeu As New DataTable
-        ' At most 26 columns are read, and strRow is sized to the same count.
-        For i = 1 To Min(sheetNeu.UsedRange.Columns.Count, 26) Step 1
-            dtbNeu.Columns.Add(sEchtesAlphabet(i - 1))
-        Next
-
-        For i = 1 To sheetNeu.UsedRange.Rows.Count Step 1
-            Dim strRow(Min(sheetNeu.UsedRange.Columns.Count - 1, 25)) As String
-
-            For ii = 1 To Min(sheetNeu.UsedRange.Columns.Count, 26) Step 1
-                strRow(ii - 1) = sheetNeu.Range(sEchtesAlphabet(ii - 1) & i).Value
+            Dim dtbNeu As New DataTable
+            ' At most 26 columns are read, and strRow is sized to the same count.
+            For i = 1 To Min(sheetNeu.UsedRange.Columns.Count, 26) Step 1
+                dtbNeu.Columns.Add(sEchtesAlphabet(i - 1))
             Next
 
-            Dim row1 As DataRow = dtbNeu.Rows.Add(strRow)
+            For i = 1 To sheetNeu.UsedRange.Rows.Count Step 1
+                Dim strRow(Min(sheetNeu.UsedRange.Columns.Count - 1, 25)) As String
 
-            ' The check comes after the add, so up to 11 rows are loaded; a 500-row sheet yields
-            ' rows 1 to 11.
-            If i > 10 Then Exit For
-        Next
+                For ii = 1 To Min(sheetNeu.UsedRange.Columns.Count, 26) Step 1
+                    strRow(ii - 1) = sheetNeu.Range(sEchtesAlphabet(ii - 1) & i).Value
+                Next
 
-        bsDaten.DataSource = dtbNeu
+                Dim row1 As DataRow = dtbNeu.Rows.Add(strRow)
 
-        bookExcelNeu.Close()
-        appExcel.Workbooks.Close()
-        appExcel.Quit()
-        AlleExcelProzesseKillen()
+                ' The check comes after the add, so up to 11 rows are loaded; a 500-row sheet yields
+                ' rows 1 to 11.
+                If i > 10 Then Exit For
+            Next
+
+            bsDaten.DataSource = dtbNeu
+
+            bookExcelNeu.Close()
+        Finally
+            appExcel.Workbooks.Close()
+            appExcel.Quit()
+            AlleExcelProzesseKillen()
+        End Try
 
     End Sub
 
