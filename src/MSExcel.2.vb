@@ -435,7 +435,7 @@ Partial Public Class MSExcel
                 ' Tag is compared as a string. A label whose Tag is none of "Integer", "Double" or
                 ' "Boolean" gets no check, so every row of that column passes.
                 If lblTest.Tag = "Integer" Then
-                    If IsNumeric(strTestValue) = False Then
+                    If IsNumeric(strTestValue) = False OrElse CDbl(strTestValue) <> Fix(CDbl(strTestValue)) Then
                         Dim rep As New MSExcel.FehlerReport
                         rep.Fehlerbeschreibung = "Der angegebene Wert '" & strTestValue & "' ist für die Spalte '" & lblTest.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden."
                         rep.Zelle = cmbTest.SelectedItem.ToString.Split(" ").Last & CStr(i)
@@ -475,7 +475,7 @@ Partial Public Class MSExcel
                 ' The same Tag-driven rules as the first extra column apply here, read from this
                 ' column's own label.
                 If lblTest.Tag = "Integer" Then
-                    If IsNumeric(strTestValue) = False Then
+                    If IsNumeric(strTestValue) = False OrElse CDbl(strTestValue) <> Fix(CDbl(strTestValue)) Then
                         Dim rep As New MSExcel.FehlerReport
                         rep.Fehlerbeschreibung = "Der angegebene Wert '" & strTestValue & "' ist für die Spalte '" & lblTest.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden."
                         rep.Zelle = cmbTest.SelectedItem.ToString.Split(" ").Last & CStr(i)
@@ -512,7 +512,7 @@ Partial Public Class MSExcel
                 ' The same Tag-driven rules as the first extra column apply here, read from this
                 ' column's own label.
                 If lblTest.Tag = "Integer" Then
-                    If IsNumeric(strTestValue) = False Then
+                    If IsNumeric(strTestValue) = False OrElse CDbl(strTestValue) <> Fix(CDbl(strTestValue)) Then
                         Dim rep As New MSExcel.FehlerReport
                         rep.Fehlerbeschreibung = "Der angegebene Wert '" & strTestValue & "' ist für die Spalte '" & lblTest.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden."
                         rep.Zelle = cmbTest.SelectedItem.ToString.Split(" ").Last & CStr(i)

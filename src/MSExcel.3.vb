@@ -477,7 +477,7 @@ Partial Public Class MSExcel
                 ' Only the "Double" branch strips the euro sign before IsNumeric.
                 If lbl.Tag = "Integer" Then
                     'Numerisch?
-                    If Not IsNumeric(strValue) Then
+                    If Not IsNumeric(strValue) OrElse CDbl(strValue) <> Fix(CDbl(strValue)) Then
                         xlsFehler.Add(New FehlerReport With {
                                       .Fehlerbeschreibung = "Der angegebene Wert '" & strValue & "' ist für die Spalte '" & lbl.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden.",
                                       .Zelle = cmbSpalte.SelectedItem.ToString.Split(" ".ToCharArray).Last & I})
@@ -516,7 +516,7 @@ Partial Public Class MSExcel
                 ' Same Tag rules as the first custom column, using its own label.
                 If lbl.Tag = "Integer" Then
                     'Numerisch?
-                    If Not IsNumeric(strValue) Then
+                    If Not IsNumeric(strValue) OrElse CDbl(strValue) <> Fix(CDbl(strValue)) Then
                         xlsFehler.Add(New FehlerReport With {
                                       .Fehlerbeschreibung = "Der angegebene Wert '" & strValue & "' ist für die Spalte '" & lbl.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden.",
                                       .Zelle = cmbSpalte.SelectedItem.ToString.Split(" ".ToCharArray).Last & I})
@@ -555,7 +555,7 @@ Partial Public Class MSExcel
                 ' Same Tag rules as the first custom column, using its own label.
                 If lbl.Tag = "Integer" Then
                     'Numerisch?
-                    If Not IsNumeric(strValue) Then
+                    If Not IsNumeric(strValue) OrElse CDbl(strValue) <> Fix(CDbl(strValue)) Then
                         xlsFehler.Add(New FehlerReport With {
                                       .Fehlerbeschreibung = "Der angegebene Wert '" & strValue & "' ist für die Spalte '" & lbl.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden.",
                                       .Zelle = cmbSpalte.SelectedItem.ToString.Split(" ".ToCharArray).Last & I})

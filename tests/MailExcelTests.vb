@@ -378,6 +378,17 @@ Public Class MailExcelTests
         End Using
     End Sub
 
+    ''' <summary>In einer Spalte vom Typ Integer ist eine Dezimalzahl ein Fehler.</summary>
+    <Fact>
+    Public Sub PrüfungMitgliederVerlangtGanzeZahlenInGanzzahlspalte()
+        Dim datei = Mappe({"Name", "Anzahl"}, {"Lehmann", 3}, {"Koch", 1.5})
+        Using h As New Hauptfenster(daten:=Daten & "UPDATE spaltennamen SET feld_typ = 'Integer' WHERE verbandspalte = 1;")
+            ImportVorbereiten(h, datei, 0, New Dictionary(Of String, String) From {{"cmbXLSImportZusatzspalte1", "Tabellenspalte B"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenMitglieder.PerformClick())
+            Assert.Contains(h.Meldungen, Function(m) m.StartsWith("Die angegebene Tabelle enthält 1 Fehler."))
+        End Using
+    End Sub
+
 #End Region
 
 End Class
