@@ -17,6 +17,7 @@ Partial Public Class MSExcel
 
         Dim fehler As Integer = 0
         Dim lines As Integer
+        Dim liVerworfen As New List(Of Integer)
 
         Dim appExcel As Excel.Application = CreateObject("Excel.Application")
         Dim wbExcel As Excel.Workbook
@@ -61,9 +62,9 @@ Partial Public Class MSExcel
         For i = lines To sheet.UsedRange.Rows.Count
             ' This lets the form repaint and take input during a long import.
             Application.DoEvents()
-            ' Any exception inside a row drops the whole row without a message, for example a
-            ' school type or federation with no match. This works because the INSERT runs only at
-            ' the end of the block.
+            ' Any exception inside a row drops the whole row, for example a school type or
+            ' federation with no match; the dropped rows are named in a system message after the
+            ' import. This works because the INSERT runs only at the end of the block.
             Try
                 ' Named parameters bind by name, so their numbering does not follow column order.
                 ' ?val18 fills verband_id, ?val21 aktiv, ?val20 austrittsdatum, ?val19 beitrag and
@@ -82,12 +83,12 @@ Partial Public Class MSExcel
                 Dim name As String = TryCatchEmptyString(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value)
                 If name.ToString.Length = 0 Then
                     fehler = fehler + 1
-                    ' fehler is never reset, so it counts blank names over the whole sheet, not
-                    ' only in a sequence. The 21st blank name ends the import even if filled rows
-                    ' follow it.
+                    ' fehler counts blank names in a sequence; a filled name resets it. The 21st
+                    ' blank name in a row ends the import.
                     If fehler > 20 Then Exit For
                     Continue For
                 Else
+                    fehler = 0
                     cmd.Parameters.AddWithValue("?val02", name)
                 End If
 
@@ -370,12 +371,13 @@ Partial Public Class MSExcel
                 If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                     ' The match is a case-insensitive substring test with Like, and the first
                     ' federation in read order wins: a cell "nord" picks the first name containing
-                    ' "nord". A blank cell gives the pattern "**", which matches any name.
+                    ' "nord". A blank cell matches no federation.
                     ' Characters such as *, ?, # or [ in the cell act as Like wildcards. No match
                     ' makes First throw, and the row is skipped.
                     Dim lngVerband As Integer = (From t In VerbandList
                                             Where LCase(t.Bezeichnung) Like _
-                                            "*" & LCase(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value) & "*"
+                                            "*" & LCase(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value) & "*" _
+                                            AndAlso CStr(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value) <> ""
                                             ).Select(Function(c) c.ID).First
                     cmd.Parameters.AddWithValue("?val18", lngVerband)
                 Else
@@ -593,12 +595,11 @@ Partial Public Class MSExcel
                 cmd.ExecuteNonQuery()
 
             Catch ex As Exception
-
+                liVerworfen.Add(i)
             End Try
 
         Next
-        ' Errors while closing Excel are swallowed, so the import ends without a message either
-        ' way.
+        ' Errors while closing Excel are swallowed and give no message.
         Try
             wbExcel.Close()
             appExcel.Workbooks.Close()
@@ -607,6 +608,7 @@ Partial Public Class MSExcel
         Catch ex As Exception
 
         End Try
+        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
     End Sub
 
 End Class

@@ -17,10 +17,11 @@ Partial Public Class MSExcel
     ''' <remarks></remarks>
     Public Shared Sub TabelleStarteImportierenVersicherungen(ByVal strPfad As String, ByRef ctlList As System.Windows.Forms.Control.ControlCollection, ByRef con As MySqlConnection)
         ' Reads sheet rows from the start row in txtLineOffset2 to the end of the used range. Each
-        ' row becomes one versicherungsnehmer record, and rows that fail are skipped without
-        ' notice.
+        ' row becomes one versicherungsnehmer record, and rows that fail are skipped and named in
+        ' a system message at the end.
         Dim tbl As Excel._Worksheet
         Dim cmb As ComboBox
+        Dim liVerworfen As New List(Of Integer)
         AlleExcelProzesseKillen()
 
 
@@ -81,8 +82,9 @@ Partial Public Class MSExcel
             ' matter. The names do not follow the column order: ?val21 feeds aktiv, ?val31
             ' zusatzbeitrag, ?val32 vn_vorname, ?val33 vn_anrede, and ?val51 to ?val54 go to
             ' kommentar and the three zusatzspalten. Any exception in this block drops only the
-            ' current row, with no message, and the loop continues. This includes a control name
-            ' that Find cannot locate, because First then throws on every row.
+            ' current row, which is noted for the message at the end, and the loop continues.
+            ' This includes a control name that Find cannot locate, because First then throws on
+            ' every row.
             Try
                 'Den Importvorgang starten (Datenbank-Add)
                 cmd = New MySqlCommand("INSERT INTO `versicherungsnehmer` (`id`, `verwendungszweck`, `grundwert`, `abschlussdatum`, `mitglied_id`, `versicherungs_id`, `last_sync`, `aktiv`, `vn_name`, `vn_strasse`, `vn_plz`, `vn_ort`, `vn_telefon`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `verwaltungsgebuehr`, `sonderbeitrag_nutzen`, `sonderbeitrag_wert`, `vn_email`, `enddatum`, `zusatzbeitrag`, `vn_vorname`, `vn_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`) VALUES (?val01, ?val02, ?val03, ?val04, ?val05, ?val06, NOW(), ?val21, ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, ?val18, ?val19, ?val20, ?val31, ?val32, ?val33, ?val51, ?val52, ?val53, ?val54)", con)
@@ -214,7 +216,7 @@ Partial Public Class MSExcel
                 cmb = ctlList.Find("cmbXLSImportVersicherungsnehmerAnrede", False).First
                 If cmb.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                     Dim iAnrede As Integer
-                    Dim strAnrede As String = TryCatchEmptyString(tbl.Range(cmb.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value.ToString)
+                    Dim strAnrede As String = TryCatchEmptyString(tbl.Range(cmb.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value)
                     ' Only these exact words are recognised; any other text, including a different
                     ' case, stores 0.
                     Select Case strAnrede
@@ -670,7 +672,7 @@ Partial Public Class MSExcel
                 'Datensatz in Datenbank einfügen
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-
+                liVerworfen.Add(i)
             End Try
         Next
 
@@ -684,6 +686,7 @@ Partial Public Class MSExcel
             AlleExcelProzesseKillen()
         Catch
         End Try
+        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
     End Sub
 
 End Class

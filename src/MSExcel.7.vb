@@ -46,7 +46,7 @@ Partial Public Class MSExcel
 
     ''' <summary>
     ''' Imports rows of the first worksheet into `mailingliste`, one insert per row. An exception in
-    ''' any row drops that row and the loop continues, so no failure is reported to the caller.
+    ''' any row drops that row and the loop continues; the dropped rows are named in a system message.
     ''' </summary>
     Public Shared Sub TabelleStarteImportierenEmail(ByVal strPfad As String, ByRef ctlList As System.Windows.Forms.Control.ControlCollection, ByRef con As MySqlConnection)
         AlleExcelProzesseKillen()
@@ -58,6 +58,7 @@ Partial Public Class MSExcel
         ' The start row is 1-based and inclusive. A non-numeric value throws here, before Excel is
         ' closed.
         Dim intStart As Integer = CInt(ctlList.Find("txtLineOffset3", False).First.Text)
+        Dim liVerworfen As New List(Of Integer)
 
         ' Sparten are loaded once so each row's lookup runs in memory instead of querying the
         ' database again.
@@ -91,7 +92,7 @@ Partial Public Class MSExcel
                 comStart = CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox)
                 ' The last space-separated word of the combo text is the column letter. With
                 ' column "C" and row 5, the cell read is "C5".
-                command.Parameters.AddWithValue("?val02", TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value.ToString))
+                command.Parameters.AddWithValue("?val02", TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value))
 
                 ' Parameters are bound by name, so adding ?val04 before ?val03 does not change the
                 ' SQL.
@@ -99,7 +100,7 @@ Partial Public Class MSExcel
                 ' A "Tabellenspalte" choice reads the value per row from that column. Any other
                 ' choice is itself the Sparte name used for every row.
                 If comStart.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
-                    Dim campusID = From item In listSparten Where item.Bezeichnung = TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value.ToString) Select item.ID
+                    Dim campusID = From item In listSparten Where item.Bezeichnung = TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value) Select item.ID
                     ' The match is exact and case-sensitive. If no Sparte matches, First throws
                     ' and the Catch skips the row.
                     Dim intCampusID As Integer = campusID.First
@@ -112,17 +113,17 @@ Partial Public Class MSExcel
 
                 comStart = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)
                 If comStart.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
-                    command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value.ToString)))
+                    command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value)))
                 Else
                     command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(comStart.SelectedItem.ToString))
                 End If
 
-                ' A failed insert, such as a duplicate, is swallowed and the next row is still
-                ' tried.
+                ' A failed insert, such as a duplicate, drops only this row and the next row is
+                ' still tried.
                 command.ExecuteNonQuery()
 
             Catch excpt As Exception
-
+                liVerworfen.Add(x)
             End Try
         Next
 
@@ -135,6 +136,7 @@ Partial Public Class MSExcel
             AlleExcelProzesseKillen()
         Catch
         End Try
+        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
 
     End Sub
 

@@ -389,6 +389,45 @@ Public Class MailExcelTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Zeilen, die der Import nicht schreiben kann, nennt eine Systemmeldung. Eine Verbandszelle mit
+    ''' leerem Text (hier nach der Prüfung so gespeichert) ordnet das Mitglied keinem Verband zu.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportMitgliederMeldetNichtImportierteZeilen()
+        Dim datei = Mappe({"Name", "Verband"}, {"Lehmann", "Schachclub"}, {"Koch", "Schachclub"})
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 0, New Dictionary(Of String, String) From {{"cmbXLSImportVerband", "Tabellenspalte B"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenMitglieder.PerformClick())
+            File.Copy(Mappe({"Name", "Verband"}, {"Lehmann", "Schachclub"}, {"Koch", ""}), datei, True)
+            h.Ausführen(Sub() h.Fenster.btnStartImportMitglieder.PerformClick())
+
+            Assert.Equal({"Lehmann|2"}, TestDatenbank.Zeilen("SELECT name, verband_id FROM verbandsmitglieder WHERE id > 10000003"))
+            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("enthält 1 Zeile(n), die nicht importiert werden konnte(n): 3"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Eine leere Anrede importiert der Beitragsnehmer-Import als keine Anrede; eine Zeile mit einem
+    ''' Versicherungsnamen in anderer Schreibweise schreibt er nicht und meldet sie.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportBeitragsnehmerMitLeererAnredeMeldetNichtImportierteZeilen()
+        Dim datei = Mappe({"Mitglied", "Zweck", "Pferde", "Anrede", "Typ"},
+                          {10000003, "Pferde Weber", 3, Nothing, "Pferdeversicherung"}, {10000001, "Pony Müller", 1, "Frau", "pferdeversicherung"})
+        Using h As New Hauptfenster(daten:=Daten)
+            ImportVorbereiten(h, datei, 1, New Dictionary(Of String, String) From {
+                {"cmbXLSImportMitgliedsnummer", "Tabellenspalte A"}, {"cmbXLSImportVerwendungszweck", "Tabellenspalte B"}, {"cmbXLSImportGrundwert", "Tabellenspalte C"},
+                {"cmbXLSImportVersicherungsnehmerAnrede", "Tabellenspalte D"}, {"cmbXLSImportVersicherungstyp", "Tabellenspalte E"}, {"cmbXLSImportSonderbeitrag", "Nein"}})
+            h.Ausführen(Sub() h.Fenster.btnTabellePrüfenVersicherungen.PerformClick())
+            Assert.Contains(h.Meldungen, Function(m) m.Contains("keine Fehler"))
+            h.Ausführen(Sub() h.Fenster.btnStartImportVersicherungen.PerformClick())
+
+            Assert.Equal({"10000003|Pferde Weber|0"}, TestDatenbank.Zeilen("SELECT mitglied_id, verwendungszweck, vn_anrede FROM versicherungsnehmer WHERE id > 2"))
+            Assert.Contains(h.Systemmeldungen(), Function(m) m.Contains("enthält 1 Zeile(n), die nicht importiert werden konnte(n): 3"))
+        End Using
+    End Sub
+
 #End Region
 
 End Class
