@@ -143,6 +143,7 @@ Partial Public Class frmMain
             ' One connection serves every query below. Connector/NET allows only one open reader
             ' per connection, so each reader must be closed before the next ExecuteReader.
             Verbindung = New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true") 'sqlverbindung
+            Try
             Verbindung.Open()
             Befehl = New MySqlCommand("SELECT name FROM verbaende", Verbindung)
             'Verbände hinzufügen
@@ -369,6 +370,10 @@ Partial Public Class frmMain
             Me.btnStartImportVersicherungen.Enabled = False
             Me.btnStartImportEmail.Enabled = False
             EndLoading(Globales.FehlerStatus.OK)
+            Catch ex As Exception
+                Verbindung.Close()
+                SysInfo.AddMessage("Es ist ein Fehler in XLSVorschauLaden() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
+            End Try
         End If
     End Sub
 
