@@ -16,6 +16,7 @@ Partial Public Class MSExcel
 
         Dim lReport As New List(Of MSExcel.FehlerReport)
         Dim xlsApp As Excel.Application = CreateObject("Excel.Application")
+        Try
         Dim xlsWBook As Excel.Workbook = xlsApp.Workbooks.Open(strPfad)
         ' Only the first worksheet is checked; any other sheets in the workbook are ignored.
         Dim xlsWsheet As Excel._Worksheet = CType(xlsWBook.Worksheets.Item(1), _Worksheet)
@@ -434,7 +435,7 @@ Partial Public Class MSExcel
                 ' Tag is compared as a string. A label whose Tag is none of "Integer", "Double" or
                 ' "Boolean" gets no check, so every row of that column passes.
                 If lblTest.Tag = "Integer" Then
-                    If IsNumeric(strTestValue) = False Then
+                    If IsNumeric(strTestValue) = False OrElse CDbl(strTestValue) <> Fix(CDbl(strTestValue)) Then
                         Dim rep As New MSExcel.FehlerReport
                         rep.Fehlerbeschreibung = "Der angegebene Wert '" & strTestValue & "' ist für die Spalte '" & lblTest.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden."
                         rep.Zelle = cmbTest.SelectedItem.ToString.Split(" ").Last & CStr(i)
@@ -474,7 +475,7 @@ Partial Public Class MSExcel
                 ' The same Tag-driven rules as the first extra column apply here, read from this
                 ' column's own label.
                 If lblTest.Tag = "Integer" Then
-                    If IsNumeric(strTestValue) = False Then
+                    If IsNumeric(strTestValue) = False OrElse CDbl(strTestValue) <> Fix(CDbl(strTestValue)) Then
                         Dim rep As New MSExcel.FehlerReport
                         rep.Fehlerbeschreibung = "Der angegebene Wert '" & strTestValue & "' ist für die Spalte '" & lblTest.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden."
                         rep.Zelle = cmbTest.SelectedItem.ToString.Split(" ").Last & CStr(i)
@@ -511,7 +512,7 @@ Partial Public Class MSExcel
                 ' The same Tag-driven rules as the first extra column apply here, read from this
                 ' column's own label.
                 If lblTest.Tag = "Integer" Then
-                    If IsNumeric(strTestValue) = False Then
+                    If IsNumeric(strTestValue) = False OrElse CDbl(strTestValue) <> Fix(CDbl(strTestValue)) Then
                         Dim rep As New MSExcel.FehlerReport
                         rep.Fehlerbeschreibung = "Der angegebene Wert '" & strTestValue & "' ist für die Spalte '" & lblTest.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden."
                         rep.Zelle = cmbTest.SelectedItem.ToString.Split(" ").Last & CStr(i)
@@ -535,13 +536,15 @@ Partial Public Class MSExcel
             Next
         End If
 
-        ' Closing and quitting run only when every check above completes; an exception earlier
-        ' leaves this path unreached.
+        ' The workbook is closed here when every check above completes; Excel is quit in any
+        ' case, also after an exception.
         xlsWBook.Close()
+        Finally
         xlsApp.Workbooks.Close()
         xlsApp.Quit()
 
         AlleExcelProzesseKillen()
+        End Try
 
         ' Reports follow the order of the checks: column by column, then row by row, so one cell
         ' can appear more than once.

@@ -25,6 +25,7 @@ Partial Public Class MSExcel
         Dim cmbSpalte As ComboBox
         Dim bValue As Boolean
 
+        Try
         xlMappe = xlAnwendung.Workbooks.Open(strPfad)
         ' Only the first worksheet is checked, and the index is 1-based.
         XlBlatt = xlMappe.Worksheets(1)
@@ -476,7 +477,7 @@ Partial Public Class MSExcel
                 ' Only the "Double" branch strips the euro sign before IsNumeric.
                 If lbl.Tag = "Integer" Then
                     'Numerisch?
-                    If Not IsNumeric(strValue) Then
+                    If Not IsNumeric(strValue) OrElse CDbl(strValue) <> Fix(CDbl(strValue)) Then
                         xlsFehler.Add(New FehlerReport With {
                                       .Fehlerbeschreibung = "Der angegebene Wert '" & strValue & "' ist für die Spalte '" & lbl.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden.",
                                       .Zelle = cmbSpalte.SelectedItem.ToString.Split(" ".ToCharArray).Last & I})
@@ -515,7 +516,7 @@ Partial Public Class MSExcel
                 ' Same Tag rules as the first custom column, using its own label.
                 If lbl.Tag = "Integer" Then
                     'Numerisch?
-                    If Not IsNumeric(strValue) Then
+                    If Not IsNumeric(strValue) OrElse CDbl(strValue) <> Fix(CDbl(strValue)) Then
                         xlsFehler.Add(New FehlerReport With {
                                       .Fehlerbeschreibung = "Der angegebene Wert '" & strValue & "' ist für die Spalte '" & lbl.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden.",
                                       .Zelle = cmbSpalte.SelectedItem.ToString.Split(" ".ToCharArray).Last & I})
@@ -554,7 +555,7 @@ Partial Public Class MSExcel
                 ' Same Tag rules as the first custom column, using its own label.
                 If lbl.Tag = "Integer" Then
                     'Numerisch?
-                    If Not IsNumeric(strValue) Then
+                    If Not IsNumeric(strValue) OrElse CDbl(strValue) <> Fix(CDbl(strValue)) Then
                         xlsFehler.Add(New FehlerReport With {
                                       .Fehlerbeschreibung = "Der angegebene Wert '" & strValue & "' ist für die Spalte '" & lbl.Text & "' ungueltig. In dieser Spalte duerfen nur ganze Zahlen verwendet werden.",
                                       .Zelle = cmbSpalte.SelectedItem.ToString.Split(" ".ToCharArray).Last & I})
@@ -579,13 +580,16 @@ Partial Public Class MSExcel
             Next
         End If
 
-        ' The workbook is closed before the application quits. AlleExcelProzesseKillen then runs
-        ' after Quit, matching its call before Excel was started.
+        ' The workbook is closed before the application quits; Excel is quit in any case, also
+        ' after an exception. AlleExcelProzesseKillen then runs after Quit, matching its call
+        ' before Excel was started.
         xlMappe.Close()
+        Finally
         xlAnwendung.Workbooks.Close()
         xlAnwendung.Quit()
 
         AlleExcelProzesseKillen()
+        End Try
 
         Return xlsFehler
 
