@@ -144,232 +144,232 @@ Partial Public Class frmMain
             ' per connection, so each reader must be closed before the next ExecuteReader.
             Verbindung = New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true") 'sqlverbindung
             Try
-            Verbindung.Open()
-            Befehl = New MySqlCommand("SELECT name FROM verbaende", Verbindung)
-            'Verbände hinzufügen
-            Leser = Befehl.ExecuteReader
-            While Leser.Read
-                cmbXLSImportVerband.Items.Add(Leser.Item("name"))
-            End While
-            Leser.Close()
-            ' The DISTINCT and CAST make each fee appear once with two decimals. The value is
-            ' joined to "€" using the current culture, so 12.5 shows as "12,50€" on a German
-            ' system.
-            Befehl.CommandText = "SELECT DISTINCT CAST(jahresbeitrag AS decimal(10,2)) AS jahresbeitrag FROM verbaende ORDER BY jahresbeitrag ASC"
-            Leser = Befehl.ExecuteReader
-            ' "0,00€" goes in before the database values so that zero is the preselected fee. The
-            ' Zusatzbeitrag box gets only this fixed value plus the sheet columns.
-            cmbXLSImportZusatzbeitrag.Items.Add("0,00€")
-            cmbXLSImportBeitrag.Items.Add("0,00€")
-            While Leser.Read
-                cmbXLSImportBeitrag.Items.Add(Leser.Item("jahresbeitrag") & "€")
-            End While
-            Leser.Close()
-            'Sparten hinzufügen
-            Befehl.CommandText = "SELECT bezeichnung FROM sparten ORDER BY bezeichnung ASC"
-            Leser = Befehl.ExecuteReader
-            While Leser.Read
-                cmbXLSImportSparte.Items.Add(Leser.Item("bezeichnung"))
-                cmbXLSImportMSparte.Items.Add(Leser.Item("bezeichnung"))
-            End While
-            Leser.Close()
-            Befehl.CommandText = "SELECT name FROM versicherungen ORDER BY name ASC"
-            'Versicherungen hinzufügen
-            Leser = Befehl.ExecuteReader
-            While Leser.Read
-                cmbXLSImportVersicherungstyp.Items.Add(Leser.Item("name"))
-            End While
-            Leser.Close()
-            Befehl.CommandText = "SELECT DISTINCT CAST(verwaltungsgebuehr AS decimal(10,2)) AS verwaltungsgebuehr FROM versicherungen ORDER BY name ASC"
-            Leser = Befehl.ExecuteReader
-            ' As with the fees above, "0,00€" is the first entry and so the default for both
-            ' boxes.
-            cmbXLSImportVZusatzbeitrag.Items.Add("0,00€")
-            cmbXLSImportVerwaltungsgebühr.Items.Add("0,00€")
-            While Leser.Read
-                cmbXLSImportVerwaltungsgebühr.Items.Add(Leser.Item("verwaltungsgebuehr") & "€")
-            End While
-            Leser.Close()
-            'alle Mitgliedsnummern abfragen
-            Befehl.CommandText = "SELECT id, old_id FROM verbandsmitglieder"
-            Leser = Befehl.ExecuteReader
-            While Leser.Read
-                lstMitgliedsnummern.Items.Add(Leser.Item("id"))
-                ' An old_id of "0" means the member has no old number, so it is left out of the
-                ' old number list.
-                If Not CStr(Leser.Item("old_id")) = "0" Then
-                    lstMitgliedsnummernAlt.Items.Add(Leser.Item("old_id"))
-                End If
-            End While
-            Leser.Close()
+                Verbindung.Open()
+                Befehl = New MySqlCommand("SELECT name FROM verbaende", Verbindung)
+                'Verbände hinzufügen
+                Leser = Befehl.ExecuteReader
+                While Leser.Read
+                    cmbXLSImportVerband.Items.Add(Leser.Item("name"))
+                End While
+                Leser.Close()
+                ' The DISTINCT and CAST make each fee appear once with two decimals. The value is
+                ' joined to "€" using the current culture, so 12.5 shows as "12,50€" on a German
+                ' system.
+                Befehl.CommandText = "SELECT DISTINCT CAST(jahresbeitrag AS decimal(10,2)) AS jahresbeitrag FROM verbaende ORDER BY jahresbeitrag ASC"
+                Leser = Befehl.ExecuteReader
+                ' "0,00€" goes in before the database values so that zero is the preselected fee. The
+                ' Zusatzbeitrag box gets only this fixed value plus the sheet columns.
+                cmbXLSImportZusatzbeitrag.Items.Add("0,00€")
+                cmbXLSImportBeitrag.Items.Add("0,00€")
+                While Leser.Read
+                    cmbXLSImportBeitrag.Items.Add(Leser.Item("jahresbeitrag") & "€")
+                End While
+                Leser.Close()
+                'Sparten hinzufügen
+                Befehl.CommandText = "SELECT bezeichnung FROM sparten ORDER BY bezeichnung ASC"
+                Leser = Befehl.ExecuteReader
+                While Leser.Read
+                    cmbXLSImportSparte.Items.Add(Leser.Item("bezeichnung"))
+                    cmbXLSImportMSparte.Items.Add(Leser.Item("bezeichnung"))
+                End While
+                Leser.Close()
+                Befehl.CommandText = "SELECT name FROM versicherungen ORDER BY name ASC"
+                'Versicherungen hinzufügen
+                Leser = Befehl.ExecuteReader
+                While Leser.Read
+                    cmbXLSImportVersicherungstyp.Items.Add(Leser.Item("name"))
+                End While
+                Leser.Close()
+                Befehl.CommandText = "SELECT DISTINCT CAST(verwaltungsgebuehr AS decimal(10,2)) AS verwaltungsgebuehr FROM versicherungen ORDER BY name ASC"
+                Leser = Befehl.ExecuteReader
+                ' As with the fees above, "0,00€" is the first entry and so the default for both
+                ' boxes.
+                cmbXLSImportVZusatzbeitrag.Items.Add("0,00€")
+                cmbXLSImportVerwaltungsgebühr.Items.Add("0,00€")
+                While Leser.Read
+                    cmbXLSImportVerwaltungsgebühr.Items.Add(Leser.Item("verwaltungsgebuehr") & "€")
+                End While
+                Leser.Close()
+                'alle Mitgliedsnummern abfragen
+                Befehl.CommandText = "SELECT id, old_id FROM verbandsmitglieder"
+                Leser = Befehl.ExecuteReader
+                While Leser.Read
+                    lstMitgliedsnummern.Items.Add(Leser.Item("id"))
+                    ' An old_id of "0" means the member has no old number, so it is left out of the
+                    ' old number list.
+                    If Not CStr(Leser.Item("old_id")) = "0" Then
+                        lstMitgliedsnummernAlt.Items.Add(Leser.Item("old_id"))
+                    End If
+                End While
+                Leser.Close()
 
-            Verbindung.Close()
+                Verbindung.Close()
 
-            'Standardeinstellungen treffen
-            cmbXLSImportVBeitrag.Items.Add("<automatisch>")
+                'Standardeinstellungen treffen
+                cmbXLSImportVBeitrag.Items.Add("<automatisch>")
 
-            'Vorauswahlen abhängig vom Typ hinzufügen:
-            'Boolean: Ja/Nein
-            'Double: Abfrage nach Spalte mit € in 0,00€ Format
-            'Integer: Abfrage nach Spalte mit 0 Vorauswahl
+                'Vorauswahlen abhängig vom Typ hinzufügen:
+                'Boolean: Ja/Nein
+                'Double: Abfrage nach Spalte mit € in 0,00€ Format
+                'Integer: Abfrage nach Spalte mit 0 Vorauswahl
 
-            'Mitglieder
-            'Aktiv
-            cmbXLSImportAktiv.Items.Add("Ja")
-            cmbXLSImportAktiv.Items.Add("Nein")
-            'Verbandsmitglieder
-            'Aktiv
-            cmbXLSImportVAktiv.Items.Add("Ja")
-            cmbXLSImportVAktiv.Items.Add("Nein")
-            'Sonderbeitrag
-            cmbXLSImportSonderbeitrag.Items.Add("Ja")
-            cmbXLSImportSonderbeitrag.Items.Add("Nein")
-            'Zusatzspalte 1-3 Mitglieder
-            If lblXLSImportZusatzspalte1.Tag = "Boolean" Then
-                cmbXLSImportZusatzspalte1.Items.Add("Ja")
-                cmbXLSImportZusatzspalte1.Items.Add("Nein")
-            ElseIf lblXLSImportZusatzspalte1.Tag = "Double" Then
-                cmbXLSImportZusatzspalte1.Items.Add("0,00€")
-            ElseIf lblXLSImportZusatzspalte1.Tag = "Integer" Then
-                cmbXLSImportZusatzspalte1.Items.Add("0")
-            Else
-                cmbXLSImportZusatzspalte1.Items.Add("<nicht importieren>")
-            End If
-            If lblXLSImportZusatzspalte2.Tag = "Boolean" Then
-                cmbXLSImportZusatzspalte2.Items.Add("Ja")
-                cmbXLSImportZusatzspalte2.Items.Add("Nein")
-            ElseIf lblXLSImportZusatzspalte2.Tag = "Double" Then
-                cmbXLSImportZusatzspalte2.Items.Add("0,00€")
-            ElseIf lblXLSImportZusatzspalte2.Tag = "Integer" Then
-                cmbXLSImportZusatzspalte2.Items.Add("0")
-            Else
-                cmbXLSImportZusatzspalte2.Items.Add("<nicht importieren>")
-            End If
-            If lblXLSImportZusatzspalte3.Tag = "Boolean" Then
-                cmbXLSImportZusatzspalte3.Items.Add("Ja")
-                cmbXLSImportZusatzspalte3.Items.Add("Nein")
-            ElseIf lblXLSImportZusatzspalte3.Tag = "Double" Then
-                cmbXLSImportZusatzspalte3.Items.Add("0,00€")
-            ElseIf lblXLSImportZusatzspalte3.Tag = "Integer" Then
-                cmbXLSImportZusatzspalte3.Items.Add("0")
-            Else
-                cmbXLSImportZusatzspalte3.Items.Add("<nicht importieren>")
-            End If
-            'Zusatzspalte 1-3 Verbandsmitglieder
-            If lblXLSImportVZusatzspalte1.Tag = "Boolean" Then
-                cmbXLSImportVZusatzspalte1.Items.Add("Ja")
-                cmbXLSImportVZusatzspalte1.Items.Add("Nein")
-            ElseIf lblXLSImportVZusatzspalte1.Tag = "Double" Then
-                cmbXLSImportVZusatzspalte1.Items.Add("0,00€")
-            ElseIf lblXLSImportVZusatzspalte1.Tag = "Integer" Then
-                cmbXLSImportVZusatzspalte1.Items.Add("0")
-            Else
-                cmbXLSImportVZusatzspalte1.Items.Add("<nicht importieren>")
-            End If
-            If lblXLSImportVZusatzspalte2.Tag = "Boolean" Then
-                cmbXLSImportVZusatzspalte2.Items.Add("Ja")
-                cmbXLSImportVZusatzspalte2.Items.Add("Nein")
-            ElseIf lblXLSImportVZusatzspalte2.Tag = "Double" Then
-                cmbXLSImportVZusatzspalte2.Items.Add("0,00€")
-            ElseIf lblXLSImportVZusatzspalte2.Tag = "Integer" Then
-                cmbXLSImportVZusatzspalte2.Items.Add("0")
-            Else
-                cmbXLSImportVZusatzspalte2.Items.Add("<nicht importieren>")
-            End If
-            If lblXLSImportVZusatzspalte3.Tag = "Boolean" Then
-                cmbXLSImportVZusatzspalte3.Items.Add("Ja")
-                cmbXLSImportVZusatzspalte3.Items.Add("Nein")
-            ElseIf lblXLSImportVZusatzspalte3.Tag = "Double" Then
-                cmbXLSImportVZusatzspalte3.Items.Add("0,00€")
-            ElseIf lblXLSImportVZusatzspalte3.Tag = "Integer" Then
-                cmbXLSImportVZusatzspalte3.Items.Add("0")
-            Else
-                cmbXLSImportVZusatzspalte3.Items.Add("<nicht importieren>")
-            End If
-            'Spaltennamen der Tabelle zur Vorauswahl hinzufügen
-            For Each col As DataGridViewColumn In Me.dgXLSvorschau.Columns
-                cmbXLSImportName.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportSparte.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportBundesland.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportStraße.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportPLZ.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportOrt.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportTelefon.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportTelefax.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportEmail.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAnsprechpartner.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAnsprechpartnerVorname.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAnsprechpartnerAnrede.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportEintrittsdatum.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAustrittsdatum.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportBank.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportKonto.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportKontoinhaber.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportBLZ.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVerband.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportBeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportZusatzbeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAktiv.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAlteNr.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVerwendungszweck.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportGrundwert.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportSonderbeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVBeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVZusatzbeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVerwaltungsgebühr.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVersicherungsnehmer.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVersicherungsnehmerVorname.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVersicherungsnehmerAnrede.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNStraße.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNPLZ.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNOrt.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNTelefon.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNEmail.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNBLZ.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNBank.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNKonto.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVNKontoinhaber.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportAbschlussdatum.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportEnddatum.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportMitgliedsnummer.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVAktiv.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVersicherungstyp.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportMAdresse.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportMBundesland.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportMSparte.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportKommentar.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportZusatzspalte1.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportZusatzspalte2.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportZusatzspalte3.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVKommentar.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVZusatzspalte1.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVZusatzspalte2.Items.Add("Tabellenspalte " & col.HeaderText)
-                cmbXLSImportVZusatzspalte3.Items.Add("Tabellenspalte " & col.HeaderText)
-            Next
-            'Vorauswahl treffen
-            For Each cmb As Control In Me.gbImportMitglieder.Controls
-                If cmb.Name.StartsWith("cmb") Then
-                    ' Changing the selection raises SelectedIndexChanged, which can run the
-                    ' handlers that disable the import button.
-                    DirectCast(cmb, ComboBox).SelectedIndex = 0
+                'Mitglieder
+                'Aktiv
+                cmbXLSImportAktiv.Items.Add("Ja")
+                cmbXLSImportAktiv.Items.Add("Nein")
+                'Verbandsmitglieder
+                'Aktiv
+                cmbXLSImportVAktiv.Items.Add("Ja")
+                cmbXLSImportVAktiv.Items.Add("Nein")
+                'Sonderbeitrag
+                cmbXLSImportSonderbeitrag.Items.Add("Ja")
+                cmbXLSImportSonderbeitrag.Items.Add("Nein")
+                'Zusatzspalte 1-3 Mitglieder
+                If lblXLSImportZusatzspalte1.Tag = "Boolean" Then
+                    cmbXLSImportZusatzspalte1.Items.Add("Ja")
+                    cmbXLSImportZusatzspalte1.Items.Add("Nein")
+                ElseIf lblXLSImportZusatzspalte1.Tag = "Double" Then
+                    cmbXLSImportZusatzspalte1.Items.Add("0,00€")
+                ElseIf lblXLSImportZusatzspalte1.Tag = "Integer" Then
+                    cmbXLSImportZusatzspalte1.Items.Add("0")
+                Else
+                    cmbXLSImportZusatzspalte1.Items.Add("<nicht importieren>")
                 End If
-            Next
-            For Each cmb As Control In Me.gbImportVersicherungen.Controls
-                If cmb.Name.StartsWith("cmb") Then
-                    DirectCast(cmb, ComboBox).SelectedIndex = 0
+                If lblXLSImportZusatzspalte2.Tag = "Boolean" Then
+                    cmbXLSImportZusatzspalte2.Items.Add("Ja")
+                    cmbXLSImportZusatzspalte2.Items.Add("Nein")
+                ElseIf lblXLSImportZusatzspalte2.Tag = "Double" Then
+                    cmbXLSImportZusatzspalte2.Items.Add("0,00€")
+                ElseIf lblXLSImportZusatzspalte2.Tag = "Integer" Then
+                    cmbXLSImportZusatzspalte2.Items.Add("0")
+                Else
+                    cmbXLSImportZusatzspalte2.Items.Add("<nicht importieren>")
                 End If
-            Next
-            For Each cmb As Control In Me.gbImportEmail.Controls
-                If cmb.Name.StartsWith("cmb") Then
-                    DirectCast(cmb, ComboBox).SelectedIndex = 0
+                If lblXLSImportZusatzspalte3.Tag = "Boolean" Then
+                    cmbXLSImportZusatzspalte3.Items.Add("Ja")
+                    cmbXLSImportZusatzspalte3.Items.Add("Nein")
+                ElseIf lblXLSImportZusatzspalte3.Tag = "Double" Then
+                    cmbXLSImportZusatzspalte3.Items.Add("0,00€")
+                ElseIf lblXLSImportZusatzspalte3.Tag = "Integer" Then
+                    cmbXLSImportZusatzspalte3.Items.Add("0")
+                Else
+                    cmbXLSImportZusatzspalte3.Items.Add("<nicht importieren>")
                 End If
-            Next
-            ' The import buttons are disabled after the preselection, so a freshly loaded sheet
-            ' always needs a new check first.
-            Me.btnStartImportMitglieder.Enabled = False
-            Me.btnStartImportVersicherungen.Enabled = False
-            Me.btnStartImportEmail.Enabled = False
-            EndLoading(Globales.FehlerStatus.OK)
+                'Zusatzspalte 1-3 Verbandsmitglieder
+                If lblXLSImportVZusatzspalte1.Tag = "Boolean" Then
+                    cmbXLSImportVZusatzspalte1.Items.Add("Ja")
+                    cmbXLSImportVZusatzspalte1.Items.Add("Nein")
+                ElseIf lblXLSImportVZusatzspalte1.Tag = "Double" Then
+                    cmbXLSImportVZusatzspalte1.Items.Add("0,00€")
+                ElseIf lblXLSImportVZusatzspalte1.Tag = "Integer" Then
+                    cmbXLSImportVZusatzspalte1.Items.Add("0")
+                Else
+                    cmbXLSImportVZusatzspalte1.Items.Add("<nicht importieren>")
+                End If
+                If lblXLSImportVZusatzspalte2.Tag = "Boolean" Then
+                    cmbXLSImportVZusatzspalte2.Items.Add("Ja")
+                    cmbXLSImportVZusatzspalte2.Items.Add("Nein")
+                ElseIf lblXLSImportVZusatzspalte2.Tag = "Double" Then
+                    cmbXLSImportVZusatzspalte2.Items.Add("0,00€")
+                ElseIf lblXLSImportVZusatzspalte2.Tag = "Integer" Then
+                    cmbXLSImportVZusatzspalte2.Items.Add("0")
+                Else
+                    cmbXLSImportVZusatzspalte2.Items.Add("<nicht importieren>")
+                End If
+                If lblXLSImportVZusatzspalte3.Tag = "Boolean" Then
+                    cmbXLSImportVZusatzspalte3.Items.Add("Ja")
+                    cmbXLSImportVZusatzspalte3.Items.Add("Nein")
+                ElseIf lblXLSImportVZusatzspalte3.Tag = "Double" Then
+                    cmbXLSImportVZusatzspalte3.Items.Add("0,00€")
+                ElseIf lblXLSImportVZusatzspalte3.Tag = "Integer" Then
+                    cmbXLSImportVZusatzspalte3.Items.Add("0")
+                Else
+                    cmbXLSImportVZusatzspalte3.Items.Add("<nicht importieren>")
+                End If
+                'Spaltennamen der Tabelle zur Vorauswahl hinzufügen
+                For Each col As DataGridViewColumn In Me.dgXLSvorschau.Columns
+                    cmbXLSImportName.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportSparte.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportBundesland.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportStraße.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportPLZ.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportOrt.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportTelefon.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportTelefax.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportEmail.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAnsprechpartner.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAnsprechpartnerVorname.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAnsprechpartnerAnrede.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportEintrittsdatum.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAustrittsdatum.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportBank.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportKonto.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportKontoinhaber.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportBLZ.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVerband.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportBeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportZusatzbeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAktiv.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAlteNr.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVerwendungszweck.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportGrundwert.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportSonderbeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVBeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVZusatzbeitrag.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVerwaltungsgebühr.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVersicherungsnehmer.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVersicherungsnehmerVorname.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVersicherungsnehmerAnrede.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNStraße.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNPLZ.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNOrt.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNTelefon.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNEmail.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNBLZ.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNBank.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNKonto.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVNKontoinhaber.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportAbschlussdatum.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportEnddatum.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportMitgliedsnummer.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVAktiv.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVersicherungstyp.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportMAdresse.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportMBundesland.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportMSparte.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportKommentar.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportZusatzspalte1.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportZusatzspalte2.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportZusatzspalte3.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVKommentar.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVZusatzspalte1.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVZusatzspalte2.Items.Add("Tabellenspalte " & col.HeaderText)
+                    cmbXLSImportVZusatzspalte3.Items.Add("Tabellenspalte " & col.HeaderText)
+                Next
+                'Vorauswahl treffen
+                For Each cmb As Control In Me.gbImportMitglieder.Controls
+                    If cmb.Name.StartsWith("cmb") Then
+                        ' Changing the selection raises SelectedIndexChanged, which can run the
+                        ' handlers that disable the import button.
+                        DirectCast(cmb, ComboBox).SelectedIndex = 0
+                    End If
+                Next
+                For Each cmb As Control In Me.gbImportVersicherungen.Controls
+                    If cmb.Name.StartsWith("cmb") Then
+                        DirectCast(cmb, ComboBox).SelectedIndex = 0
+                    End If
+                Next
+                For Each cmb As Control In Me.gbImportEmail.Controls
+                    If cmb.Name.StartsWith("cmb") Then
+                        DirectCast(cmb, ComboBox).SelectedIndex = 0
+                    End If
+                Next
+                ' The import buttons are disabled after the preselection, so a freshly loaded sheet
+                ' always needs a new check first.
+                Me.btnStartImportMitglieder.Enabled = False
+                Me.btnStartImportVersicherungen.Enabled = False
+                Me.btnStartImportEmail.Enabled = False
+                EndLoading(Globales.FehlerStatus.OK)
             Catch ex As Exception
                 Verbindung.Close()
                 SysInfo.AddMessage("Es ist ein Fehler in XLSVorschauLaden() aufgetreten. Fehlerbeschreibung:" & vbNewLine & vbNewLine & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, Globales.FehlerStatus.Bug, "")
