@@ -608,7 +608,7 @@ Partial Public Class MSExcel
         Catch ex As Exception
 
         End Try
-        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
+        NichtImportierteZeilenMelden(liVerworfen)
     End Sub
 
 End Class

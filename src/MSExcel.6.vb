@@ -686,7 +686,7 @@ Partial Public Class MSExcel
             AlleExcelProzesseKillen()
         Catch
         End Try
-        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
+        NichtImportierteZeilenMelden(liVerworfen)
     End Sub
 
 End Class

@@ -136,7 +136,7 @@ Partial Public Class MSExcel
             AlleExcelProzesseKillen()
         Catch
         End Try
-        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
+        NichtImportierteZeilenMelden(liVerworfen)
 
     End Sub
 
@@ -156,6 +156,13 @@ Partial Public Class MSExcel
             Catch ex As Exception
             End Try
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Names the sheet rows an import could not write in one warning; nothing when every row was written.
+    ''' </summary>
+    Private Shared Sub NichtImportierteZeilenMelden(ByVal liVerworfen As List(Of Integer))
+        If liVerworfen.Count > 0 Then frmMain.SysInfo.AddMessage("Die angegebene Tabelle enthält " & liVerworfen.Count & " Zeile(n), die nicht importiert werden konnte(n): " & String.Join(", ", liVerworfen), Globales.FehlerStatus.Warnung, "")
     End Sub
 
     ''' <summary>
