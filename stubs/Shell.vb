@@ -3,7 +3,7 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' Symbol eines Dateityps, wie SHGetFileInfo es liefert (frmEmail.vb, frmMain.16.vb, frmMain.22.vb).
+''' Symbol eines Dateityps, wie SHGetFileInfo es liefert (frmEmail.vb, frmMain.Dokumente.vb, frmMain.Vorlagen.vb).
 ''' Das Symbol wird je Endung und Größe gezeichnet: ein Blatt mit der Endung darauf.
 ''' </summary>
 Public Class GetFiletypeIcon
@@ -52,7 +52,7 @@ End Class
 ''' <summary>
 ''' Process.Start(Datei) öffnet die Datei mit dem Programm, das der Desktop ihr zuordnet (xdg-open);
 ''' Monos Shell-Ausführung scheitert hier an Dokumenten. Die unqualifizierten Aufrufe in
-''' frmMain.14.vb und frmMain.16.vb binden an diese Klasse; alle anderen schreiben
+''' frmMain.Einstellungen.vb und frmMain.Dokumente.vb binden an diese Klasse; alle anderen schreiben
 ''' System.Diagnostics.Process aus.
 ''' </summary>
 Public Class Process

@@ -1,7 +1,7 @@
 ' Stand-in für NOAH.TwainLib (Scanner über TWAIN), hier ohne TWAIN-Treiber. Der "Scanner" ist ein
 ' Ordner mit Bilddateien (PNG, JPEG, BMP, GIF, TIFF), den die Umgebungsvariable NOAH_SCANORDNER
 ' nennt: jede Datei ist eine Seite, in der Reihenfolge ihrer Namen. Der Ablauf über den
-' Nachrichtenfilter des Hauptfensters (frmMain.16.vb) bleibt wie bei TWAIN: nach Acquire meldet
+' Nachrichtenfilter des Hauptfensters (frmMain.Dokumente.vb) bleibt wie bei TWAIN: nach Acquire meldet
 ' PassMessage TransferReady (oder CloseRequest, wenn keine Seite da ist), und TransferPictures
 ' gibt je Seite ein Bild-Handle (GDI+-HBITMAP, Bitmap.GetHbitmap; lesbar mit Image.FromHbitmap).
 Imports System.IO

@@ -1,5 +1,5 @@
 ' Stand-in für Microsoft.Office.Interop.Word (Word, über COM ferngesteuert), hier ohne Office.
-' Nur die Mitglieder, die MSWord (MSExcel.7.vb) aufruft: Documents.Add(Vorlage) öffnet die Datei
+' Nur die Mitglieder, die MSWord (MSWord.vb) aufruft: Documents.Add(Vorlage) öffnet die Datei
 ' für den Benutzer mit dem Programm des Desktops (NOAH.Process), sobald die Anwendung sichtbar ist.
 ' Für MSWord.BriefErstellen bearbeitet das Dokument eine Kopie der Vorlage (.docx) mit
 ' DocumentFormat.OpenXml: Suchen und Ersetzen im Haupttext, Seitenumbruch und Datei am Textende

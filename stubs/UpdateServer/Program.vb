@@ -1,5 +1,5 @@
 ' Stand-in für den Update-Server des Programms, hier auf 127.0.0.1 über HTTPS (Kestrel). Er beantwortet
-' die zwei Anfragen, die frmMain.2.vb (StartUp) stellt:
+' die zwei Anfragen, die frmMain.Start.vb (StartUp) stellt:
 '   <Updatepfad>/getfilelist.php?from=<Version>&noinc=true -> <to_version>…</to_version> mit der
 '       Version des Programms, auf das er zeigt (NOAH.exe, bei jeder Anfrage neu gelesen);
 '   <Updatepfad>/getbiclist.php?lastupdate=<yyyy-MM-dd> -> <biclist><map><blz/><bic/><country/>
