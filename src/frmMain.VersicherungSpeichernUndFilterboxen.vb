@@ -8,7 +8,7 @@ Partial Public Class frmMain
 
 #Region "Versicherungsverwaltung - versicherungspanel.vb"
     Private Sub VersicherungSpeichern(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVersicherungSpeichern.Click
-        Dim videsblm As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
+        Dim conVersicherung As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")
         Try
             ' Validation runs before the connection is opened, so a failed check leaves the
             ' database untouched.
@@ -27,7 +27,7 @@ Partial Public Class frmMain
             Next
 
             'Verbindung zum SQL-Server herstellen
-            videsblm.Open()            'Datenbankverbindung öffnen
+            conVersicherung.Open()            'Datenbankverbindung öffnen
 
             Dim Befehl As MySqlCommand
             Dim versicherungsID As Integer
@@ -40,12 +40,12 @@ Partial Public Class frmMain
                 ' A contract is active only if its Abschlussdatum is not in the future. This is
                 ' set on INSERT only, and the UPDATE leaves aktiv unchanged.
                 If dtpAbschlussdatum.Value <= Now Then intAktiv = 1
-                Befehl = New MySqlCommand("INSERT INTO `versicherungsnehmer` (`id`, `verwendungszweck`, `grundwert`, `abschlussdatum`, `mitglied_id`, `versicherungs_id`, `last_sync`, `aktiv`, `vn_name`, `vn_strasse`, `vn_plz`, `vn_ort`, `vn_telefon`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `verwaltungsgebuehr`, `sonderbeitrag_nutzen`, `sonderbeitrag_wert`, `vn_email`, `enddatum`, `zusatzbeitrag`, `vn_vorname`, `vn_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`, `sparte`, `vn_email_aktiv`, `sepa_unterrichtung`)VALUES (?val01, ?val02, ?val03, ?val04, ?val05, ?val06, NOW(), '" & intAktiv & "', ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, ?val18, ?val19, ?val20, ?val21, ?val22, ?val23, ?val24, ?val25, ?val26, ?val27, (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val30), ?val31, ?val32)", videsblm)
+                Befehl = New MySqlCommand("INSERT INTO `versicherungsnehmer` (`id`, `verwendungszweck`, `grundwert`, `abschlussdatum`, `mitglied_id`, `versicherungs_id`, `last_sync`, `aktiv`, `vn_name`, `vn_strasse`, `vn_plz`, `vn_ort`, `vn_telefon`, `bank_institut`, `bank_blz`, `bank_konto`, `bank_inhaber`, `verwaltungsgebuehr`, `sonderbeitrag_nutzen`, `sonderbeitrag_wert`, `vn_email`, `enddatum`, `zusatzbeitrag`, `vn_vorname`, `vn_anrede`, `kommentar`, `zusatzspalte1`, `zusatzspalte2`, `zusatzspalte3`, `sparte`, `vn_email_aktiv`, `sepa_unterrichtung`)VALUES (?val01, ?val02, ?val03, ?val04, ?val05, ?val06, NOW(), '" & intAktiv & "', ?val07, ?val08, ?val09, ?val10, ?val11, ?val12, ?val13, ?val14, ?val15, ?val16, ?val17, ?val18, ?val19, ?val20, ?val21, ?val22, ?val23, ?val24, ?val25, ?val26, ?val27, (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val30), ?val31, ?val32)", conVersicherung)
                 versicherungsID = 0
                 btnAktion = btnNeu
             Else
                 'Alte Versicherung editieren
-                Befehl = New MySqlCommand("UPDATE `versicherungsnehmer` SET `verwendungszweck` = ?val02, `grundwert` = ?val03, `abschlussdatum` = ?val04, `mitglied_id` = ?val05, `versicherungs_id` = ?val06, `last_sync` = NOW(), `sparte` = (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val30), `vn_name` = ?val07, `vn_strasse` = ?val08, `vn_plz` = ?val09, `vn_ort` = ?val10, `vn_telefon` = ?val11, `bank_institut` = ?val12, `bank_blz` = ?val13, `bank_konto` = ?val14, `bank_inhaber` = ?val15, `verwaltungsgebuehr` = ?val16, `sonderbeitrag_nutzen` = ?val17, `sonderbeitrag_wert` = ?val18, `vn_email` = ?val19, `enddatum` = ?val20, `zusatzbeitrag` = ?val21, `vn_vorname` = ?val22, `vn_anrede` = ?val23, `kommentar` = ?val24, `zusatzspalte1` = ?val25, `zusatzspalte2` = ?val26, `zusatzspalte3` = ?val27, `vn_email_aktiv` = ?val31, `sepa_Unterrichtung` = ?val32 WHERE `id` = ?val01", videsblm)
+                Befehl = New MySqlCommand("UPDATE `versicherungsnehmer` SET `verwendungszweck` = ?val02, `grundwert` = ?val03, `abschlussdatum` = ?val04, `mitglied_id` = ?val05, `versicherungs_id` = ?val06, `last_sync` = NOW(), `sparte` = (SELECT id FROM sparten ORDER BY id ASC LIMIT 1 OFFSET ?val30), `vn_name` = ?val07, `vn_strasse` = ?val08, `vn_plz` = ?val09, `vn_ort` = ?val10, `vn_telefon` = ?val11, `bank_institut` = ?val12, `bank_blz` = ?val13, `bank_konto` = ?val14, `bank_inhaber` = ?val15, `verwaltungsgebuehr` = ?val16, `sonderbeitrag_nutzen` = ?val17, `sonderbeitrag_wert` = ?val18, `vn_email` = ?val19, `enddatum` = ?val20, `zusatzbeitrag` = ?val21, `vn_vorname` = ?val22, `vn_anrede` = ?val23, `kommentar` = ?val24, `zusatzspalte1` = ?val25, `zusatzspalte2` = ?val26, `zusatzspalte3` = ?val27, `vn_email_aktiv` = ?val31, `sepa_Unterrichtung` = ?val32 WHERE `id` = ?val01", conVersicherung)
                 versicherungsID = CInt(txtVersicherungsID.Text)
                 btnAktion = btnEditieren
             End If
@@ -123,7 +123,7 @@ Partial Public Class frmMain
             'SQL-Befehl senden und Verbindung trennen
             Befehl.ExecuteNonQuery()
             NeuUndEditieren(btnAktion, Nothing)
-            videsblm.Close()
+            conVersicherung.Close()
 
             ' Re-running the handler of the currently selected item reloads the table with the
             ' saved record.
@@ -166,7 +166,7 @@ Partial Public Class frmMain
 
 
         Catch ex As Exception
-            videsblm.Close()
+            conVersicherung.Close()
             ' Any failure is reported here, including conversion errors and SQL errors.
             SysInfo.AddMessage("Es ist ein Fehler in VersicherungSpeichern() aufgetreten. Fehlerbeschreibung:" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, FehlerStatus.Bug, "")
         End Try
