@@ -39,7 +39,7 @@ Partial Public Class frmMain
             pnlFilters3.Visible = False
 
             Dim strTableType = sender.Tag.ToString.Split("_").First
-            Dim intID = sender.Tag.ToString.Split("_").Last
+            Dim strID = sender.Tag.ToString.Split("_").Last
 
             Dim intApplyFilter2 As List(Of Integer) = New List(Of Integer)
             Dim intEnableFilter As List(Of Integer) = New List(Of Integer)
@@ -121,7 +121,7 @@ Partial Public Class frmMain
                     "REPLACE(T1.`zusatzspalte2`, 'xxEUROxx', _ucs2 0x20AC) AS zusatzspalte2, " & _
                     "REPLACE(T1.`zusatzspalte3`, 'xxEUROxx', _ucs2 0x20AC) AS zusatzspalte3, T1.`aktiv`, T1.`email_aktiv`, T1.`email_deaktivierungsdatum`, T1.`sepa_unterrichtung` " & _
                     "FROM `verbandsmitglieder` T1, `sparten` T2 WHERE T2.`id` = T1.`schulform` AND `verband_id` = @id ORDER BY `id` ASC", Verbindung)
-                    befehl.Parameters.AddWithValue("@id", intID)
+                    befehl.Parameters.AddWithValue("@id", strID)
                     Dim datAdapter As New MySqlDataAdapter(befehl)
                     Dim datSet As New DataTable
 
@@ -306,7 +306,7 @@ Partial Public Class frmMain
                         Dim cmdArchTest As New MySqlCommand("SELECT id FROM verbandsmitglieder WHERE " & _
                                 "austrittsdatum <= current_date() AND " & _
                                 "aktiv = '1' AND verband_id = @id", Verbindung)
-                        cmdArchTest.Parameters.AddWithValue("@id", intID)
+                        cmdArchTest.Parameters.AddWithValue("@id", strID)
                         Dim drArchTest As MySqlDataReader = cmdArchTest.ExecuteReader
                         While drArchTest.Read
                             intApplyFilter2.Add(drArchTest("id"))
@@ -318,7 +318,7 @@ Partial Public Class frmMain
                         Dim cmdDeakTest As New MySqlCommand("SELECT id FROM verbandsmitglieder WHERE " & _
                                 "eintrittsdatum <= current_date() AND " & _
                                 "aktiv = '0' AND austrittsdatum > current_date() AND verband_id = @id", Verbindung)
-                        cmdDeakTest.Parameters.AddWithValue("@id", intID)
+                        cmdDeakTest.Parameters.AddWithValue("@id", strID)
                         Dim drDeakTest As MySqlDataReader = cmdDeakTest.ExecuteReader
                         While drDeakTest.Read
                             intEnableFilter.Add(drDeakTest("id"))
@@ -333,7 +333,7 @@ Partial Public Class frmMain
                          "`grundwert_name`, `formel` " & _
                          "FROM `versicherungen` " & _
                          "WHERE `id` = @id", Verbindung)
-                    cmdGrundwertName.Parameters.AddWithValue("@id", intID)
+                    cmdGrundwertName.Parameters.AddWithValue("@id", strID)
                     Dim drGrundwertName As MySqlDataReader = cmdGrundwertName.ExecuteReader
                     Dim strBeitragsrechnung As String = ""
                     If drGrundwertName.Read Then
@@ -370,7 +370,7 @@ Partial Public Class frmMain
                                                   "WHERE T2.id = T1.mitglied_id " & _
                                                   "AND T3.`id` = T1.`sparte` AND  " & _
                                                   "T1.versicherungs_id = @id ORDER BY id ASC", Verbindung)
-                    befehl.Parameters.AddWithValue("@id", intID)
+                    befehl.Parameters.AddWithValue("@id", strID)
 
                     Dim datAdapter As New MySqlDataAdapter(befehl)
                     Dim datSet As New DataTable
@@ -559,7 +559,7 @@ Partial Public Class frmMain
                         Dim cmdArchTest As New MySqlCommand("SELECT id FROM versicherungsnehmer WHERE " & _
                                 "enddatum <= current_date() AND " & _
                                 "aktiv = '1' AND versicherungs_id = @id", Verbindung)
-                        cmdArchTest.Parameters.AddWithValue("@id", intID)
+                        cmdArchTest.Parameters.AddWithValue("@id", strID)
                         Dim drArchTest As MySqlDataReader = cmdArchTest.ExecuteReader
                         While drArchTest.Read
                             intApplyFilter.Add(drArchTest("id"))
@@ -571,7 +571,7 @@ Partial Public Class frmMain
                         Dim cmdDeakTest As New MySqlCommand("SELECT id FROM versicherungsnehmer WHERE " & _
                                 "abschlussdatum <= current_date() AND " & _
                                 "aktiv = '0' AND enddatum > current_date() AND versicherungs_id = @id", Verbindung)
-                        cmdDeakTest.Parameters.AddWithValue("@id", intID)
+                        cmdDeakTest.Parameters.AddWithValue("@id", strID)
                         Dim drDeakTest As MySqlDataReader = cmdDeakTest.ExecuteReader
                         While drDeakTest.Read
                             intPopFilter.Add(drDeakTest("id"))
