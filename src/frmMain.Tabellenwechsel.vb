@@ -41,10 +41,10 @@ Partial Public Class frmMain
             Dim strTableType = sender.Tag.ToString.Split("_").First
             Dim strID = sender.Tag.ToString.Split("_").Last
 
-            Dim intApplyFilter2 As List(Of Integer) = New List(Of Integer)
-            Dim intEnableFilter As List(Of Integer) = New List(Of Integer)
-            Dim intApplyFilter As List(Of Integer) = New List(Of Integer)
-            Dim intPopFilter As List(Of Integer) = New List(Of Integer)
+            Dim liMitgliederArchivieren As List(Of Integer) = New List(Of Integer)
+            Dim liMitgliederReaktivieren As List(Of Integer) = New List(Of Integer)
+            Dim liBeitragsnehmerArchivieren As List(Of Integer) = New List(Of Integer)
+            Dim liBeitragsnehmerReaktivieren As List(Of Integer) = New List(Of Integer)
 
             blnDIChange = False
 
@@ -309,7 +309,7 @@ Partial Public Class frmMain
                         cmdArchTest.Parameters.AddWithValue("@id", strID)
                         Dim drArchTest As MySqlDataReader = cmdArchTest.ExecuteReader
                         While drArchTest.Read
-                            intApplyFilter2.Add(drArchTest("id"))
+                            liMitgliederArchivieren.Add(drArchTest("id"))
                         End While
                         drArchTest.Close()
 
@@ -321,7 +321,7 @@ Partial Public Class frmMain
                         cmdDeakTest.Parameters.AddWithValue("@id", strID)
                         Dim drDeakTest As MySqlDataReader = cmdDeakTest.ExecuteReader
                         While drDeakTest.Read
-                            intEnableFilter.Add(drDeakTest("id"))
+                            liMitgliederReaktivieren.Add(drDeakTest("id"))
                         End While
                         drDeakTest.Close()
 
@@ -562,7 +562,7 @@ Partial Public Class frmMain
                         cmdArchTest.Parameters.AddWithValue("@id", strID)
                         Dim drArchTest As MySqlDataReader = cmdArchTest.ExecuteReader
                         While drArchTest.Read
-                            intApplyFilter.Add(drArchTest("id"))
+                            liBeitragsnehmerArchivieren.Add(drArchTest("id"))
                         End While
                         drArchTest.Close()
 
@@ -574,7 +574,7 @@ Partial Public Class frmMain
                         cmdDeakTest.Parameters.AddWithValue("@id", strID)
                         Dim drDeakTest As MySqlDataReader = cmdDeakTest.ExecuteReader
                         While drDeakTest.Read
-                            intPopFilter.Add(drDeakTest("id"))
+                            liBeitragsnehmerReaktivieren.Add(drDeakTest("id"))
                         End While
                         drDeakTest.Close()
                     End If
@@ -686,67 +686,67 @@ Partial Public Class frmMain
                 ApplyPermissions(btnNeu, True)
             End If
 
-            If intApplyFilter2.Count > 0 Then
+            If liMitgliederArchivieren.Count > 0 Then
                 'Filter auf die Ansicht anwenden
                 Dim strFilterValues As String = sender.Tag & ";"
 
-                For i As Integer = 0 To intApplyFilter2.Count - 1
-                    strFilterValues = strFilterValues & intApplyFilter2(i)
+                For i As Integer = 0 To liMitgliederArchivieren.Count - 1
+                    strFilterValues = strFilterValues & liMitgliederArchivieren(i)
 
-                    If i < intApplyFilter2.Count - 1 Then
+                    If i < liMitgliederArchivieren.Count - 1 Then
                         strFilterValues = strFilterValues & "|"
                     End If
                 Next
 
-                SysInfo.AddMessage("In der Mitgliedergruppe '" & strDropDownName & "' sind noch " & intApplyFilter2.Count & " Mitglieder als aktiv markiert, deren Austrittsdatum heute oder früher war. Nutzen Sie die Archivierungsfunktion, um diese Mitglieder inaktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
+                SysInfo.AddMessage("In der Mitgliedergruppe '" & strDropDownName & "' sind noch " & liMitgliederArchivieren.Count & " Mitglieder als aktiv markiert, deren Austrittsdatum heute oder früher war. Nutzen Sie die Archivierungsfunktion, um diese Mitglieder inaktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
             End If
 
-            If intEnableFilter.Count > 0 Then
+            If liMitgliederReaktivieren.Count > 0 Then
                 'Filter auf die Ansicht anwenden
                 Dim strFilterValues As String = sender.Tag & ";"
 
-                For i As Integer = 0 To intEnableFilter.Count - 1
-                    strFilterValues = strFilterValues & intEnableFilter(i)
+                For i As Integer = 0 To liMitgliederReaktivieren.Count - 1
+                    strFilterValues = strFilterValues & liMitgliederReaktivieren(i)
 
-                    If i < intEnableFilter.Count - 1 Then
+                    If i < liMitgliederReaktivieren.Count - 1 Then
                         strFilterValues = strFilterValues & "|"
                     End If
                 Next
 
-                SysInfo.AddMessage("In der Mitgliedergruppe '" & strDropDownName & "' sind noch " & intEnableFilter.Count & " Mitglieder als inaktiv markiert, deren Eintrittsdatum heute oder früher war. Nutzen Sie die Reaktivierungsfunktion, um diese Mitglieder aktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
+                SysInfo.AddMessage("In der Mitgliedergruppe '" & strDropDownName & "' sind noch " & liMitgliederReaktivieren.Count & " Mitglieder als inaktiv markiert, deren Eintrittsdatum heute oder früher war. Nutzen Sie die Reaktivierungsfunktion, um diese Mitglieder aktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
             End If
 
-            If intApplyFilter.Count > 0 Then
+            If liBeitragsnehmerArchivieren.Count > 0 Then
                 'Filter auf die Ansicht anwenden
                 Dim strFilterValues As String = sender.Tag & ";"
 
-                For i As Integer = 0 To intApplyFilter.Count - 1
-                    strFilterValues = strFilterValues & intApplyFilter(i)
+                For i As Integer = 0 To liBeitragsnehmerArchivieren.Count - 1
+                    strFilterValues = strFilterValues & liBeitragsnehmerArchivieren(i)
 
-                    If i < intApplyFilter.Count - 1 Then
+                    If i < liBeitragsnehmerArchivieren.Count - 1 Then
                         strFilterValues = strFilterValues & "|"
                     End If
                 Next
 
-                SysInfo.AddMessage("In der Beitragsgruppe '" & strDropDownName & "' sind noch " & intApplyFilter.Count & " Einträge als aktiv markiert, deren Enddatum heute oder früher war. Nutzen Sie die Archivierungsfunktion, um diese Einträge inaktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
+                SysInfo.AddMessage("In der Beitragsgruppe '" & strDropDownName & "' sind noch " & liBeitragsnehmerArchivieren.Count & " Einträge als aktiv markiert, deren Enddatum heute oder früher war. Nutzen Sie die Archivierungsfunktion, um diese Einträge inaktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
             End If
 
-            If intPopFilter.Count > 0 Then
+            If liBeitragsnehmerReaktivieren.Count > 0 Then
                 'Filter auf die Ansicht anwenden
                 Dim strFilterValues As String = sender.Tag & ";"
 
-                For i As Integer = 0 To intPopFilter.Count - 1
-                    strFilterValues = strFilterValues & intPopFilter(i)
+                For i As Integer = 0 To liBeitragsnehmerReaktivieren.Count - 1
+                    strFilterValues = strFilterValues & liBeitragsnehmerReaktivieren(i)
 
-                    If i < intPopFilter.Count - 1 Then
+                    If i < liBeitragsnehmerReaktivieren.Count - 1 Then
                         strFilterValues = strFilterValues & "|"
                     End If
                 Next
 
-                SysInfo.AddMessage("In der Beitragsgruppe '" & strDropDownName & "' sind noch " & intPopFilter.Count & " Einträge als inaktiv markiert, deren Abschlussdatum heute oder früher war. Nutzen Sie die Reaktivierungsfunktion, um diese Einträge aktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
+                SysInfo.AddMessage("In der Beitragsgruppe '" & strDropDownName & "' sind noch " & liBeitragsnehmerReaktivieren.Count & " Einträge als inaktiv markiert, deren Abschlussdatum heute oder früher war. Nutzen Sie die Reaktivierungsfunktion, um diese Einträge aktiv zu setzen.", Globales.FehlerStatus.Warnung, strFilterValues)
             End If
 
-            If intApplyFilter2.Count = 0 And intEnableFilter.Count = 0 Then
+            If liMitgliederArchivieren.Count = 0 And liMitgliederReaktivieren.Count = 0 Then
                 EndLoading(Globales.FehlerStatus.Laden)
             End If
 
