@@ -162,7 +162,7 @@ Partial Public Class frmMain
                     Me.lblMitgliedEditieren.Text = dgView.SelectedRows(0).Cells("name").Value & " editieren"
 
                     txtMitgliedsnr.Text = dgView.SelectedRows(0).Cells("id").Value.ToString
-                    txtMitgliedsnr.Tag = Globales.strCurrentlySelected.Split("_").Last.ToString
+                    txtMitgliedsnr.Tag = Globales.strCurrentlySelected.Split("_").Last
                     txtName.Text = dgView.SelectedRows(0).Cells("name").Value.ToString
                     ' CInt turns a Boolean True into -1, so Math.Abs keeps the Tag at 0 or 1
                     ' either way. A new record starts with "1", the same as an active one.
