@@ -15,9 +15,6 @@ Partial Public Class frmMain
     Inherits Form
     Implements IMessageFilter
 
-#Region "Verarbeitung des Templates"
-
-#End Region
 #Region "Modulbezogene Variablen"
 
     ''' <summary>
