@@ -194,20 +194,20 @@ Partial Public Class frmMain
             lblBeispiel.Size = New System.Drawing.Size(325, 26)
             lblBeispiel.TabIndex = 16
             lblBeispiel.Text = "Die folgende Beispielrechnung hilft Ihnen, die obigen Angaben über" & vbCrLf & "Grundwert und Beitragsformel zu verifizieren."
-            Dim gbBeispeilrechnung As New GroupBox
+            Dim gbBeispielrechnung As New GroupBox
             ' Only display controls go inside the group box. Fields the save handler reads must
             ' stay directly on the tab page.
-            gbBeispeilrechnung.Controls.Add(lblFormel2)
-            gbBeispeilrechnung.Controls.Add(cbTestDatenFormel)
-            gbBeispeilrechnung.Controls.Add(lblTestWert)
-            gbBeispeilrechnung.Controls.Add(lblBeispiel)
-            gbBeispeilrechnung.Location = New System.Drawing.Point(10, 110)
-            gbBeispeilrechnung.Name = "gb1"
-            gbBeispeilrechnung.Size = New System.Drawing.Size(378, 132)
-            gbBeispeilrechnung.TabIndex = 17
-            gbBeispeilrechnung.TabStop = False
-            gbBeispeilrechnung.Text = "Beispielrechnung"
-            tpNewBeitragsgruppe.Controls.Add(gbBeispeilrechnung)
+            gbBeispielrechnung.Controls.Add(lblFormel2)
+            gbBeispielrechnung.Controls.Add(cbTestDatenFormel)
+            gbBeispielrechnung.Controls.Add(lblTestWert)
+            gbBeispielrechnung.Controls.Add(lblBeispiel)
+            gbBeispielrechnung.Location = New System.Drawing.Point(10, 110)
+            gbBeispielrechnung.Name = "gb1"
+            gbBeispielrechnung.Size = New System.Drawing.Size(378, 132)
+            gbBeispielrechnung.TabIndex = 17
+            gbBeispielrechnung.TabStop = False
+            gbBeispielrechnung.Text = "Beispielrechnung"
+            tpNewBeitragsgruppe.Controls.Add(gbBeispielrechnung)
 
 
             Dim lblEmailabsender As New Label()
