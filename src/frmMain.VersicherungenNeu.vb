@@ -286,21 +286,21 @@ Partial Public Class frmMain
             ' The save button's Tag is converted to a tab index. On the new-group form the Tag is
             ' never set, and VB converts Nothing to 0, which matches the new page because the tab
             ' control holds only that page.
-            Dim VWGebOld = CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Text
+            Dim strNeueVerwGeb = CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Text
             ' The fee field's Tag holds the fee stored before editing, so comparing it with the
             ' Text shows whether the user changed the fee.
-            Dim VWGebold_tag = CType(CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Tag, String)
+            Dim strAlteVerwGeb = CType(CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Tag, String)
             Dim msgVWGeb As String
             If PrüfeVersicherungstypForm(sender) Then
                 ' A changed fee needs confirmation only when an existing group is edited. New
                 ' groups have no members to carry the fee over to.
-                If CType(sender, Button).Name <> "versicherung_neu" And VWGebOld <> VWGebold_tag Then
-                    msgVWGeb = "Sie haben die Verwaltungsgebühr geändert. Durch das Speichern werden alle Verwaltungsgebühren von Beitragsgruppen, die zuvor '" & VWGebold_tag & " EUR' betrugen, auf '" & VWGebOld & " EUR' gesetzt." & vbCrLf & vbCrLf & "Sonderbeitragsnehmer, bei denen die Verwaltungsgebühr vorher NICHT '" & VWGebold_tag & " EUR' betrug, bleiben von diesem Vorgang unberührt und müssen im Falle einer gewünschten Änderung manuell bearbeitet werden." & vbCrLf & vbCrLf & "Möchten Sie den Jahresbeitrag wirklich verändern?"
+                If CType(sender, Button).Name <> "versicherung_neu" And strNeueVerwGeb <> strAlteVerwGeb Then
+                    msgVWGeb = "Sie haben die Verwaltungsgebühr geändert. Durch das Speichern werden alle Verwaltungsgebühren von Beitragsgruppen, die zuvor '" & strAlteVerwGeb & " EUR' betrugen, auf '" & strNeueVerwGeb & " EUR' gesetzt." & vbCrLf & vbCrLf & "Sonderbeitragsnehmer, bei denen die Verwaltungsgebühr vorher NICHT '" & strAlteVerwGeb & " EUR' betrug, bleiben von diesem Vorgang unberührt und müssen im Falle einer gewünschten Änderung manuell bearbeitet werden." & vbCrLf & vbCrLf & "Möchten Sie den Jahresbeitrag wirklich verändern?"
                     ' If the user declines, the field is reset to the stored fee and the method
                     ' returns before any database write. The user can then save the other changes
                     ' without touching the fee.
                     If MsgBox(msgVWGeb, MsgBoxStyle.YesNo, "Achtung!") <> MsgBoxResult.Yes Then
-                        CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Text = VWGebold_tag
+                        CType(Me.tcVersicherungen.TabPages(CType(CType(sender, Button).Tag, Integer)).Controls.Find("txtVVerwGeb", False).First(), TextBox).Text = strAlteVerwGeb
                         Exit Sub
                     End If
                 End If
@@ -328,8 +328,8 @@ Partial Public Class frmMain
                     ' Fee text uses a decimal comma, so "12,50" becomes "12.50" before it is
                     ' compared with the stored value in the database; the typed fee also loses its
                     ' thousands points ("1.234,50").
-                    cmd.Parameters.AddWithValue("?vwneu", VWGebOld.Replace(".", "").Replace(",", "."))
-                    cmd.Parameters.AddWithValue("?vwalt", VWGebold_tag.Replace(",", "."))
+                    cmd.Parameters.AddWithValue("?vwneu", strNeueVerwGeb.Replace(".", "").Replace(",", "."))
+                    cmd.Parameters.AddWithValue("?vwalt", strAlteVerwGeb.Replace(",", "."))
                     cmd.Parameters.AddWithValue("?vid", CStr(versid))
                     cmd.ExecuteNonQuery()
                     cmd = New MySqlCommand("UPDATE `versicherungen` SET `name` = ?val2, `grundwert_name` = ?val3, `grundwert_einheit` = ?val4, `formel` = ?val5, `last_sync` = NOW(), `verwaltungsgebuehr` = ?val6, `signatur` = ?val7, `absender` = ?val10 WHERE `id` = ?val1;", conn)
