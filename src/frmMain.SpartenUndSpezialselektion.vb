@@ -118,7 +118,7 @@ Partial Public Class frmMain
                     MyConnection.Open()
                     ' The new id is sent as 0 and only the name comes from the dialog.
                     Dim MyCommand2 As New MySqlCommand("INSERT INTO sparten (id, bezeichnung)VALUES (0, ?val1);", MyConnection)
-                    MyCommand2.Parameters.AddWithValue("?val1", CType(frm.txtBezeichnung.Text, String))
+                    MyCommand2.Parameters.AddWithValue("?val1", frm.txtBezeichnung.Text)
                     MyCommand2.ExecuteNonQuery()
                     SysInfo.AddMessage("Hinzufügen einer neuen Sparte erfolgreich!", FehlerStatus.OK)
                     SystemLogEntry("Neue Vereinssparte '" & frm.txtBezeichnung.Text & "' hinzugefügt hinzugefügt")
@@ -139,7 +139,7 @@ Partial Public Class frmMain
                     StartLoading("Laden...")
                     MyConnection.Open()
                     Dim MyCommand2 As New MySqlCommand("UPDATE sparten SET bezeichnung = ?val1 WHERE id = ?val2", MyConnection)
-                    MyCommand2.Parameters.AddWithValue("?val1", CType(frm.txtBezeichnung.Text, String))
+                    MyCommand2.Parameters.AddWithValue("?val1", frm.txtBezeichnung.Text)
                     ' The id is read at the list position: index n is the (n+1)-th row in the same
                     ' ORDER BY id ASC order used to fill lstSparten, so ids with gaps still give
                     ' the selected row.

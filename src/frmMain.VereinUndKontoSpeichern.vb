@@ -137,7 +137,7 @@ Partial Public Class frmMain
 			Else
 				Dim editKonto As New frmKontoEditieren
 				' The list box named "Kontenliste" on the clicked button's tab page.
-				Dim selectedIndex As Integer = CType(CType(CType(sender, Button).Parent.Controls.Find("Kontenliste", True).First, ListBox).SelectedIndex, Integer)
+				Dim selectedIndex As Integer = CType(CType(sender, Button).Parent.Controls.Find("Kontenliste", True).First, ListBox).SelectedIndex
 				' When nothing is selected, the method leaves before any connection is opened.
 				If selectedIndex = -1 Then Exit Sub
 				Dim KID As Integer

@@ -319,7 +319,7 @@ Partial Public Class frmMain
                     ' The group id is the text after the last underscore of the button name, so
                     ' "versicherung_17" gives 17. A non-numeric suffix throws, and the error goes
                     ' to the message log.
-                    versid = CInt(CStr(CType(sender, Button).Name).Split("_"c).Last)
+                    versid = CInt(CType(sender, Button).Name.Split("_"c).Last)
                     ' Members are updated before the group row, and only where their fee still
                     ' equals the previous group fee. For example, with an old fee of 5,00 and a
                     ' new fee of 6,00, members at 5.00 move to 6.00 while a member at 7.50 keeps
