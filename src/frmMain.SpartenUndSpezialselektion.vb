@@ -318,7 +318,7 @@ Partial Public Class frmMain
                         ' The Substring below drops the trailing pipe, giving "=4|=7|=9".
                         strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
                     Next
-                    ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
+                    ApplyPermissions(Nothing, False)
                     pnlFilters.Enabled = True
                     ' This guards Substring against a length of -1. With no selected rows the id
                     ' filter keeps its previous text.
@@ -349,7 +349,7 @@ Partial Public Class frmMain
                     pnlFilters.Enabled = True
                     dgView.Rows.Item(0).Selected = True
                     btnSpezialselektion.Style = RibbonButtonStyle.DropDown
-                    ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
+                    ApplyPermissions(Nothing, False)
                 End If
 
 
@@ -370,7 +370,7 @@ Partial Public Class frmMain
                 strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
             Next
 
-            ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
+            ApplyPermissions(Nothing, False)
 
             If strIDs.Length > 0 Then
                 For Each tbxTemp As TextBox In pnlFilters.Controls
