@@ -219,16 +219,16 @@ Partial Public Class frmMain
                         If dgView.SelectedRows(0).Cells("aktiv").Value = 0 Then
 
 
-                            For Each drwTemp As DataGridViewColumn In dgView.Columns
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionForeColor = Color.DarkOrange
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionBackColor = Color.CadetBlue
+                            For Each colTemp As DataGridViewColumn In dgView.Columns
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionForeColor = Color.DarkOrange
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionBackColor = Color.CadetBlue
                             Next
                         Else
 
 
-                            For Each drwTemp As DataGridViewColumn In dgView.Columns
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionForeColor = Color.White
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionBackColor = Color.CadetBlue
+                            For Each colTemp As DataGridViewColumn In dgView.Columns
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionForeColor = Color.White
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionBackColor = Color.CadetBlue
                             Next
                         End If
                     Catch
