@@ -360,11 +360,11 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SpezialAuswahlZusammenstellen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelektionSpezial.Click
-        Dim frmStuff As New frmSpezialselektion
-        If frmStuff.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        Dim frm As New frmSpezialselektion
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
             'auslesen der selektion -> anzeigen im spezialfilter
             Dim strIDs As New System.Text.StringBuilder
-            For Each drwTemp As DataGridViewRow In frmStuff.dgAuswahl.Rows
+            For Each drwTemp As DataGridViewRow In frm.dgAuswahl.Rows
                 ' Every row of dgAuswahl is taken, not just the selected ones, in the same "=a|=b|=c"
                 ' form as the multiselect result.
                 strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
