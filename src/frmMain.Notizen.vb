@@ -149,9 +149,9 @@ Partial Public Class frmMain
                     ' This text is put into dtpDatum on selection and saved from there again. Any
                     ' new format must still be parseable by the picker and by
                     ' deDatumZeitZuSQLDatumZeit.
-                    Dim bla As String = Format(CDate(drNotizen("zeitpunkt")), "yyyy/MM/dd HH:mm")
+                    Dim strZeitpunkt As String = Format(CDate(drNotizen("zeitpunkt")), "yyyy/MM/dd HH:mm")
                     _Item.Name = "Datum"
-                    _Item.Text = bla
+                    _Item.Text = strZeitpunkt
                     ' The euro sign is stored as the placeholder "xxEUROxx" and turned back here.
                     ' This must mirror the Replace calls in NotizSpeichern. Text that already
                     ' contains "xxEUROxx" comes back as "€".
