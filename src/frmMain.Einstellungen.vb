@@ -111,11 +111,10 @@ Partial Public Class frmMain
             Dim intMitgliedID As Integer = dgView.SelectedRows(0).Cells("id").Value
 
             'Wohin soll das Mitglied verschoben werden?
-            Dim strTemp As String = CType(sender, ToolStripMenuItem).Tag.ToString
             ' The menu item's Tag must end in "_<group id>"; only the part after the last
             ' underscore is used. For example, "gruppe_5" moves the member to group 5. A
             ' non-numeric last part fails the conversion, and nothing in this method catches it.
-            Dim intZielgruppe As Integer = strTemp.Split("_").Last
+            Dim intZielgruppe As Integer = CType(sender, ToolStripMenuItem).Tag.ToString.Split("_").Last
 
             'Verbindung zur Datenbank herstellen
             Dim mySQLConnection As New MySqlConnection("Database=" & Globales.sDatenbank & ";Data Source=" & Globales.sHost & ";Port=" & Globales.sPort & ";User Id=" & Globales.sUsername & ";Password=" & Globales.sPasswort & ";Compress=true")

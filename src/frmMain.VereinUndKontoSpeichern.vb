@@ -34,8 +34,7 @@ Partial Public Class frmMain
 				' A new association has no members yet, so there is no confirmation and no member
 				' update. The test compares strings, so "12" against "12,00" counts as a change.
 				If Not (CType(sender, Button).Name = "verein_neu") And strAlterBeitrag <> strNeuerBeitrag Then
-					Dim answer As Microsoft.VisualBasic.MsgBoxResult = MsgBox("Sie haben den Jahresbeitrag geändert. Durch das Speichern werden alle Mitgliedsbeiträge, die zuvor '" & strAlterBeitrag & " EUR' betrugen, auf '" & strNeuerBeitrag & " EUR' gesetzt." & vbNewLine & vbNewLine & "Sondermitglieder, deren Mitgliedsbeitrag vorher NICHT '" & strAlterBeitrag & " EUR' betrug, bleiben von diesem Vorgang unberührt und müssen im Falle einer gewünschten Änderung manuell bearbeitet werden." & vbNewLine & vbNewLine & "Möchten Sie den Jahresbeitrag wirklich verändern?", MsgBoxStyle.YesNo, "Achtung!")
-					If answer <> MsgBoxResult.Yes Then
+					If MsgBox("Sie haben den Jahresbeitrag geändert. Durch das Speichern werden alle Mitgliedsbeiträge, die zuvor '" & strAlterBeitrag & " EUR' betrugen, auf '" & strNeuerBeitrag & " EUR' gesetzt." & vbNewLine & vbNewLine & "Sondermitglieder, deren Mitgliedsbeitrag vorher NICHT '" & strAlterBeitrag & " EUR' betrug, bleiben von diesem Vorgang unberührt und müssen im Falle einer gewünschten Änderung manuell bearbeitet werden." & vbNewLine & vbNewLine & "Möchten Sie den Jahresbeitrag wirklich verändern?", MsgBoxStyle.YesNo, "Achtung!") <> MsgBoxResult.Yes Then
 						' On No, the old fee is put back into the field and nothing is written.
 						tcVereine.TabPages(CInt(CType(sender, Button).Tag)).Controls.Find("txtVJahresbeitrag", False).First.Text = strAlterBeitrag
 						Exit Sub
