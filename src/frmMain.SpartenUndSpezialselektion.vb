@@ -118,7 +118,7 @@ Partial Public Class frmMain
                     MyConnection.Open()
                     ' The new id is sent as 0 and only the name comes from the dialog.
                     Dim MyCommand2 As New MySqlCommand("INSERT INTO sparten (id, bezeichnung)VALUES (0, ?val1);", MyConnection)
-                    MyCommand2.Parameters.AddWithValue("?val1", CType(frm.txtBezeichnung.Text, String))
+                    MyCommand2.Parameters.AddWithValue("?val1", frm.txtBezeichnung.Text)
                     MyCommand2.ExecuteNonQuery()
                     SysInfo.AddMessage("Hinzufügen einer neuen Sparte erfolgreich!", FehlerStatus.OK)
                     SystemLogEntry("Neue Vereinssparte '" & frm.txtBezeichnung.Text & "' hinzugefügt hinzugefügt")
@@ -139,7 +139,7 @@ Partial Public Class frmMain
                     StartLoading("Laden...")
                     MyConnection.Open()
                     Dim MyCommand2 As New MySqlCommand("UPDATE sparten SET bezeichnung = ?val1 WHERE id = ?val2", MyConnection)
-                    MyCommand2.Parameters.AddWithValue("?val1", CType(frm.txtBezeichnung.Text, String))
+                    MyCommand2.Parameters.AddWithValue("?val1", frm.txtBezeichnung.Text)
                     ' The id is read at the list position: index n is the (n+1)-th row in the same
                     ' ORDER BY id ASC order used to fill lstSparten, so ids with gaps still give
                     ' the selected row.
@@ -219,16 +219,16 @@ Partial Public Class frmMain
                         If dgView.SelectedRows(0).Cells("aktiv").Value = 0 Then
 
 
-                            For Each drwTemp As DataGridViewColumn In dgView.Columns
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionForeColor = Color.DarkOrange
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionBackColor = Color.CadetBlue
+                            For Each colTemp As DataGridViewColumn In dgView.Columns
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionForeColor = Color.DarkOrange
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionBackColor = Color.CadetBlue
                             Next
                         Else
 
 
-                            For Each drwTemp As DataGridViewColumn In dgView.Columns
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionForeColor = Color.White
-                                dgView.SelectedRows(0).Cells(drwTemp.Name).Style.SelectionBackColor = Color.CadetBlue
+                            For Each colTemp As DataGridViewColumn In dgView.Columns
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionForeColor = Color.White
+                                dgView.SelectedRows(0).Cells(colTemp.Name).Style.SelectionBackColor = Color.CadetBlue
                             Next
                         End If
                     Catch
@@ -318,7 +318,7 @@ Partial Public Class frmMain
                         ' The Substring below drops the trailing pipe, giving "=4|=7|=9".
                         strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
                     Next
-                    ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
+                    ApplyPermissions(Nothing, False)
                     pnlFilters.Enabled = True
                     ' This guards Substring against a length of -1. With no selected rows the id
                     ' filter keeps its previous text.
@@ -349,7 +349,7 @@ Partial Public Class frmMain
                     pnlFilters.Enabled = True
                     dgView.Rows.Item(0).Selected = True
                     btnSpezialselektion.Style = RibbonButtonStyle.DropDown
-                    ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
+                    ApplyPermissions(Nothing, False)
                 End If
 
 
@@ -360,17 +360,17 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SpezialAuswahlZusammenstellen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelektionSpezial.Click
-        Dim frmStuff As New frmSpezialselektion
-        If frmStuff.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        Dim frm As New frmSpezialselektion
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
             'auslesen der selektion -> anzeigen im spezialfilter
             Dim strIDs As New System.Text.StringBuilder
-            For Each drwTemp As DataGridViewRow In frmStuff.dgAuswahl.Rows
+            For Each drwTemp As DataGridViewRow In frm.dgAuswahl.Rows
                 ' Every row of dgAuswahl is taken, not just the selected ones, in the same "=a|=b|=c"
                 ' form as the multiselect result.
                 strIDs.Append("=" & drwTemp.Cells("id").Value & "|")
             Next
 
-            ApplyPermissions(DirectCast(Nothing, RibbonButton), False)
+            ApplyPermissions(Nothing, False)
 
             If strIDs.Length > 0 Then
                 For Each tbxTemp As TextBox In pnlFilters.Controls
