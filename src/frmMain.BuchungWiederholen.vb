@@ -3,10 +3,6 @@ Imports MySql.Data.MySqlClient
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "Module-Level Declarations"
-
-#End Region
-
     Private Sub BuchungWiederholen(sender As System.Object, e As System.EventArgs) Handles btnBuchungWiederholen.Click
         Dim sqlconn As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try

@@ -5,10 +5,6 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
     Implements IMessageFilter
 
-#Region "Fields"
-
-#End Region
-
 #Region "Methods"
 
     ''' <summary>

@@ -3,13 +3,6 @@ Imports MySql.Data.MySqlClient
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "Felder, Objekte, Ansichten"
-
-#End Region
-
-#Region "ISSUES"
-
-
 #Region "Buchungen"
 
     ''' <summary>
@@ -418,8 +411,6 @@ Partial Public Class frmMain
             mySqlConn.Close()
         End Try
     End Sub
-
-#End Region
 
 #End Region
 

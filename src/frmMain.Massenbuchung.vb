@@ -5,10 +5,6 @@ Imports NOAH.Governikus
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "Components"
-
-#End Region
-
     ''' <summary>
     ''' Builds one direct-debit file from the visible rows of dgView and writes one booking row per
     ''' result. strCurrentlySelected must look like "&lt;prefix&gt;_&lt;number&gt;", with the prefix
