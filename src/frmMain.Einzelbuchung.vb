@@ -126,18 +126,18 @@ Partial Public Class frmMain
                     'Verbands-Mitgliedskonto erstellen
                     If table.StartsWith("verband") Then
 
-                        Dim dgRows As DataGridViewRow = dgView.SelectedRows(0)
+                        Dim zeile As DataGridViewRow = dgView.SelectedRows(0)
                         Dim zielkonto As New Banking.Konto
 
-                        zielkonto.intKundennummer = CLng(dgRows.Cells("id").Value)
-                        zielkonto.strInhaber = Banking.UmlauteErsetzen(dgRows.Cells("bank_inhaber").Value.ToString)
+                        zielkonto.intKundennummer = CLng(zeile.Cells("id").Value)
+                        zielkonto.strInhaber = Banking.UmlauteErsetzen(zeile.Cells("bank_inhaber").Value.ToString)
                         ' Names longer than 27 characters are cut off, not rejected.
                         If zielkonto.strInhaber.Length > 27 Then zielkonto.strInhaber = zielkonto.strInhaber.Substring(0, 27)
 
                         If formQuellbank.cmbVerfahren.SelectedIndex = 0 Then ' = SEPA
                             'BLZ --> BIC, Kontonummer --> IBAN
-                            zielkonto.intKontonummer = Banking.KtoBLZtoIBAN(CStr(dgRows.Cells("bank_konto").Value), CStr(dgRows.Cells("bank_blz").Value))
-                            zielkonto.intBLZ = Banking.BLZtoBIC(CStr(dgRows.Cells("bank_blz").Value), mySqlConn)
+                            zielkonto.intKontonummer = Banking.KtoBLZtoIBAN(CStr(zeile.Cells("bank_konto").Value), CStr(zeile.Cells("bank_blz").Value))
+                            zielkonto.intBLZ = Banking.BLZtoBIC(CStr(zeile.Cells("bank_blz").Value), mySqlConn)
 
                             'Prüfen, ob bereits abgebucht wurde
                             If PrüfeObBereitsAbgebucht(zielkonto, mySqlConn) Then
@@ -149,15 +149,15 @@ Partial Public Class frmMain
                             End If
                         Else
                             'Zielkonto = Mitgliedskonto
-                            zielkonto.intKontonummer = CStr(dgRows.Cells("bank_konto").Value)
-                            zielkonto.intBLZ = CStr(dgRows.Cells("bank_blz").Value)
+                            zielkonto.intKontonummer = CStr(zeile.Cells("bank_konto").Value)
+                            zielkonto.intBLZ = CStr(zeile.Cells("bank_blz").Value)
                         End If
 
                         'Buchungsdaten
-                        If Not dgRows.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
+                        If Not zeile.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
 
                             'As Datetime? für Invalid-Datum-Exception
-                            Dim date1 As DateTime? = CType(dgRows.Cells("sepa_unterrichtung").Value, DateTime?)
+                            Dim date1 As DateTime? = CType(zeile.Cells("sepa_unterrichtung").Value, DateTime?)
                             ' A null grid value has already been handled by the branch above, so
                             ' only real dates reach this conversion.
                             zielkonto.dtBenachrichtigungdatum = date1
@@ -171,7 +171,7 @@ Partial Public Class frmMain
                         zielkonto.intVerwaltungsgebühr = 0 'Immer 0 bei Verbandsmitgliedern
                         ' The additional contribution is already part of betrag. It is kept
                         ' separately in cents only so it can be stored in its own column.
-                        zielkonto.intZusatzbeitrag = CInt(dgRows.Cells("zusatzbeitrag").Value * 100)
+                        zielkonto.intZusatzbeitrag = CInt(zeile.Cells("zusatzbeitrag").Value * 100)
                         zielkonto.strVerwendungszweck = Banking.UmlauteErsetzen(formQuellbank.txtVerwendungszweck.Text)
 
                         'Einzufügen, damit die Daten im portierbaren Format für die DTAUS-Erzeugung vorliegen
@@ -198,12 +198,12 @@ Partial Public Class frmMain
                         End If
 
                         'Frage, ob Notiz angelegt werden soll
-                        Dim intNotiz As Boolean = False
+                        Dim blnNotizAnlegen As Boolean = False
                         ' Note creation is offered only when permission flag 0 is set. Otherwise
                         ' no note is written.
                         If Globales.blnPermissions(0) = True Then
                             If MsgBox("NOAH kann nun zu diesem Eintrag eine Notiz mit dem Betrag und Verwendungszweck in der Gruppe 'Lastschriften' des Notizmoduls anlegen." & vbNewLine & _
-                               "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = MsgBoxResult.Yes Then intNotiz = True
+                               "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = MsgBoxResult.Yes Then blnNotizAnlegen = True
                         End If
 
                         ' Every result writes a booking row, failures included, with `erfolgreich`
@@ -246,7 +246,7 @@ Partial Public Class frmMain
                             End If
 
                             'Notiz anlegen für Notizmodul 
-                            If intNotiz = True Then
+                            If blnNotizAnlegen = True Then
                                 cmd = New MySqlCommand("INSERT INTO notizen (`id`, `table`, `fremdschluessel`, `zeitpunkt`, `notiz`, `beschreibung`, `typ`) VALUES ('0', ?val1, ?val2, NOW(), ?val3, ?val4, '97')", mySqlConn)
                                 cmd.Parameters.AddWithValue("?val1", CStr(tableID))
                                 cmd.Parameters.AddWithValue("?val2", CStr(rueckgabe.ktoKunde.intKundennummer))
@@ -263,23 +263,23 @@ Partial Public Class frmMain
 
                     'Versicherungskonto erstellen
                     If table.StartsWith("versicherung") Then
-                        Dim lvItem As DataGridViewRow = dgView.SelectedRows(0)
+                        Dim zeile As DataGridViewRow = dgView.SelectedRows(0)
                         Dim zielkonto As New Banking.Konto
 
-                        zielkonto.intKundennummer = CLng(lvItem.Cells("id").Value)
-                        zielkonto.strInhaber = Banking.UmlauteErsetzen(lvItem.Cells("bank_inhaber").Value.ToString)
+                        zielkonto.intKundennummer = CLng(zeile.Cells("id").Value)
+                        zielkonto.strInhaber = Banking.UmlauteErsetzen(zeile.Cells("bank_inhaber").Value.ToString)
                         ' Names longer than 27 characters are cut off, not rejected.
                         If zielkonto.strInhaber.Length > 27 Then zielkonto.strInhaber = zielkonto.strInhaber.Substring(0, 27)
                         ' This recomputes the same cent value as betrag from the amount text.
                         zielkonto.intBetrag = CInt(formQuellbank.txtBetrag.Text * 100)
                         ' Fee in cents, e.g. 2.5 gives 250.
-                        zielkonto.intVerwaltungsgebühr = CLng(lvItem.Cells("verwaltungsgebuehr").Value * 100)
+                        zielkonto.intVerwaltungsgebühr = CLng(zeile.Cells("verwaltungsgebuehr").Value * 100)
                         zielkonto.strVerwendungszweck = Banking.UmlauteErsetzen(formQuellbank.txtVerwendungszweck.Text)
-                        zielkonto.intZusatzbeitrag = CInt(lvItem.Cells("zusatzbeitrag").Value * 100)
+                        zielkonto.intZusatzbeitrag = CInt(zeile.Cells("zusatzbeitrag").Value * 100)
 
-                        If Not lvItem.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
+                        If Not zeile.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
                             'As Datetime? für Invalid-Datum-Exception
-                            Dim date1 As DateTime? = CType(lvItem.Cells("sepa_unterrichtung").Value, DateTime?)
+                            Dim date1 As DateTime? = CType(zeile.Cells("sepa_unterrichtung").Value, DateTime?)
                             zielkonto.dtBenachrichtigungdatum = date1
                         Else
                             zielkonto.dtBenachrichtigungdatum = Nothing
@@ -287,8 +287,8 @@ Partial Public Class frmMain
 
                         If formQuellbank.cmbVerfahren.SelectedIndex = 0 Then 'SEPA
                             'BLZ --> BIC, Kontonummer --> IBAN
-                            zielkonto.intKontonummer = Banking.KtoBLZtoIBAN(CStr(lvItem.Cells("bank_konto").Value), CStr(lvItem.Cells("bank_blz").Value))
-                            zielkonto.intBLZ = Banking.BLZtoBIC(CStr(lvItem.Cells("bank_blz").Value), mySqlConn)
+                            zielkonto.intKontonummer = Banking.KtoBLZtoIBAN(CStr(zeile.Cells("bank_konto").Value), CStr(zeile.Cells("bank_blz").Value))
+                            zielkonto.intBLZ = Banking.BLZtoBIC(CStr(zeile.Cells("bank_blz").Value), mySqlConn)
 
                             'Prüfen, ob bereits abgebucht wurde
                             If PrüfeObBereitsAbgebucht(zielkonto, mySqlConn) Then
@@ -298,8 +298,8 @@ Partial Public Class frmMain
                             End If
                         Else
                             'Zielkonto = Mitgliedskonto
-                            zielkonto.intKontonummer = CStr(lvItem.Cells("bank_konto").Value)
-                            zielkonto.intBLZ = CStr(lvItem.Cells("bank_blz").Value)
+                            zielkonto.intKontonummer = CStr(zeile.Cells("bank_konto").Value)
+                            zielkonto.intBLZ = CStr(zeile.Cells("bank_blz").Value)
                         End If
 
                         'Einzufügen, damit die Daten im portierbaren Format für die DTAUS-Erzeugung vorliegen
@@ -324,10 +324,10 @@ Partial Public Class frmMain
                         End If
 
                         'Frage, ob Notiz angelegt werden soll
-                        Dim intNotiz As Boolean = False
+                        Dim blnNotizAnlegen As Boolean = False
                         If Globales.blnPermissions(0) = True Then
                             If MsgBox("NOAH kann nun zu diesem Eintrag eine Notiz mit dem Betrag und Verwendungszweck in der Gruppe 'Lastschriften' des Notizmoduls anlegen." & vbNewLine & _
-                               "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = MsgBoxResult.Yes Then intNotiz = True
+                               "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = MsgBoxResult.Yes Then blnNotizAnlegen = True
                         End If
 
                         For Each rueckgabe As Banking.KontoFeedback In dtausList
@@ -360,7 +360,7 @@ Partial Public Class frmMain
                             End If
 
                             'Notiz anlegen für Notizmodul 
-                            If intNotiz = True Then
+                            If blnNotizAnlegen = True Then
                                 cmd = New MySqlCommand("INSERT INTO notizen (`id`, `table`, `fremdschluessel`, `zeitpunkt`, `notiz`, `beschreibung`, `typ`) VALUES ('0', ?val1, ?val2, NOW(), ?val3, ?val4, '97')", mySqlConn)
                                 cmd.Parameters.AddWithValue("?val1", CStr(tableID))
                                 cmd.Parameters.AddWithValue("?val2", CStr(rueckgabe.ktoKunde.intKundennummer))
