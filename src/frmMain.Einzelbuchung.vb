@@ -95,8 +95,8 @@ Partial Public Class frmMain
                 If sql.Read Then 'Quellkonto-Daten definieren
                     Dim strKontonummer As String = CType(sql.Item("bank_konto"), String)
                     Dim strBLZ As String = CType(sql.Item("bank_blz"), String)
-                    Dim strInhaber As String = CType(sql.Item("bank_inhaber"), Object).ToString
-                    Dim strGläubigernummer As String = CType(sql.Item("sepa_idnummer"), Object).ToString
+                    Dim strInhaber As String = sql.Item("bank_inhaber").ToString
+                    Dim strGläubigernummer As String = sql.Item("sepa_idnummer").ToString
                     ' The reader must be closed before BLZtoBIC or any other command uses
                     ' mySqlConn, because Connector/NET allows only one open reader per connection.
                     sql.Close()
