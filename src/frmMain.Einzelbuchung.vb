@@ -157,10 +157,9 @@ Partial Public Class frmMain
                         If Not zeile.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
 
                             'As Datetime? für Invalid-Datum-Exception
-                            Dim date1 As DateTime? = CType(zeile.Cells("sepa_unterrichtung").Value, DateTime?)
                             ' A null grid value has already been handled by the branch above, so
                             ' only real dates reach this conversion.
-                            zielkonto.dtBenachrichtigungdatum = date1
+                            zielkonto.dtBenachrichtigungdatum = CType(zeile.Cells("sepa_unterrichtung").Value, DateTime?)
                         Else
                             zielkonto.dtBenachrichtigungdatum = Nothing
                         End If
@@ -279,8 +278,7 @@ Partial Public Class frmMain
 
                         If Not zeile.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
                             'As Datetime? für Invalid-Datum-Exception
-                            Dim date1 As DateTime? = CType(zeile.Cells("sepa_unterrichtung").Value, DateTime?)
-                            zielkonto.dtBenachrichtigungdatum = date1
+                            zielkonto.dtBenachrichtigungdatum = CType(zeile.Cells("sepa_unterrichtung").Value, DateTime?)
                         Else
                             zielkonto.dtBenachrichtigungdatum = Nothing
                         End If
