@@ -16,7 +16,7 @@ Partial Public Class frmMain
         Dim DBCon As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
         Try
 
-            Dim KontoAuswahl As String = strCurrentlySelected.Split("_").First
+            Dim Gruppenart As String = strCurrentlySelected.Split("_").First
 
             'SEPA/DTA-Datum lesen
             Dim ziel As New frmQuellbank
@@ -60,8 +60,8 @@ Partial Public Class frmMain
             ziel.lblBetrag2.Enabled = False
             ' Only verband rows take their purpose text from the dialog. Versicherung rows use
             ' their own verwendungszweck column.
-            ziel.txtVerwendungszweck.Enabled = KontoAuswahl.StartsWith("verband")
-            ziel.lblVerwendungszweck.Enabled = KontoAuswahl.StartsWith("verband")
+            ziel.txtVerwendungszweck.Enabled = Gruppenart.StartsWith("verband")
+            ziel.lblVerwendungszweck.Enabled = Gruppenart.StartsWith("verband")
 
             If ziel.ShowDialog = Windows.Forms.DialogResult.OK Then
                 StartLoading("Generieren...")
@@ -82,7 +82,7 @@ Partial Public Class frmMain
                 If DBReader.Read = True Then
 
                     Dim KontoNummer As String = DBReader.Item("bank_konto")
-                    Dim iBLZ As String = DBReader.Item("bank_blz")
+                    Dim sBLZ As String = DBReader.Item("bank_blz")
                     Dim sKontoInhaber As String = (DBReader.Item("bank_inhaber")).ToString
                     Dim sGläubiger As String = (DBReader.Item("sepa_idnummer")).ToString
                     ' Closed before BLZtoBIC below, because that call uses the same connection.
@@ -96,17 +96,17 @@ Partial Public Class frmMain
                     ' Index 0 of cmbVerfahren is SEPA and anything else is DTA. For SEPA, intBLZ
                     ' and intKontonummer hold the BIC and IBAN instead of BLZ and account number.
                     If ziel.cmbVerfahren.SelectedIndex = 0 Then
-                        FirmenKonto.intBLZ = Banking.BLZtoBIC(iBLZ, DBCon)
-                        FirmenKonto.intKontonummer = Banking.KtoBLZtoIBAN(KontoNummer, iBLZ)
+                        FirmenKonto.intBLZ = Banking.BLZtoBIC(sBLZ, DBCon)
+                        FirmenKonto.intKontonummer = Banking.KtoBLZtoIBAN(KontoNummer, sBLZ)
                     Else
-                        FirmenKonto.intBLZ = iBLZ
+                        FirmenKonto.intBLZ = sBLZ
                         FirmenKonto.intKontonummer = KontoNummer
                     End If
 #End Region
 
                     Dim KundenKonten As New List(Of Banking.Konto)
 
-                    If KontoAuswahl.StartsWith("verband") Then
+                    If Gruppenart.StartsWith("verband") Then
 #Region "Daten der Kunden für SEPA oder DTA aufbereiten (Tabelle 1+2)"
                         Dim KundenKonto As Banking.Konto
 
@@ -182,11 +182,11 @@ Partial Public Class frmMain
                         End If
 
                         ' Meldungen generieren für alle erfolgreichen Buchungsdurchläufe!
-                        Dim StorniereMitNotiz As Boolean = False
+                        Dim blnNotizAnlegen As Boolean = False
                         ' The note prompt appears only when the notes module permission is set,
                         ' and it is asked once for the whole run.
                         If blnPermissions(0) Then
-                            StorniereMitNotiz = MsgBox("NOAH kann nun zu jedem Eintrag eine Notiz mit dem Betrag und Verwendungszweck in der Gruppe 'Lastschriften' des Notizmoduls anlegen." & vbNewLine & "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = vbYes
+                            blnNotizAnlegen = MsgBox("NOAH kann nun zu jedem Eintrag eine Notiz mit dem Betrag und Verwendungszweck in der Gruppe 'Lastschriften' des Notizmoduls anlegen." & vbNewLine & "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = vbYes
                         End If
 
                         ' Every result gets a row, failed ones included, with erfolgreich 0 and
@@ -219,7 +219,7 @@ Partial Public Class frmMain
                             End If
 
                             ' Meldung in Notizfeld eintragen! (auch bei fehlgeschlagenen)
-                            If StorniereMitNotiz Then
+                            If blnNotizAnlegen Then
                                 ' The note is tied to the customer through ziel_id and the
                                 ' customer number, and its text carries the booking id.
                                 SQuery = New MySqlCommand("INSERT INTO notizen (`id`, `table`, `fremdschluessel`, `zeitpunkt`, `notiz`, `beschreibung`, `typ`) VALUES ('0', ?val1, ?val2, NOW(), ?val3, ?val4, '97')", DBCon)
@@ -236,7 +236,7 @@ Partial Public Class frmMain
 
 #End Region
 
-                    ElseIf KontoAuswahl.StartsWith("versicherung") Then
+                    ElseIf Gruppenart.StartsWith("versicherung") Then
 #Region "Daten der Kunden für SEPA oder DTA aufbereiten (Tabelle 3)"
                         ' Same flow as the verband branch, but amount, fee and purpose text all
                         ' come from the row.
@@ -308,9 +308,9 @@ Partial Public Class frmMain
                         End If
 
                         ' Meldungen generieren für alle erfolgreichen Buchungsdurchläufe!
-                        Dim StorniereMitNotiz As Boolean = False
+                        Dim blnNotizAnlegen As Boolean = False
                         If blnPermissions(0) Then
-                            StorniereMitNotiz = MsgBox("NOAH kann nun zu jedem Eintrag eine Notiz mit dem Betrag und Verwendungszweck in der Gruppe 'Lastschriften' des Notizmoduls anlegen." & vbNewLine & "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = vbYes
+                            blnNotizAnlegen = MsgBox("NOAH kann nun zu jedem Eintrag eine Notiz mit dem Betrag und Verwendungszweck in der Gruppe 'Lastschriften' des Notizmoduls anlegen." & vbNewLine & "Möchten Sie dies tun?", MsgBoxStyle.YesNo, "Das Notizmodul ist aktiviert!") = vbYes
                         End If
 
                         For Each Buchung In aBuchungen
@@ -339,7 +339,7 @@ Partial Public Class frmMain
                             End If
 
                             ' Meldung in Notizfeld eintragen! (auch bei fehlgeschlagenen)
-                            If StorniereMitNotiz Then
+                            If blnNotizAnlegen Then
                                 SQuery = New MySqlCommand("INSERT INTO notizen (`id`, `table`, `fremdschluessel`, `zeitpunkt`, `notiz`, `beschreibung`, `typ`) VALUES ('0', ?val1, ?val2, NOW(), ?val3, ?val4, '97')", DBCon)
                                 SQuery.Parameters.AddWithValue("?val1", ziel_id)
                                 SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.intKundennummer)
