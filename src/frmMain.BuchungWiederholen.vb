@@ -142,22 +142,22 @@ Partial Public Class frmMain
                     For Each result As Banking.KontoFeedback In feedback
                         ' Every feedback entry updates the same booking id, since only one booking
                         ' is in the list.
-                        Dim sqlx As New MySqlCommand("UPDATE `buchungen` SET `erfolgreich` = ?val4, `fehlermeldung` = ?val5, `datum` = current_date(), `zielkonto` = ?val6 WHERE `id` = ?id;", sqlconn)
-                        sqlx.Parameters.AddWithValue("?id", intTransaktionsID)
-                        sqlx.Parameters.AddWithValue("?val4", IIf(result.blnSuccess, "1", "0"))
-                        sqlx.Parameters.AddWithValue("?val5", result.strErrorMessage)
+                        Dim sqlBuchung As New MySqlCommand("UPDATE `buchungen` SET `erfolgreich` = ?val4, `fehlermeldung` = ?val5, `datum` = current_date(), `zielkonto` = ?val6 WHERE `id` = ?id;", sqlconn)
+                        sqlBuchung.Parameters.AddWithValue("?id", intTransaktionsID)
+                        sqlBuchung.Parameters.AddWithValue("?val4", IIf(result.blnSuccess, "1", "0"))
+                        sqlBuchung.Parameters.AddWithValue("?val5", result.strErrorMessage)
                         ' For SEPA this text holds the IBAN and BIC in the places labelled Konto
                         ' and BLZ.
-                        sqlx.Parameters.AddWithValue("?val6", konto.strInhaber & " (Konto " & konto.intKontonummer & " bei BLZ " & konto.intBLZ & ")")
-                        sqlx.ExecuteNonQuery()
+                        sqlBuchung.Parameters.AddWithValue("?val6", konto.strInhaber & " (Konto " & konto.intKontonummer & " bei BLZ " & konto.intBLZ & ")")
+                        sqlBuchung.ExecuteNonQuery()
 
                         ' Mandatsspeicher updaten
                         If fBank.cmbVerfahren.SelectedIndex = 0 And result.blnSuccess = True Then
                             ' Versuche, diese Transaktion einem SEPA-Mandat zuzuordnen
-                            Dim sqlz As New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", sqlconn)
-                            sqlz.Parameters.AddWithValue("?val1", result.ktoKunde.intKundennummer)
-                            sqlz.Parameters.AddWithValue("?val2", result.ktoKunde.intKontonummer)
-                            sqlz.ExecuteNonQuery()
+                            Dim sqlMandat As New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", sqlconn)
+                            sqlMandat.Parameters.AddWithValue("?val1", result.ktoKunde.intKundennummer)
+                            sqlMandat.Parameters.AddWithValue("?val2", result.ktoKunde.intKontonummer)
+                            sqlMandat.ExecuteNonQuery()
                         End If
                     Next
 
@@ -317,20 +317,20 @@ Partial Public Class frmMain
 
                     ' Ergebnisse in Datenbank aktualisieren
                     For a As Integer = 0 To feedback.Count - 1
-                        Dim sqlx As New MySqlCommand("UPDATE `buchungen` SET `erfolgreich` = ?val4, `fehlermeldung` = ?val5, `datum` = current_date(), `zielkonto` = ?val7 WHERE `id` = ?id;", sqlconn)
-                        sqlx.Parameters.AddWithValue("?id", ids(a))
-                        sqlx.Parameters.AddWithValue("?val4", IIf(feedback(a).blnSuccess, "1", "0"))
-                        sqlx.Parameters.AddWithValue("?val5", feedback(a).strErrorMessage)
-                        sqlx.Parameters.AddWithValue("?val7", konto.strInhaber & " (Konto " & konto.intKontonummer & " bei BLZ " & konto.intBLZ & ")")
-                        sqlx.ExecuteNonQuery()
+                        Dim sqlBuchung As New MySqlCommand("UPDATE `buchungen` SET `erfolgreich` = ?val4, `fehlermeldung` = ?val5, `datum` = current_date(), `zielkonto` = ?val7 WHERE `id` = ?id;", sqlconn)
+                        sqlBuchung.Parameters.AddWithValue("?id", ids(a))
+                        sqlBuchung.Parameters.AddWithValue("?val4", IIf(feedback(a).blnSuccess, "1", "0"))
+                        sqlBuchung.Parameters.AddWithValue("?val5", feedback(a).strErrorMessage)
+                        sqlBuchung.Parameters.AddWithValue("?val7", konto.strInhaber & " (Konto " & konto.intKontonummer & " bei BLZ " & konto.intBLZ & ")")
+                        sqlBuchung.ExecuteNonQuery()
 
                         ' Mandatsspeicher updaten
                         If fBank.cmbVerfahren.SelectedIndex = 0 And feedback(a).blnSuccess = True Then
                             ' Versuche, diese Transaktion einem SEPA-Mandat zuzuordnen
-                            Dim sqlz As New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", sqlconn)
-                            sqlz.Parameters.AddWithValue("?val1", feedback(a).ktoKunde.intKundennummer)
-                            sqlz.Parameters.AddWithValue("?val2", feedback(a).ktoKunde.intKontonummer)
-                            sqlz.ExecuteNonQuery()
+                            Dim sqlMandat As New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", sqlconn)
+                            sqlMandat.Parameters.AddWithValue("?val1", feedback(a).ktoKunde.intKundennummer)
+                            sqlMandat.Parameters.AddWithValue("?val2", feedback(a).ktoKunde.intKontonummer)
+                            sqlMandat.ExecuteNonQuery()
                         End If
                     Next
 
@@ -463,7 +463,7 @@ Partial Public Class frmMain
                 If headr = -1 Or Not headr = hti.ColumnIndex Then
                     If Not hti.ColumnIndex = -1 Then
                         Dim col As String = dgBuchungen.Columns(hti.ColumnIndex).Name
-                        Dim uunerledigt As Boolean = False
+                        Dim erledigt As Boolean = False
 
                         ' The panel must hold only TextBoxes; any other control would make this
                         ' loop throw an InvalidCastException.
@@ -471,12 +471,12 @@ Partial Public Class frmMain
                             If ctrl.Tag = col Then
                                 ctrl.Left = hti.ColumnX
                                 ctrl.Width = dgBuchungen.Columns(hti.ColumnIndex).Width
-                                uunerledigt = True
+                                erledigt = True
                             End If
                             ' A box is hidden whenever its column is not displayed, for example
                             ' when scrolled out of view.
                             ctrl.Visible = SpalteGezeigt(dgBuchungen, ctrl.Tag) ' Mono: statt Displayed
-                            If uunerledigt Then Exit For
+                            If erledigt Then Exit For
                         Next
                         headr = hti.ColumnIndex
                     End If
