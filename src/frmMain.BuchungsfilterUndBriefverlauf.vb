@@ -96,11 +96,11 @@ Partial Public Class frmMain
             ' items are tagged "verband_<id>" or "versicherung_<id>". If no row matches, ExecuteScalar
             ' returns Nothing and CInt turns it into 0.
             If strCurrentlySelected.StartsWith("verband") Then
-                Dim strVerbandID As Integer = CInt((New MySqlCommand("SELECT verband_id FROM verbandsmitglieder WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
+                Dim intVerbandID As Integer = CInt((New MySqlCommand("SELECT verband_id FROM verbandsmitglieder WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
 
                 'Aktuelles Panel filtern
                 For Each it As RibbonItem In cmbSelect.DropDownItems
-                    If it.Tag = "verband_" & strVerbandID Then
+                    If it.Tag = "verband_" & intVerbandID Then
                         ' Clicking the item loads that group. Only after that does FilterID narrow it
                         ' down to the entry. If no item matches, the group is not switched, but
                         ' FilterID still runs.
@@ -114,11 +114,11 @@ Partial Public Class frmMain
                 FilterID(intFremdschluessel, pnlFilters)
 
             ElseIf strCurrentlySelected.StartsWith("versicherung") Then
-                Dim strVersicherungID As Integer = CInt((New MySqlCommand("SELECT versicherungs_id FROM versicherungsnehmer WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
+                Dim intVersicherungID As Integer = CInt((New MySqlCommand("SELECT versicherungs_id FROM versicherungsnehmer WHERE id = '" & intFremdschluessel & "'", selectionCon).ExecuteScalar))
 
                 'Aktuelles Panel filtern
                 For Each it As RibbonItem In cmbSelect.DropDownItems
-                    If it.Tag = "versicherung_" & strVersicherungID Then
+                    If it.Tag = "versicherung_" & intVersicherungID Then
                         CType(it, RibbonButton).OnClick(Nothing)
                         cmbSelect.Text = it.Text
                         Exit For
