@@ -62,7 +62,7 @@ Partial Public Class frmMain
                 Dim sExtension As String = "*." & dbIcons("extension")
                 ' &H110 combines SHGFI_ICON and SHGFI_USEFILEATTRIBUTES, so the icon is looked up
                 ' from the extension alone and no file named "*.ext" has to exist.
-                Dim nResutl As IntPtr = GetFiletypeIcon.SHGetFileInfo(sExtension, 0, ShInfo, Marshal.SizeOf(ShInfo), &H110)
+                Dim nErgebnis As IntPtr = GetFiletypeIcon.SHGetFileInfo(sExtension, 0, ShInfo, Marshal.SizeOf(ShInfo), &H110)
                 Dim icoFiletype As Icon = Icon.FromHandle(ShInfo.hIcon)
                 ' The key must match the ImageKey built below, or the entry is shown without an
                 ' icon.
@@ -152,8 +152,8 @@ Partial Public Class frmMain
                     ' only longSizeOf bytes are written to the file.
                     Dim bytes(longSizeOf) As Byte
                     dbReader.GetBytes(0, 0, bytes, 0, CInt(longSizeOf))
-                    Dim intTmnummer As Integer = GetNextFreeTempFileNumber(lvVorlagen.SelectedItems(0).SubItems(1).Tag)
-                    Dim Dokument As String = My.Application.Info.DirectoryPath & "\temp\tmp" & Format(intTmnummer, "000") & "." & lvVorlagen.SelectedItems(0).SubItems(1).Tag
+                    Dim intTempnummer As Integer = GetNextFreeTempFileNumber(lvVorlagen.SelectedItems(0).SubItems(1).Tag)
+                    Dim Dokument As String = My.Application.Info.DirectoryPath & "\temp\tmp" & Format(intTempnummer, "000") & "." & lvVorlagen.SelectedItems(0).SubItems(1).Tag
                     Dim output As New FileStream(Dokument, FileMode.OpenOrCreate)
                     output.Write(bytes, 0, CInt(longSizeOf))
                     output.Close()
