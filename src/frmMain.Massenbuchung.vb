@@ -45,12 +45,12 @@ Partial Public Class frmMain
 
             ' Written as the `table` value of notes: 1 for verband, 3 for versicherung, 0 if
             ' neither prefix matches.
-            Dim ziel_id As Integer = 0
+            Dim tableID As Integer = 0
 
             If strCurrentlySelected.StartsWith("verband") Then
-                ziel_id = 1
+                tableID = 1
             ElseIf strCurrentlySelected.StartsWith("versicherung") Then
-                ziel_id = 3
+                tableID = 3
             End If
 
             ' Diese Elemente sollen nicht angezeigt werden
@@ -220,10 +220,10 @@ Partial Public Class frmMain
 
                             ' Meldung in Notizfeld eintragen! (auch bei fehlgeschlagenen)
                             If blnNotizAnlegen Then
-                                ' The note is tied to the customer through ziel_id and the
+                                ' The note is tied to the customer through tableID and the
                                 ' customer number, and its text carries the booking id.
                                 SQuery = New MySqlCommand("INSERT INTO notizen (`id`, `table`, `fremdschluessel`, `zeitpunkt`, `notiz`, `beschreibung`, `typ`) VALUES ('0', ?val1, ?val2, NOW(), ?val3, ?val4, '97')", DBCon)
-                                SQuery.Parameters.AddWithValue("?val1", ziel_id)
+                                SQuery.Parameters.AddWithValue("?val1", tableID)
                                 SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.intKundennummer)
                                 SQuery.Parameters.AddWithValue("?val3", "#BUCHUNG" & BuchungsID)
                                 ' Concatenating the Double uses the current culture, so 14.5 may
@@ -341,7 +341,7 @@ Partial Public Class frmMain
                             ' Meldung in Notizfeld eintragen! (auch bei fehlgeschlagenen)
                             If blnNotizAnlegen Then
                                 SQuery = New MySqlCommand("INSERT INTO notizen (`id`, `table`, `fremdschluessel`, `zeitpunkt`, `notiz`, `beschreibung`, `typ`) VALUES ('0', ?val1, ?val2, NOW(), ?val3, ?val4, '97')", DBCon)
-                                SQuery.Parameters.AddWithValue("?val1", ziel_id)
+                                SQuery.Parameters.AddWithValue("?val1", tableID)
                                 SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.intKundennummer)
                                 SQuery.Parameters.AddWithValue("?val3", "#BUCHUNG" & BuchungsID)
                                 SQuery.Parameters.AddWithValue("?val4", Buchung.ktoKunde.intBetrag / 100 & " EUR - " & Banking.UmlauteErsetzen(Buchung.ktoKunde.strVerwendungszweck))
