@@ -9,9 +9,6 @@ Imports MySql.Data
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-#Region "Globale Variablen"
-#End Region
-
 #Region "HandleMenus und Mailing"
     Private Sub MailingVerlauf(sender As Object, e As EventArgs) Handles btnEmailliste.Click
         Dim myConnection As New MySqlConnection("Database=" & sDatenbank & ";Data Source=" & sHost & ";Port=" & sPort & ";User Id=" & sUsername & ";Password=" & sPasswort & ";Compress=true")
