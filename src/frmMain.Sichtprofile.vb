@@ -194,13 +194,13 @@ Partial Public Class frmMain
                     cmbSortDir.SelectedIndex = 1
                 End If
 
-                Dim dsssd As ListViewItem
+                Dim objFeld As ListViewItem
                 ' Positions are read back from 0 to Count - 1. They must therefore be 0 to n-1
-                ' without gaps. A missing position leaves dsssd as Nothing for that slot.
+                ' without gaps. A missing position leaves objFeld as Nothing for that slot.
                 For y = 0 To dicReihenfolge.Count - 1
-                    dsssd = Nothing
-                    dicReihenfolge.TryGetValue(y, dsssd)
-                    lvSPFelder.Items.Add(dsssd)
+                    objFeld = Nothing
+                    dicReihenfolge.TryGetValue(y, objFeld)
+                    lvSPFelder.Items.Add(objFeld)
                 Next
 
             ElseIf ItemTag.Tabellentyp = "versicherung" Then
@@ -255,11 +255,11 @@ Partial Public Class frmMain
                     cmbSortDir.SelectedIndex = 1
                 End If
 
-                Dim dsssd As ListViewItem
+                Dim objFeld As ListViewItem
                 For y = 0 To dicReihenfolge.Count - 1
-                    dsssd = Nothing
-                    dicReihenfolge.TryGetValue(y, dsssd)
-                    lvSPFelder.Items.Add(dsssd)
+                    objFeld = Nothing
+                    dicReihenfolge.TryGetValue(y, objFeld)
+                    lvSPFelder.Items.Add(objFeld)
                 Next
 
 
@@ -315,11 +315,11 @@ Partial Public Class frmMain
                     cmbSortDir.SelectedIndex = 1
                 End If
 
-                Dim dsssd As ListViewItem
+                Dim objFeld As ListViewItem
                 For y = 0 To dicReihenfolge.Count - 1
-                    dsssd = Nothing
-                    dicReihenfolge.TryGetValue(y, dsssd)
-                    lvSPFelder.Items.Add(dsssd)
+                    objFeld = Nothing
+                    dicReihenfolge.TryGetValue(y, objFeld)
+                    lvSPFelder.Items.Add(objFeld)
                 Next
 
 
