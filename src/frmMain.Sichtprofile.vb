@@ -143,7 +143,7 @@ Partial Public Class frmMain
                 Dim dicReihenfolge As New Dictionary(Of Integer, ListViewItem)
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
-                Dim txtFilter As String
+                Dim strFilterWert As String
                 Dim newFilter As ListViewItem.ListViewSubItem
                 Dim newSort As String()
                 For x = 0 To Globales.strVerbandFelder.Count - 1
@@ -151,13 +151,13 @@ Partial Public Class frmMain
                     cmbFelder.Items.Add(Globales.strVerbandFelder(x))
 
                     ' Filter auslesen
-                    txtFilter = ""
+                    strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         ' The last entry whose name before the first "=" is the internal name wins,
                         ' so "email_aktiv=1" is not read as a filter of email. Substring skips the
                         ' name plus the "=", so for an internal name abc the entry "abc=x1" yields "x1".
                         If strFilterFeld.Trim.StartsWith(Globales.strVerbandFelderIntern(x) & "=") Then
-                            txtFilter = strFilterFeld.Trim.Substring(Globales.strVerbandFelderIntern(x).Length + 1)
+                            strFilterWert = strFilterFeld.Trim.Substring(Globales.strVerbandFelderIntern(x).Length + 1)
                         End If
                     Next
 
@@ -165,7 +165,7 @@ Partial Public Class frmMain
                     newItem.Tag = Globales.strVerbandFelderIntern(x)
                     newFilter = New ListViewItem.ListViewSubItem
                     newFilter.Name = "Filter"
-                    newFilter.Text = txtFilter
+                    newFilter.Text = strFilterWert
                     ' The Tag keeps the field's index in the master list. The user can reorder the
                     ' list with FeldNachOben/FeldNachUnten, and SichtprofilSpeichern uses this
                     ' index to map each row back to its field.
@@ -215,7 +215,7 @@ Partial Public Class frmMain
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
                 Dim strFilterFelder() As String
-                Dim txtFilter As String
+                Dim strFilterWert As String
                 Dim newFilter As ListViewItem.ListViewSubItem
                 Dim newSort As String()
                 For x = 0 To Globales.strVersicherungFelder.Count - 1
@@ -224,10 +224,10 @@ Partial Public Class frmMain
 
                     ' Filter auslesen
                     strFilterFelder = ItemTag.SpaltenFilter.Split(";")
-                    txtFilter = ""
+                    strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         If strFilterFeld.Trim.StartsWith(Globales.strVersicherungFelderIntern(x) & "=") Then
-                            txtFilter = strFilterFeld.Trim.Substring(Globales.strVersicherungFelderIntern(x).Length + 1)
+                            strFilterWert = strFilterFeld.Trim.Substring(Globales.strVersicherungFelderIntern(x).Length + 1)
                         End If
                     Next
 
@@ -235,7 +235,7 @@ Partial Public Class frmMain
                     newItem.Tag = Globales.strVersicherungFelderIntern(x)
                     newFilter = New ListViewItem.ListViewSubItem
                     newFilter.Name = "Filter"
-                    newFilter.Text = txtFilter
+                    newFilter.Text = strFilterWert
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
@@ -275,7 +275,7 @@ Partial Public Class frmMain
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
                 Dim strFilterFelder() As String
-                Dim txtFilter As String
+                Dim strFilterWert As String
                 Dim newFilter As ListViewItem.ListViewSubItem
                 Dim newSort As String()
                 For x = 0 To Globales.strMailingFelder.Count - 1
@@ -284,10 +284,10 @@ Partial Public Class frmMain
 
                     ' Filter auslesen
                     strFilterFelder = ItemTag.SpaltenFilter.Split(";")
-                    txtFilter = ""
+                    strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         If strFilterFeld.Trim.StartsWith(Globales.strMailingFelderIntern(x) & "=") Then
-                            txtFilter = strFilterFeld.Trim.Substring(Globales.strMailingFelderIntern(x).Length + 1)
+                            strFilterWert = strFilterFeld.Trim.Substring(Globales.strMailingFelderIntern(x).Length + 1)
                         End If
                     Next
 
@@ -295,7 +295,7 @@ Partial Public Class frmMain
                     newItem.Tag = Globales.strMailingFelderIntern(x)
                     newFilter = New ListViewItem.ListViewSubItem
                     newFilter.Name = "Filter"
-                    newFilter.Text = txtFilter
+                    newFilter.Text = strFilterWert
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
