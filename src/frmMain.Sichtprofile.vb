@@ -128,10 +128,10 @@ Partial Public Class frmMain
             gbAnsichtsprofil.Enabled = True
 
             ' Sichtprofil auswählen und Felder auflisten
-            Dim ItemTag As SichtProfil = lvSichtprofile.SelectedItems(0)
+            Dim objProfil As SichtProfil = lvSichtprofile.SelectedItems(0)
             ' The three branches differ only in the label and in which Globales field lists they
             ' use. A change to how profiles are parsed has to be made in all three.
-            If ItemTag.Tabellentyp = "verband" Then
+            If objProfil.Tabellentyp = "verband" Then
 
                 lblTabellentyp.Text = "Mitgliedergruppe"
 
@@ -139,7 +139,7 @@ Partial Public Class frmMain
                 lvSPFelder.Items.Clear()
 
                 ' Ausgabe vorbereiten
-                Dim strFilterFelder() As String = ItemTag.SpaltenFilter.Split(";")
+                Dim strFilterFelder() As String = objProfil.SpaltenFilter.Split(";")
                 Dim dicReihenfolge As New Dictionary(Of Integer, ListViewItem)
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
@@ -172,7 +172,7 @@ Partial Public Class frmMain
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
-                    If ItemTag.SpaltenSichtbar.Substring(x, 1) = "1" Then
+                    If objProfil.SpaltenSichtbar.Substring(x, 1) = "1" Then
                         newItem.Checked = True
                     End If
 
@@ -180,13 +180,13 @@ Partial Public Class frmMain
                     ' that field's display position. For example, "020001" puts field 0 third,
                     ' field 1 first and field 2 second. The string key is converted to the Integer
                     ' key, so "02" becomes 2. Two fields with the same position make Add throw.
-                    dicReihenfolge.Add(ItemTag.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
+                    dicReihenfolge.Add(objProfil.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
 
                 Next
 
                 ' The part before "-" is converted to the field index for cmbFelder. Any direction
                 ' other than "asc" selects descending.
-                newSort = ItemTag.Sortierung.Split("-")
+                newSort = objProfil.Sortierung.Split("-")
                 cmbFelder.SelectedIndex = newSort(0)
                 If newSort(1) = "asc" Then
                     cmbSortDir.SelectedIndex = 0
@@ -203,7 +203,7 @@ Partial Public Class frmMain
                     lvSPFelder.Items.Add(objFeld)
                 Next
 
-            ElseIf ItemTag.Tabellentyp = "versicherung" Then
+            ElseIf objProfil.Tabellentyp = "versicherung" Then
 
                 lblTabellentyp.Text = "Beitragsgruppe"
 
@@ -223,7 +223,7 @@ Partial Public Class frmMain
                     cmbFelder.Items.Add(Globales.strVersicherungFelder(x))
 
                     ' Filter auslesen
-                    strFilterFelder = ItemTag.SpaltenFilter.Split(";")
+                    strFilterFelder = objProfil.SpaltenFilter.Split(";")
                     strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         If strFilterFeld.Trim.StartsWith(Globales.strVersicherungFelderIntern(x) & "=") Then
@@ -239,15 +239,15 @@ Partial Public Class frmMain
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
-                    If ItemTag.SpaltenSichtbar.Substring(x, 1) = "1" Then
+                    If objProfil.SpaltenSichtbar.Substring(x, 1) = "1" Then
                         newItem.Checked = True
                     End If
 
-                    dicReihenfolge.Add(ItemTag.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
+                    dicReihenfolge.Add(objProfil.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
 
                 Next
 
-                newSort = ItemTag.Sortierung.Split("-")
+                newSort = objProfil.Sortierung.Split("-")
                 cmbFelder.SelectedIndex = newSort(0)
                 If newSort(1) = "asc" Then
                     cmbSortDir.SelectedIndex = 0
@@ -263,7 +263,7 @@ Partial Public Class frmMain
                 Next
 
 
-            ElseIf ItemTag.Tabellentyp = "mailingliste" Then
+            ElseIf objProfil.Tabellentyp = "mailingliste" Then
 
                 lblTabellentyp.Text = "Mailingliste"
 
@@ -283,7 +283,7 @@ Partial Public Class frmMain
                     cmbFelder.Items.Add(Globales.strMailingFelder(x))
 
                     ' Filter auslesen
-                    strFilterFelder = ItemTag.SpaltenFilter.Split(";")
+                    strFilterFelder = objProfil.SpaltenFilter.Split(";")
                     strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         If strFilterFeld.Trim.StartsWith(Globales.strMailingFelderIntern(x) & "=") Then
@@ -299,15 +299,15 @@ Partial Public Class frmMain
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
-                    If ItemTag.SpaltenSichtbar.Substring(x, 1) = "1" Then
+                    If objProfil.SpaltenSichtbar.Substring(x, 1) = "1" Then
                         newItem.Checked = True
                     End If
 
-                    dicReihenfolge.Add(ItemTag.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
+                    dicReihenfolge.Add(objProfil.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
 
                 Next
 
-                newSort = ItemTag.Sortierung.Split("-")
+                newSort = objProfil.Sortierung.Split("-")
                 cmbFelder.SelectedIndex = newSort(0)
                 If newSort(1) = "asc" Then
                     cmbSortDir.SelectedIndex = 0
