@@ -99,14 +99,14 @@ Partial Public Class frmMain
                     ' The Tag of each attachment item is what is passed on for sending.
                     liNotizenAnhanglisteHilfsliste.Add(CType(item, ListViewItem).Tag)
                 Next
-                ' Despite its name, this variable holds the message body from txtEmail, including
+                ' This variable holds the message body from txtEmail, including
                 ' the prefilled signature.
-                Dim strVersenderAdresse = frmEmail.txtEmail.Text
+                Dim strNachricht = frmEmail.txtEmail.Text
 
                 ' The returned value is stored in the empfaenger column of the history. Only a
                 ' value of 1 produces the success message further down. The conversion to Integer
                 ' throws if the value exceeds the Integer range.
-                Dim MailInsertResult As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strVersenderAdresse, liNotizenAnhanglisteHilfsliste, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
+                Dim MailInsertResult As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strNachricht, liNotizenAnhanglisteHilfsliste, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
                 Dim intMailInsertResult As Integer = MailInsertResult
 
                 ' Inserting id 0 lets MySQL assign the next auto-increment id, which
@@ -117,7 +117,7 @@ Partial Public Class frmMain
                 cmd.Parameters.AddWithValue("?val1", frmEmail.txtSubject.Text.Replace("€", "xxEUROxx"))
                 cmd.Parameters.AddWithValue("?val2", intMailInsertResult)
                 cmd.Parameters.AddWithValue("?val3", strEmpfaenger)
-                cmd.Parameters.AddWithValue("?val4", strVersenderAdresse.Replace("€", "xxEUROxx"))
+                cmd.Parameters.AddWithValue("?val4", strNachricht.Replace("€", "xxEUROxx"))
                 cmd.Parameters.AddWithValue("?val5", strCurrentlySelected)
                 cmd.Parameters.AddWithValue("?val6", strFilters.ToString)
                 cmd.ExecuteNonQuery()
