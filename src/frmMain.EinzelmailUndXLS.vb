@@ -94,10 +94,10 @@ Partial Public Class frmMain
                     liErhalterIDs.Add(dgView.SelectedRows(0).Cells("id").Value.ToString)
                 End If
 
-                Dim liNotizenAnhanglisteHilfsliste As New List(Of String)
+                Dim liAnhänge As New List(Of String)
                 For Each item In frmEmail.lvAttachments.Items
                     ' The Tag of each attachment item is what is passed on for sending.
-                    liNotizenAnhanglisteHilfsliste.Add(CType(item, ListViewItem).Tag)
+                    liAnhänge.Add(CType(item, ListViewItem).Tag)
                 Next
                 ' This variable holds the message body from txtEmail, including
                 ' the prefilled signature.
@@ -106,7 +106,7 @@ Partial Public Class frmMain
                 ' The returned value is stored in the empfaenger column of the history. Only a
                 ' value of 1 produces the success message further down. The conversion to Integer
                 ' throws if the value exceeds the Integer range.
-                Dim MailInsertResult As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strNachricht, liNotizenAnhanglisteHilfsliste, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
+                Dim MailInsertResult As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strNachricht, liAnhänge, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
                 Dim intMailInsertResult As Integer = MailInsertResult
 
                 ' Inserting id 0 lets MySQL assign the next auto-increment id, which

@@ -304,10 +304,10 @@ Partial Public Class frmMain
                     Next
                 End If
 
-                Dim list As New List(Of String)
+                Dim liAnhänge As New List(Of String)
 
                 For Each item In mailsender.lvAttachments.Items
-                    list.Add(CType(item, ListViewItem).Tag)
+                    liAnhänge.Add(CType(item, ListViewItem).Tag)
                 Next
 
                 If empfänger.Count > 0 Then
@@ -319,7 +319,7 @@ Partial Public Class frmMain
                     ' only serves the non-empty check and the count in the log. The returned sent
                     ' may be lower than empfänger.Count.
                     Dim sent As Integer = Mailing.SendMassMail(mailsender.txtSender.Text, mailsender.txtReplyto.Text, mailsender.txtSubject.Text, emailtext, _
-                                                               list, dgView, False, AddressOf CallBackProgressBar, mailsender.chkSelfsend.Checked, "")
+                                                               liAnhänge, dgView, False, AddressOf CallBackProgressBar, mailsender.chkSelfsend.Checked, "")
 
                     ' With id '0', MySQL assigns the next auto-increment value, which
                     ' LastInsertedId then reads.
