@@ -106,8 +106,8 @@ Partial Public Class frmMain
                 ' The returned value is stored in the empfaenger column of the history. Only a
                 ' value of 1 produces the success message further down. The conversion to Integer
                 ' throws if the value exceeds the Integer range.
-                Dim MailInsertResult As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strNachricht, liAnhänge, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
-                Dim intMailInsertResult As Integer = MailInsertResult
+                Dim lngGesendet As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strNachricht, liAnhänge, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
+                Dim intGesendet As Integer = lngGesendet
 
                 ' Inserting id 0 lets MySQL assign the next auto-increment id, which
                 ' LastInsertedId then returns.
@@ -115,7 +115,7 @@ Partial Public Class frmMain
                 ' The euro sign is stored as "xxEUROxx" in subject and body. The recipient text is
                 ' stored as typed.
                 cmd.Parameters.AddWithValue("?val1", frmEmail.txtSubject.Text.Replace("€", "xxEUROxx"))
-                cmd.Parameters.AddWithValue("?val2", intMailInsertResult)
+                cmd.Parameters.AddWithValue("?val2", intGesendet)
                 cmd.Parameters.AddWithValue("?val3", strEmpfaenger)
                 cmd.Parameters.AddWithValue("?val4", strNachricht.Replace("€", "xxEUROxx"))
                 cmd.Parameters.AddWithValue("?val5", strCurrentlySelected)
@@ -154,7 +154,7 @@ Partial Public Class frmMain
                     End If
                 End If
 
-                If intMailInsertResult = 1 Then
+                If intGesendet = 1 Then
                     SysInfo.AddMessage("Email erfolgreich an Empfänger gesendet.", FehlerStatus.OK, "")
                     SystemLogEntry("Einzelemail gesendet")
                 End If
