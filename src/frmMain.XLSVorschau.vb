@@ -413,7 +413,7 @@ Partial Public Class frmMain
         StartLoading("Prüfen...")
 
         'Tabelle prüfen
-        Dim FehlerListe As List(Of MSExcel.FehlerReport) = MSExcel.TabellePrüfenMitglieder(Me.txtXLSPfad.Text, DirectCast(Me.gbImportMitglieder.Controls, Control.ControlCollection), chkXLSImportMitgliederIBAN.Checked)
+        Dim FehlerListe As List(Of MSExcel.FehlerReport) = MSExcel.TabellePrüfenMitglieder(Me.txtXLSPfad.Text, Me.gbImportMitglieder.Controls, chkXLSImportMitgliederIBAN.Checked)
 
         EndLoading(Globales.FehlerStatus.Laden)
 
