@@ -256,9 +256,9 @@ Partial Public Class frmMain
                 dbConnection.Close()
                 If bytes IsNot Nothing Then
                     Dim strExtension As String = dgBriefe.Rows(e.RowIndex).Cells("extension").Value.ToString
-                    Dim Dokument As String = My.Application.Info.DirectoryPath & "\temp\tmp" & Format(GetNextFreeTempFileNumber(strExtension), "000") & "." & strExtension
-                    File.WriteAllBytes(Dokument, CType(bytes, Byte()))
-                    MSWord.VorlagenVorschau(Dokument)
+                    Dim strDokument As String = My.Application.Info.DirectoryPath & "\temp\tmp" & Format(GetNextFreeTempFileNumber(strExtension), "000") & "." & strExtension
+                    File.WriteAllBytes(strDokument, CType(bytes, Byte()))
+                    MSWord.VorlagenVorschau(strDokument)
                 End If
             End If
         Catch ex As Exception
