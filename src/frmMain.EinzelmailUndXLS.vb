@@ -94,20 +94,20 @@ Partial Public Class frmMain
                     liErhalterIDs.Add(dgView.SelectedRows(0).Cells("id").Value.ToString)
                 End If
 
-                Dim liNotizenAnhanglisteHilfsliste As New List(Of String)
+                Dim liAnhänge As New List(Of String)
                 For Each item In frmEmail.lvAttachments.Items
                     ' The Tag of each attachment item is what is passed on for sending.
-                    liNotizenAnhanglisteHilfsliste.Add(CType(item, ListViewItem).Tag)
+                    liAnhänge.Add(CType(item, ListViewItem).Tag)
                 Next
-                ' Despite its name, this variable holds the message body from txtEmail, including
+                ' This variable holds the message body from txtEmail, including
                 ' the prefilled signature.
-                Dim strVersenderAdresse = frmEmail.txtEmail.Text
+                Dim strNachricht = frmEmail.txtEmail.Text
 
                 ' The returned value is stored in the empfaenger column of the history. Only a
                 ' value of 1 produces the success message further down. The conversion to Integer
                 ' throws if the value exceeds the Integer range.
-                Dim MailInsertResult As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strVersenderAdresse, liNotizenAnhanglisteHilfsliste, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
-                Dim intMailInsertResult As Integer = MailInsertResult
+                Dim lngGesendet As Long = Mailing.SendMassMail(frmEmail.txtSender.Text, frmEmail.txtReplyto.Text, frmEmail.txtSubject.Text, strNachricht, liAnhänge, dgView, True, AddressOf CallBackProgressBar, frmEmail.chkSelfsend.Checked, strEmpfaenger)
+                Dim intGesendet As Integer = lngGesendet
 
                 ' Inserting id 0 lets MySQL assign the next auto-increment id, which
                 ' LastInsertedId then returns.
@@ -115,9 +115,9 @@ Partial Public Class frmMain
                 ' The euro sign is stored as "xxEUROxx" in subject and body. The recipient text is
                 ' stored as typed.
                 cmd.Parameters.AddWithValue("?val1", frmEmail.txtSubject.Text.Replace("€", "xxEUROxx"))
-                cmd.Parameters.AddWithValue("?val2", intMailInsertResult)
+                cmd.Parameters.AddWithValue("?val2", intGesendet)
                 cmd.Parameters.AddWithValue("?val3", strEmpfaenger)
-                cmd.Parameters.AddWithValue("?val4", strVersenderAdresse.Replace("€", "xxEUROxx"))
+                cmd.Parameters.AddWithValue("?val4", strNachricht.Replace("€", "xxEUROxx"))
                 cmd.Parameters.AddWithValue("?val5", strCurrentlySelected)
                 cmd.Parameters.AddWithValue("?val6", strFilters.ToString)
                 cmd.ExecuteNonQuery()
@@ -154,7 +154,7 @@ Partial Public Class frmMain
                     End If
                 End If
 
-                If intMailInsertResult = 1 Then
+                If intGesendet = 1 Then
                     SysInfo.AddMessage("Email erfolgreich an Empfänger gesendet.", FehlerStatus.OK, "")
                     SystemLogEntry("Einzelemail gesendet")
                 End If

@@ -128,10 +128,10 @@ Partial Public Class frmMain
             gbAnsichtsprofil.Enabled = True
 
             ' Sichtprofil auswählen und Felder auflisten
-            Dim ItemTag As SichtProfil = lvSichtprofile.SelectedItems(0)
+            Dim objProfil As SichtProfil = lvSichtprofile.SelectedItems(0)
             ' The three branches differ only in the label and in which Globales field lists they
             ' use. A change to how profiles are parsed has to be made in all three.
-            If ItemTag.Tabellentyp = "verband" Then
+            If objProfil.Tabellentyp = "verband" Then
 
                 lblTabellentyp.Text = "Mitgliedergruppe"
 
@@ -139,11 +139,11 @@ Partial Public Class frmMain
                 lvSPFelder.Items.Clear()
 
                 ' Ausgabe vorbereiten
-                Dim strFilterFelder() As String = ItemTag.SpaltenFilter.Split(";")
+                Dim strFilterFelder() As String = objProfil.SpaltenFilter.Split(";")
                 Dim dicReihenfolge As New Dictionary(Of Integer, ListViewItem)
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
-                Dim txtFilter As String
+                Dim strFilterWert As String
                 Dim newFilter As ListViewItem.ListViewSubItem
                 Dim newSort As String()
                 For x = 0 To Globales.strVerbandFelder.Count - 1
@@ -151,13 +151,13 @@ Partial Public Class frmMain
                     cmbFelder.Items.Add(Globales.strVerbandFelder(x))
 
                     ' Filter auslesen
-                    txtFilter = ""
+                    strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         ' The last entry whose name before the first "=" is the internal name wins,
                         ' so "email_aktiv=1" is not read as a filter of email. Substring skips the
                         ' name plus the "=", so for an internal name abc the entry "abc=x1" yields "x1".
                         If strFilterFeld.Trim.StartsWith(Globales.strVerbandFelderIntern(x) & "=") Then
-                            txtFilter = strFilterFeld.Trim.Substring(Globales.strVerbandFelderIntern(x).Length + 1)
+                            strFilterWert = strFilterFeld.Trim.Substring(Globales.strVerbandFelderIntern(x).Length + 1)
                         End If
                     Next
 
@@ -165,14 +165,14 @@ Partial Public Class frmMain
                     newItem.Tag = Globales.strVerbandFelderIntern(x)
                     newFilter = New ListViewItem.ListViewSubItem
                     newFilter.Name = "Filter"
-                    newFilter.Text = txtFilter
+                    newFilter.Text = strFilterWert
                     ' The Tag keeps the field's index in the master list. The user can reorder the
                     ' list with FeldNachOben/FeldNachUnten, and SichtprofilSpeichern uses this
                     ' index to map each row back to its field.
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
-                    If ItemTag.SpaltenSichtbar.Substring(x, 1) = "1" Then
+                    If objProfil.SpaltenSichtbar.Substring(x, 1) = "1" Then
                         newItem.Checked = True
                     End If
 
@@ -180,13 +180,13 @@ Partial Public Class frmMain
                     ' that field's display position. For example, "020001" puts field 0 third,
                     ' field 1 first and field 2 second. The string key is converted to the Integer
                     ' key, so "02" becomes 2. Two fields with the same position make Add throw.
-                    dicReihenfolge.Add(ItemTag.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
+                    dicReihenfolge.Add(objProfil.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
 
                 Next
 
                 ' The part before "-" is converted to the field index for cmbFelder. Any direction
                 ' other than "asc" selects descending.
-                newSort = ItemTag.Sortierung.Split("-")
+                newSort = objProfil.Sortierung.Split("-")
                 cmbFelder.SelectedIndex = newSort(0)
                 If newSort(1) = "asc" Then
                     cmbSortDir.SelectedIndex = 0
@@ -194,16 +194,16 @@ Partial Public Class frmMain
                     cmbSortDir.SelectedIndex = 1
                 End If
 
-                Dim dsssd As ListViewItem
+                Dim objFeld As ListViewItem
                 ' Positions are read back from 0 to Count - 1. They must therefore be 0 to n-1
-                ' without gaps. A missing position leaves dsssd as Nothing for that slot.
+                ' without gaps. A missing position leaves objFeld as Nothing for that slot.
                 For y = 0 To dicReihenfolge.Count - 1
-                    dsssd = Nothing
-                    dicReihenfolge.TryGetValue(y, dsssd)
-                    lvSPFelder.Items.Add(dsssd)
+                    objFeld = Nothing
+                    dicReihenfolge.TryGetValue(y, objFeld)
+                    lvSPFelder.Items.Add(objFeld)
                 Next
 
-            ElseIf ItemTag.Tabellentyp = "versicherung" Then
+            ElseIf objProfil.Tabellentyp = "versicherung" Then
 
                 lblTabellentyp.Text = "Beitragsgruppe"
 
@@ -215,7 +215,7 @@ Partial Public Class frmMain
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
                 Dim strFilterFelder() As String
-                Dim txtFilter As String
+                Dim strFilterWert As String
                 Dim newFilter As ListViewItem.ListViewSubItem
                 Dim newSort As String()
                 For x = 0 To Globales.strVersicherungFelder.Count - 1
@@ -223,11 +223,11 @@ Partial Public Class frmMain
                     cmbFelder.Items.Add(Globales.strVersicherungFelder(x))
 
                     ' Filter auslesen
-                    strFilterFelder = ItemTag.SpaltenFilter.Split(";")
-                    txtFilter = ""
+                    strFilterFelder = objProfil.SpaltenFilter.Split(";")
+                    strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         If strFilterFeld.Trim.StartsWith(Globales.strVersicherungFelderIntern(x) & "=") Then
-                            txtFilter = strFilterFeld.Trim.Substring(Globales.strVersicherungFelderIntern(x).Length + 1)
+                            strFilterWert = strFilterFeld.Trim.Substring(Globales.strVersicherungFelderIntern(x).Length + 1)
                         End If
                     Next
 
@@ -235,19 +235,19 @@ Partial Public Class frmMain
                     newItem.Tag = Globales.strVersicherungFelderIntern(x)
                     newFilter = New ListViewItem.ListViewSubItem
                     newFilter.Name = "Filter"
-                    newFilter.Text = txtFilter
+                    newFilter.Text = strFilterWert
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
-                    If ItemTag.SpaltenSichtbar.Substring(x, 1) = "1" Then
+                    If objProfil.SpaltenSichtbar.Substring(x, 1) = "1" Then
                         newItem.Checked = True
                     End If
 
-                    dicReihenfolge.Add(ItemTag.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
+                    dicReihenfolge.Add(objProfil.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
 
                 Next
 
-                newSort = ItemTag.Sortierung.Split("-")
+                newSort = objProfil.Sortierung.Split("-")
                 cmbFelder.SelectedIndex = newSort(0)
                 If newSort(1) = "asc" Then
                     cmbSortDir.SelectedIndex = 0
@@ -255,15 +255,15 @@ Partial Public Class frmMain
                     cmbSortDir.SelectedIndex = 1
                 End If
 
-                Dim dsssd As ListViewItem
+                Dim objFeld As ListViewItem
                 For y = 0 To dicReihenfolge.Count - 1
-                    dsssd = Nothing
-                    dicReihenfolge.TryGetValue(y, dsssd)
-                    lvSPFelder.Items.Add(dsssd)
+                    objFeld = Nothing
+                    dicReihenfolge.TryGetValue(y, objFeld)
+                    lvSPFelder.Items.Add(objFeld)
                 Next
 
 
-            ElseIf ItemTag.Tabellentyp = "mailingliste" Then
+            ElseIf objProfil.Tabellentyp = "mailingliste" Then
 
                 lblTabellentyp.Text = "Mailingliste"
 
@@ -275,7 +275,7 @@ Partial Public Class frmMain
                 Dim x, y As Integer
                 Dim newItem As ListViewItem
                 Dim strFilterFelder() As String
-                Dim txtFilter As String
+                Dim strFilterWert As String
                 Dim newFilter As ListViewItem.ListViewSubItem
                 Dim newSort As String()
                 For x = 0 To Globales.strMailingFelder.Count - 1
@@ -283,11 +283,11 @@ Partial Public Class frmMain
                     cmbFelder.Items.Add(Globales.strMailingFelder(x))
 
                     ' Filter auslesen
-                    strFilterFelder = ItemTag.SpaltenFilter.Split(";")
-                    txtFilter = ""
+                    strFilterFelder = objProfil.SpaltenFilter.Split(";")
+                    strFilterWert = ""
                     For Each strFilterFeld In strFilterFelder
                         If strFilterFeld.Trim.StartsWith(Globales.strMailingFelderIntern(x) & "=") Then
-                            txtFilter = strFilterFeld.Trim.Substring(Globales.strMailingFelderIntern(x).Length + 1)
+                            strFilterWert = strFilterFeld.Trim.Substring(Globales.strMailingFelderIntern(x).Length + 1)
                         End If
                     Next
 
@@ -295,19 +295,19 @@ Partial Public Class frmMain
                     newItem.Tag = Globales.strMailingFelderIntern(x)
                     newFilter = New ListViewItem.ListViewSubItem
                     newFilter.Name = "Filter"
-                    newFilter.Text = txtFilter
+                    newFilter.Text = strFilterWert
                     newFilter.Tag = x
                     newItem.SubItems.Add(newFilter)
                     ' Auf Sichtbarkeit prüfen
-                    If ItemTag.SpaltenSichtbar.Substring(x, 1) = "1" Then
+                    If objProfil.SpaltenSichtbar.Substring(x, 1) = "1" Then
                         newItem.Checked = True
                     End If
 
-                    dicReihenfolge.Add(ItemTag.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
+                    dicReihenfolge.Add(objProfil.SpaltenReihenfolge.Substring(x * 2, 2), newItem)
 
                 Next
 
-                newSort = ItemTag.Sortierung.Split("-")
+                newSort = objProfil.Sortierung.Split("-")
                 cmbFelder.SelectedIndex = newSort(0)
                 If newSort(1) = "asc" Then
                     cmbSortDir.SelectedIndex = 0
@@ -315,11 +315,11 @@ Partial Public Class frmMain
                     cmbSortDir.SelectedIndex = 1
                 End If
 
-                Dim dsssd As ListViewItem
+                Dim objFeld As ListViewItem
                 For y = 0 To dicReihenfolge.Count - 1
-                    dsssd = Nothing
-                    dicReihenfolge.TryGetValue(y, dsssd)
-                    lvSPFelder.Items.Add(dsssd)
+                    objFeld = Nothing
+                    dicReihenfolge.TryGetValue(y, objFeld)
+                    lvSPFelder.Items.Add(objFeld)
                 Next
 
 
