@@ -81,7 +81,7 @@ Partial Public Class MSExcel
                 ' the item "Tabellenspalte C" and row 7, the cell read is C7. Name has no
                 ' fixed-value branch, so its combo must always name a column.
                 Dim name As String = TryCatchEmptyString(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value)
-                If name.ToString.Length = 0 Then
+                If name.Length = 0 Then
                     fehler = fehler + 1
                     ' fehler counts blank names in a sequence; a filled name resets it. The 21st
                     ' blank name in a row ends the import.
@@ -461,7 +461,7 @@ Partial Public Class MSExcel
                 End If
 
                 'Zusatzspalte1
-                Dim tag As Control = CType(ctlList.Find("lblXLSImportZusatzspalte1", False).First, Control)
+                Dim tag As Control = ctlList.Find("lblXLSImportZusatzspalte1", False).First
                 cboImport = CType(ctlList.Find("cmbXLSImportZusatzspalte1", False).First, ComboBox)
                 ' The label's Tag decides how the extra column is read. "Integer" or "Double"
                 ' reads it as a number, and "Boolean" as 0 or 1. Anything else, including no Tag,
@@ -509,7 +509,7 @@ Partial Public Class MSExcel
                 End If
 
                 'Zusatzspalte2
-                tag = CType(ctlList.Find("lblXLSImportZusatzspalte2", False).First, Control)
+                tag = ctlList.Find("lblXLSImportZusatzspalte2", False).First
                 cboImport = CType(ctlList.Find("cmbXLSImportZusatzspalte2", False).First, ComboBox)
                 If tag.Tag = "Integer" Or tag.Tag = "Double" Then
                     'Integer oder Double
@@ -551,7 +551,7 @@ Partial Public Class MSExcel
                 End If
 
                 'Zusatzspalte3
-                tag = CType(ctlList.Find("lblXLSImportZusatzspalte3", False).First, Control)
+                tag = ctlList.Find("lblXLSImportZusatzspalte3", False).First
                 cboImport = CType(ctlList.Find("cmbXLSImportZusatzspalte3", False).First, ComboBox)
                 If tag.Tag = "Integer" Or tag.Tag = "Double" Then
                     'Integer oder Double

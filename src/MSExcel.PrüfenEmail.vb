@@ -26,7 +26,7 @@ Partial Public Class MSExcel
 
             ' First throws if the control is missing, and CInt throws if the text is not a number.
             lngZeile = CInt(ctlList.Find("txtLineOffset3", False).First.Text)
-            cbovorhanden = (CType(CType(ctlList.Find("cmbXLSImportMSparte", False).First, System.Windows.Forms.ComboBox), System.Windows.Forms.ComboBox))
+            cbovorhanden = CType(ctlList.Find("cmbXLSImportMSparte", False).First, System.Windows.Forms.ComboBox)
 
             ' Branch values are checked only when a spreadsheet column is selected.
             If cbovorhanden.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
@@ -53,7 +53,7 @@ Partial Public Class MSExcel
                 Next
             End If
 
-            cbovorhanden = (CType(CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox), System.Windows.Forms.ComboBox))
+            cbovorhanden = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)
             If cbovorhanden.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                 For x = lngZeile To exlTabelle.UsedRange.Rows.Count
                     Try
@@ -71,7 +71,7 @@ Partial Public Class MSExcel
                 Next
             End If
 
-            cbovorhanden = (CType(CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox), System.Windows.Forms.ComboBox))
+            cbovorhanden = CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox)
 
             ' Unlike branch and region, the email column is always checked and must name a column.
             For i = lngZeile To exlTabelle.UsedRange.Rows.Count
