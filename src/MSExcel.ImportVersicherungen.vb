@@ -319,8 +319,8 @@ Partial Public Class MSExcel
 
                 'val13 -> bank_blz
                 'val14 -> bank_konto
+                Dim strIBAN As String
                 Dim strKonto As String
-                Dim strBLZ As String
                 ' This checkbox is searched in nested containers too (True). The other controls
                 ' are searched only directly in ctlList.
                 If CType(ctlList.Find("chkXLSImportVNIBAN", True).First, CheckBox).Checked Then
@@ -331,23 +331,23 @@ Partial Public Class MSExcel
                     If cmb.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         'mit Error Handler
                         Try
-                            strKonto = tbl.Range(cmb.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value
+                            strIBAN = tbl.Range(cmb.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value
                         Catch ex As Exception
-                            strKonto = ""
+                            strIBAN = ""
                         End Try
                     Else
                         'kein Import
-                        strKonto = ""
+                        strIBAN = ""
                     End If
                     ' In VB a Dim without an initializer inside a loop keeps its value from the
-                    ' previous pass. Resetting strBLZ here stops one row's value from reaching the
+                    ' previous pass. Resetting strKonto here stops one row's value from reaching the
                     ' next.
-                    strBLZ = ""
-                    Dim IBAN As String = ""
+                    strKonto = ""
+                    Dim strBLZ As String = ""
 
-                    Banking.IBANtoKtoBLZ(strKonto, strBLZ, IBAN)
-                    cmd.Parameters.AddWithValue("?val13", IBAN)
-                    cmd.Parameters.AddWithValue("?val14", strBLZ)
+                    Banking.IBANtoKtoBLZ(strIBAN, strKonto, strBLZ)
+                    cmd.Parameters.AddWithValue("?val13", strBLZ)
+                    cmd.Parameters.AddWithValue("?val14", strKonto)
                 Else
                     'Fall 2
                     'Import mit Konto und BLZ 
