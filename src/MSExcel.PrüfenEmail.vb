@@ -12,10 +12,10 @@ Partial Public Class MSExcel
 
         Dim i, y, x As Integer
 
-        Dim cbovorhanden As ComboBox
+        Dim cmbSpalte As ComboBox
         Dim lstFehlerliste As New List(Of FehlerReport)
-        Dim lngZeile As Int32
-        Dim ausgabe As String
+        Dim intZeile As Int32
+        Dim strWert As String
 
 
         'Excel mit früh-spätem Binding als Application starten
@@ -25,88 +25,88 @@ Partial Public Class MSExcel
             exlTabelle = exlMappe.Worksheets(1)
 
             ' First throws if the control is missing, and CInt throws if the text is not a number.
-            lngZeile = CInt(ctlList.Find("txtLineOffset3", False).First.Text)
-            cbovorhanden = CType(ctlList.Find("cmbXLSImportMSparte", False).First, System.Windows.Forms.ComboBox)
+            intZeile = CInt(ctlList.Find("txtLineOffset3", False).First.Text)
+            cmbSpalte = CType(ctlList.Find("cmbXLSImportMSparte", False).First, System.Windows.Forms.ComboBox)
 
             ' Branch values are checked only when a spreadsheet column is selected.
-            If cbovorhanden.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
+            If cmbSpalte.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                 ' Rows run from the user's start row up to the count of used rows.
-                For y = lngZeile To exlTabelle.UsedRange.Rows.Count
+                For y = intZeile To exlTabelle.UsedRange.Rows.Count
                     Try
                         ' The column letter is the last space-separated word of the selected entry, so
                         ' "Tabellenspalte B" in row 5 reads cell B5. Any failure while reading,
                         ' including an empty cell whose Value is Nothing, leaves the value as "".
-                        ausgabe = exlTabelle.Range(cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & y.ToString).Value.ToString
+                        strWert = exlTabelle.Range(cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & y.ToString).Value.ToString
                     Catch
-                        ausgabe = ""
+                        strWert = ""
                     End Try
 
                     ' The same list also holds the "Tabellenspalte ..." entries. A cell with such text
                     ' would match exactly, so it is rejected separately. FindStringExact ignores case.
-                    If cbovorhanden.FindStringExact(ausgabe) = -1 Or ausgabe.StartsWith("Tabellenspalte") Then
+                    If cmbSpalte.FindStringExact(strWert) = -1 Or strWert.StartsWith("Tabellenspalte") Then
 
                         Dim neueZeile As New FehlerReport
-                        neueZeile.Fehlerbeschreibung = "Die angegebene Sparte '" & ausgabe & "' existiert nicht in NOAHs Spartenliste. Bitte Schreibweise und Existenz der Sparte pruefen."
-                        neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & y.ToString
+                        neueZeile.Fehlerbeschreibung = "Die angegebene Sparte '" & strWert & "' existiert nicht in NOAHs Spartenliste. Bitte Schreibweise und Existenz der Sparte pruefen."
+                        neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & y.ToString
                         lstFehlerliste.Add(neueZeile)
                     End If
                 Next
             End If
 
-            cbovorhanden = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)
-            If cbovorhanden.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
-                For x = lngZeile To exlTabelle.UsedRange.Rows.Count
+            cmbSpalte = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)
+            If cmbSpalte.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
+                For x = intZeile To exlTabelle.UsedRange.Rows.Count
                     Try
-                        ausgabe = exlTabelle.Range(cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & x.ToString).Value.ToString
+                        strWert = exlTabelle.Range(cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & x.ToString).Value.ToString
                     Catch
-                        ausgabe = ""
+                        strWert = ""
                     End Try
-                    If cbovorhanden.FindStringExact(ausgabe) = -1 Or ausgabe.StartsWith("Tabellenspalte") Then
+                    If cmbSpalte.FindStringExact(strWert) = -1 Or strWert.StartsWith("Tabellenspalte") Then
 
                         Dim neueZeile As New FehlerReport
-                        neueZeile.Fehlerbeschreibung = "Das angegebene Bundesland '" & ausgabe & "' existiert nicht. Bitte Schreibweise pruefen."
-                        neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & x.ToString
+                        neueZeile.Fehlerbeschreibung = "Das angegebene Bundesland '" & strWert & "' existiert nicht. Bitte Schreibweise pruefen."
+                        neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & x.ToString
                         lstFehlerliste.Add(neueZeile)
                     End If
                 Next
             End If
 
-            cbovorhanden = CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox)
+            cmbSpalte = CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox)
 
             ' Unlike branch and region, the email column is always checked and must name a column.
-            For i = lngZeile To exlTabelle.UsedRange.Rows.Count
+            For i = intZeile To exlTabelle.UsedRange.Rows.Count
                 Try
-                    ausgabe = exlTabelle.Range(cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString).Value.ToString
+                    strWert = exlTabelle.Range(cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString).Value.ToString
                 Catch
-                    ausgabe = ""
+                    strWert = ""
                 End Try
                 ' This check stands apart from the chain below, so an overlong address without @ gets
                 ' two errors.
-                If ausgabe.Length > 255 Then
+                If strWert.Length > 255 Then
                     Dim neueZeile As New FehlerReport
-                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & ausgabe & "' ist zu lang."
-                    neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
+                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & strWert & "' ist zu lang."
+                    neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
                     lstFehlerliste.Add(neueZeile)
                 End If
-                If ausgabe = "" Then
+                If strWert = "" Then
                     Dim neueZeile As New FehlerReport
-                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & ausgabe & "' ist leer."
-                    neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
+                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & strWert & "' ist leer."
+                    neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
                     lstFehlerliste.Add(neueZeile)
-                ElseIf Not ausgabe.Contains("@") Then
+                ElseIf Not strWert.Contains("@") Then
                     Dim neueZeile As New FehlerReport
-                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & ausgabe & "' ist ungueltig (enthaelt kein @)."
-                    neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
+                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & strWert & "' ist ungueltig (enthaelt kein @)."
+                    neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
                     lstFehlerliste.Add(neueZeile)
-                ElseIf Not ausgabe.Contains(".") Then
+                ElseIf Not strWert.Contains(".") Then
                     Dim neueZeile As New FehlerReport
-                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & ausgabe & "' ist ungueltig (enthaelt keinen Punkt)."
-                    neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
+                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & strWert & "' ist ungueltig (enthaelt keinen Punkt)."
+                    neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
                     lstFehlerliste.Add(neueZeile)
-                ElseIf ausgabe.IndexOf("@") > ausgabe.LastIndexOf(".") Then
+                ElseIf strWert.IndexOf("@") > strWert.LastIndexOf(".") Then
                     Dim neueZeile As New FehlerReport
-                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & ausgabe & "' ist ungueltig (kein Punkt nach dem @)."
-                    neueZeile.Zelle = cbovorhanden.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
+                    neueZeile.Fehlerbeschreibung = "Die angegebene Emailadresse '" & strWert & "' ist ungueltig (kein Punkt nach dem @)."
+                    neueZeile.Zelle = cmbSpalte.SelectedItem.ToString.Split(Chr(32)).Last & i.ToString
                     lstFehlerliste.Add(neueZeile)
                 End If
 
