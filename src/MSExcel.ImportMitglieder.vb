@@ -97,15 +97,15 @@ Partial Public Class MSExcel
                 If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                     ' The match ignores case only. A value not found in sparten makes First throw,
                     ' so the row is skipped.
-                    Dim lngSparte As Integer = (From t In SparteList
+                    Dim intSparte As Integer = (From t In SparteList
                                             Where LCase(t.Bezeichnung) = LCase(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value)
                                             ).Select(Function(c) c.ID).First
-                    cmd.Parameters.AddWithValue("?val05", lngSparte)
+                    cmd.Parameters.AddWithValue("?val05", intSparte)
                 Else
-                    Dim lngSparte As Integer = (From t In SparteList
+                    Dim intSparte As Integer = (From t In SparteList
                                             Where LCase(t.Bezeichnung) = LCase(cboImport.SelectedItem.ToString)
                                             ).Select(Function(c) c.ID).First
-                    cmd.Parameters.AddWithValue("?val05", lngSparte)
+                    cmd.Parameters.AddWithValue("?val05", intSparte)
                 End If
 
                 'Bundesland
@@ -374,18 +374,18 @@ Partial Public Class MSExcel
                     ' "nord". A blank cell matches no federation.
                     ' Characters such as *, ?, # or [ in the cell act as Like wildcards. No match
                     ' makes First throw, and the row is skipped.
-                    Dim lngVerband As Integer = (From t In VerbandList
+                    Dim intVerband As Integer = (From t In VerbandList
                                             Where LCase(t.Bezeichnung) Like _
                                             "*" & LCase(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value) & "*" _
                                             AndAlso CStr(sheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(i)).Value) <> ""
                                             ).Select(Function(c) c.ID).First
-                    cmd.Parameters.AddWithValue("?val18", lngVerband)
+                    cmd.Parameters.AddWithValue("?val18", intVerband)
                 Else
-                    Dim lngVerband As Integer = (From t In VerbandList
+                    Dim intVerband As Integer = (From t In VerbandList
                                             Where LCase(t.Bezeichnung) Like _
                                             "*" & LCase(cboImport.SelectedItem.ToString) & "*"
                                             ).Select(Function(c) c.ID).First
-                    cmd.Parameters.AddWithValue("?val18", lngVerband)
+                    cmd.Parameters.AddWithValue("?val18", intVerband)
                 End If
 
                 'Aktiv
@@ -461,13 +461,13 @@ Partial Public Class MSExcel
                 End If
 
                 'Zusatzspalte1
-                Dim tag As Control = ctlList.Find("lblXLSImportZusatzspalte1", False).First
+                Dim lblZusatzspalte As Control = ctlList.Find("lblXLSImportZusatzspalte1", False).First
                 cboImport = CType(ctlList.Find("cmbXLSImportZusatzspalte1", False).First, ComboBox)
                 ' The label's Tag decides how the extra column is read. "Integer" or "Double"
                 ' reads it as a number, and "Boolean" as 0 or 1. Anything else, including no Tag,
                 ' reads it as text, and then a fixed selection stores an empty string. The same
                 ' rules repeat for the second and third extra columns.
-                If tag.Tag = "Integer" Or tag.Tag = "Double" Then
+                If lblZusatzspalte.Tag = "Integer" Or lblZusatzspalte.Tag = "Double" Then
                     'Integer oder Double
                     If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         Try
@@ -478,7 +478,7 @@ Partial Public Class MSExcel
                     Else
                         cmd.Parameters.AddWithValue("?val52", cboImport.SelectedItem.ToString.Replace("€", "").Replace(",", ".").Trim)
                     End If
-                ElseIf tag.Tag = "Boolean" Then
+                ElseIf lblZusatzspalte.Tag = "Boolean" Then
                     'Boolean
                     If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         Try
@@ -509,9 +509,9 @@ Partial Public Class MSExcel
                 End If
 
                 'Zusatzspalte2
-                tag = ctlList.Find("lblXLSImportZusatzspalte2", False).First
+                lblZusatzspalte = ctlList.Find("lblXLSImportZusatzspalte2", False).First
                 cboImport = CType(ctlList.Find("cmbXLSImportZusatzspalte2", False).First, ComboBox)
-                If tag.Tag = "Integer" Or tag.Tag = "Double" Then
+                If lblZusatzspalte.Tag = "Integer" Or lblZusatzspalte.Tag = "Double" Then
                     'Integer oder Double
                     If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         Try
@@ -522,7 +522,7 @@ Partial Public Class MSExcel
                     Else
                         cmd.Parameters.AddWithValue("?val53", cboImport.SelectedItem.ToString.Replace("€", "").Replace(",", ".").Trim)
                     End If
-                ElseIf tag.Tag = "Boolean" Then
+                ElseIf lblZusatzspalte.Tag = "Boolean" Then
                     'Boolean
                     If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         Try
@@ -551,9 +551,9 @@ Partial Public Class MSExcel
                 End If
 
                 'Zusatzspalte3
-                tag = ctlList.Find("lblXLSImportZusatzspalte3", False).First
+                lblZusatzspalte = ctlList.Find("lblXLSImportZusatzspalte3", False).First
                 cboImport = CType(ctlList.Find("cmbXLSImportZusatzspalte3", False).First, ComboBox)
-                If tag.Tag = "Integer" Or tag.Tag = "Double" Then
+                If lblZusatzspalte.Tag = "Integer" Or lblZusatzspalte.Tag = "Double" Then
                     'Integer oder Double
                     If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         Try
@@ -564,7 +564,7 @@ Partial Public Class MSExcel
                     Else
                         cmd.Parameters.AddWithValue("?val54", cboImport.SelectedItem.ToString.Replace("€", "").Replace(",", ".").Trim)
                     End If
-                ElseIf tag.Tag = "Boolean" Then
+                ElseIf lblZusatzspalte.Tag = "Boolean" Then
                     'Boolean
                     If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
                         Try
