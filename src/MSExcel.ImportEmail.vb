@@ -54,7 +54,7 @@ Partial Public Class MSExcel
         Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(strPfad)
         
         Dim xlSheet As Microsoft.Office.Interop.Excel._Worksheet = xlBook.Worksheets(1)
-        Dim comStart As System.Windows.Forms.ComboBox
+        Dim cboImport As System.Windows.Forms.ComboBox
         ' The start row is 1-based and inclusive. A non-numeric value throws here, before Excel is
         ' closed.
         Dim intStart As Integer = CInt(ctlList.Find("txtLineOffset3", False).First.Text)
@@ -89,33 +89,33 @@ Partial Public Class MSExcel
                                                 & "`schulform`) VALUES (?val01, ?val02, ?val03, ?val04);", con)
                 command.Parameters.AddWithValue("?val01", 0)
 
-                comStart = CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox)
+                cboImport = CType(ctlList.Find("cmbXLSImportMAdresse", False).First, System.Windows.Forms.ComboBox)
                 ' The last space-separated word of the combo text is the column letter. With
                 ' column "C" and row 5, the cell read is "C5".
-                command.Parameters.AddWithValue("?val02", TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value))
+                command.Parameters.AddWithValue("?val02", TryCatchEmptyString(xlSheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value))
 
                 ' Parameters are bound by name, so adding ?val04 before ?val03 does not change the
                 ' SQL.
-                comStart = CType(ctlList.Find("cmbXLSImportMSparte", False).First, System.Windows.Forms.ComboBox)
+                cboImport = CType(ctlList.Find("cmbXLSImportMSparte", False).First, System.Windows.Forms.ComboBox)
                 ' A "Tabellenspalte" choice reads the value per row from that column. Any other
                 ' choice is itself the Sparte name used for every row.
-                If comStart.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
-                    Dim campusID = From item In listSparten Where item.Bezeichnung = TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value) Select item.ID
+                If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
+                    Dim campusID = From item In listSparten Where item.Bezeichnung = TryCatchEmptyString(xlSheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value) Select item.ID
                     ' The match is exact and case-sensitive. If no Sparte matches, First throws
                     ' and the Catch skips the row.
                     Dim intCampusID As Integer = campusID.First
                     command.Parameters.AddWithValue("?val04", intCampusID)
                 Else
-                    Dim campusID = From item In listSparten Where item.Bezeichnung = comStart.SelectedItem.ToString Select item.ID
+                    Dim campusID = From item In listSparten Where item.Bezeichnung = cboImport.SelectedItem.ToString Select item.ID
                     Dim intCampusID As Integer = campusID.First
                     command.Parameters.AddWithValue("?val04", intCampusID)
                 End If
 
-                comStart = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)
-                If comStart.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
-                    command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(TryCatchEmptyString(xlSheet.Range(comStart.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value)))
+                cboImport = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)
+                If cboImport.SelectedItem.ToString.StartsWith("Tabellenspalte") Then
+                    command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(TryCatchEmptyString(xlSheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value)))
                 Else
-                    command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(comStart.SelectedItem.ToString))
+                    command.Parameters.AddWithValue("?val03", LSFspezifisch.BundeslandZuBuchstabe(cboImport.SelectedItem.ToString))
                 End If
 
                 ' A failed insert, such as a duplicate, drops only this row and the next row is
