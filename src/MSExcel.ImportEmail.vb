@@ -103,12 +103,10 @@ Partial Public Class MSExcel
                     Dim campusID = From item In listSparten Where item.Bezeichnung = TryCatchEmptyString(xlSheet.Range(cboImport.SelectedItem.ToString.Split(" ").Last & CStr(x)).Value) Select item.ID
                     ' The match is exact and case-sensitive. If no Sparte matches, First throws
                     ' and the Catch skips the row.
-                    Dim intCampusID As Integer = campusID.First
-                    command.Parameters.AddWithValue("?val04", intCampusID)
+                    command.Parameters.AddWithValue("?val04", campusID.First)
                 Else
                     Dim campusID = From item In listSparten Where item.Bezeichnung = cboImport.SelectedItem.ToString Select item.ID
-                    Dim intCampusID As Integer = campusID.First
-                    command.Parameters.AddWithValue("?val04", intCampusID)
+                    command.Parameters.AddWithValue("?val04", campusID.First)
                 End If
 
                 cboImport = CType(ctlList.Find("cmbXLSImportMBundesland", False).First, System.Windows.Forms.ComboBox)

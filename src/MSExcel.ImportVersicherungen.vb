@@ -158,13 +158,11 @@ Partial Public Class MSExcel
                     ' Type names must match the name column exactly, including case and spaces; an
                     ' empty cell becomes "" through CStr. With no match, First throws and the row
                     ' is skipped.
-                    Dim iVersicherungstypID As Integer = versicherungen_ids.Where(Function(x) x.Bezeichnung = CStr(tbl.Range(cmb.SelectedItem.ToString.Split(" ").Last & CStr(zeile)).Value)).Select(Function(x) x.ID).First
-                    cmd.Parameters.AddWithValue("?val06", iVersicherungstypID)
+                    cmd.Parameters.AddWithValue("?val06", versicherungen_ids.Where(Function(x) x.Bezeichnung = CStr(tbl.Range(cmb.SelectedItem.ToString.Split(" ").Last & CStr(zeile)).Value)).Select(Function(x) x.ID).First)
                 Else
                     ' A fixed type chosen in the form is looked up by its display text. If that
                     ' text is not a name in versicherungen, every row fails the same way.
-                    Dim iVersicherungstypID As Integer = versicherungen_ids.Where(Function(x) x.Bezeichnung = cmb.SelectedItem.ToString).Select(Function(x) x.ID).First
-                    cmd.Parameters.AddWithValue("?val06", iVersicherungstypID)
+                    cmd.Parameters.AddWithValue("?val06", versicherungen_ids.Where(Function(x) x.Bezeichnung = cmb.SelectedItem.ToString).Select(Function(x) x.ID).First)
                 End If
 
                 'val21 -> aktiv

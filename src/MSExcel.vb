@@ -75,7 +75,7 @@ Partial Public Class MSExcel
                     strRow(ii - 1) = sheetNeu.Range(sEchtesAlphabet(ii - 1) & i).Value
                 Next
 
-                Dim row1 As DataRow = dtbNeu.Rows.Add(strRow)
+                dtbNeu.Rows.Add(strRow)
 
                 ' The check comes after the add, so up to 11 rows are loaded; a 500-row sheet yields
                 ' rows 1 to 11.
