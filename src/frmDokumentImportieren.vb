@@ -11,9 +11,9 @@ Public Class frmDokumentImportieren
     ''' A strTabelle of "0" means a template import; any other value is written to the `table`
     ''' column of `dokumente`. SelectedIndex = 0 requires at least one category item.
     ''' </summary>
-    Friend Sub ShowUp(ByVal strMitgliedID As Integer, ByVal strTabelle As String, ByVal funcCallback As Action)
+    Friend Sub ShowUp(ByVal intMitgliedID As Integer, ByVal strTabelle As String, ByVal funcCallback As Action)
         sTabelle = strTabelle
-        sMitgliedID = strMitgliedID
+        sMitgliedID = intMitgliedID
         fCallback = funcCallback
         txtBeschreibung.Text = ""
         txtPfad.Text = ""
