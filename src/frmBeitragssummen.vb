@@ -14,7 +14,7 @@ Public Class frmBeitragssummen
 
 			' This count and the sums below both read the same grid rows, so they always describe the
 			' same records.
-			lblCount.Text = CInt(frmMain.dgView.RowCount)
+			lblCount.Text = frmMain.dgView.RowCount
 
 			'Verbandsbezogene Berechnung
 			If strCurrentlySelected.StartsWith("verband") Then
