@@ -230,11 +230,9 @@ Public Class Mathematisches
 
     Public Shared Function deDatumZuSQLDatum(ByVal strInput As String) As String
 
-        Dim TempAusdruck = strInput
-
         ' "DD.MM.YYYY" becomes "YYYY-MM-DD" without padding or validation. Fewer than three parts
         ' raises IndexOutOfRangeException.
-        Dim s = TempAusdruck.Split(".")
+        Dim s = strInput.Split(".")
         Return s(2) + "-" + s(1) + "-" + s(0)
 
     End Function
