@@ -54,9 +54,8 @@ Public Class frmEmail
             ' Only the extension is passed, so the icon is per file type; a name without a dot
             ' uses the whole name as extension.
             Dim hSuccess As IntPtr = GetFiletypeIcon.SHGetFileInfo("*." & filename.Split(".").Last, 0, info, Marshal.SizeOf(info), 273)
-            Dim tmpIcon As Icon = Icon.FromHandle(info.hIcon)
             ' Key is per extension and must match the ImageKey set below.
-            imgList.Images.Add("file_" & filename.Split(".").Last, tmpIcon)
+            imgList.Images.Add("file_" & filename.Split(".").Last, Icon.FromHandle(info.hIcon))
 
             Dim item As New ListViewItem(filename)
             ' Only the name is shown; Tag keeps the full path.
