@@ -84,7 +84,7 @@ Public Class MailExcelTests
         End Using
     End Sub
 
-    ''' <summary>Auch Issue 11 Fehler 2: Beitragsnehmer Name und Ort kommen gefüllt an.</summary>
+    ''' <summary>Beitragsnehmer Name und Ort kommen gefüllt an.</summary>
     <Fact>
     Public Sub SerienmailAnAlleBeitragsnehmerMitPlatzhalternUndAnhang()
         Dim betreff = "Serie-" & Guid.NewGuid().ToString("N")
@@ -107,7 +107,7 @@ Public Class MailExcelTests
     End Sub
 
     ''' <summary>
-    ''' Auch Issue 11 Fehler 2: die Sparte der Mailingadresse kommt gefüllt an. Die Mailingliste hat
+    ''' Die Sparte der Mailingadresse kommt gefüllt an. Die Mailingliste hat
     ''' keinen Absender: das Programm meldet es, und der Benutzer trägt ihn im Dialog ein.
     ''' </summary>
     <Fact>

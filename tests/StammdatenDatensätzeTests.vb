@@ -248,7 +248,7 @@ Public Class StammdatenDatensätzeTests
     End Sub
 
     ''' <summary>
-    ''' Issue 11, Fehler 1: Beim Löschen eines Beitragsnehmers gehen seine Notizen (table 3) und
+    ''' Beim Löschen eines Beitragsnehmers gehen seine Notizen (table 3) und
     ''' Dokumente (table 1, sekundaerschluessel = seine id); die der Emailadresse mit derselben id
     ''' (table 2) bleiben.
     ''' </summary>
