@@ -41,7 +41,7 @@ Public Class BuchungenTests
         Return dt
     End Function
 
-#Region "Jobs"
+#Region "Abläufe"
     <Fact>
     Public Sub EinzelbuchungSEPASchreibtDateiBuchungMandatUndNotiz()
         Using h As New Hauptfenster(daten:=Daten)

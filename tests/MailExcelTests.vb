@@ -59,7 +59,7 @@ Public Class MailExcelTests
 
 #End Region
 
-#Region "Jobs"
+#Region "Abläufe"
 
     <Fact>
     Public Sub EinzelmailAnMitgliedMitPlatzhalterUndAnhang()
