@@ -11,15 +11,15 @@ Imports MySql.Data.MySqlClient
 Public Class Banking
 
     ''' <summary>
-    ''' Ein Konto und eine Lastschrift darauf. Bei SEPA stehen in intKontonummer/intBLZ IBAN und BIC,
+    ''' Ein Konto und eine Lastschrift darauf. Bei SEPA stehen in strKontonummer/strBLZ IBAN und BIC,
     ''' bei DTA Kontonummer und BLZ. Beträge in Cent. Eine Structure, weil AlleBuchungenWiederholen
     ''' dieselbe Variable für jeden Listeneintrag neu befüllt.
     ''' </summary>
     Public Structure Konto
         Public strInhaber As String
         Public strGläubigernummer As String
-        Public intBLZ As String
-        Public intKontonummer As String
+        Public strBLZ As String
+        Public strKontonummer As String
         Public intKundennummer As Long
         Public intBetrag As Long
         Public intZusatzbeitrag As Long
@@ -182,9 +182,9 @@ Public Class Banking
     ''' nicht buchbare Konten werden mit Grund übergangen.
     ''' </summary>
     Public Shared Function toSEPAXML(ByVal quelle As Konto, ByVal ziele As List(Of Konto)) As List(Of KontoFeedback)
-        Dim strIBAN = If(quelle.intKontonummer, "").Replace(" ", "").ToUpper
+        Dim strIBAN = If(quelle.strKontonummer, "").Replace(" ", "").ToUpper
         If Not CheckIBAN(strIBAN) Then Throw New Exception("Die IBAN des Auftraggeberkontos ist ungültig.")
-        If Not IstBIC(quelle.intBLZ) Then Throw New Exception("Zum Auftraggeberkonto ist keine gültige BIC bekannt.")
+        If Not IstBIC(quelle.strBLZ) Then Throw New Exception("Zum Auftraggeberkonto ist keine gültige BIC bekannt.")
         If String.IsNullOrWhiteSpace(quelle.strGläubigernummer) Then Throw New Exception("Für das Auftraggeberkonto ist keine Gläubiger-Identifikationsnummer hinterlegt.")
 
         Dim strDatei = Speicherort("SEPA-XML-Datei (*.xml)|*.xml")
@@ -196,12 +196,12 @@ Public Class Banking
             Dim strFehler As String = Nothing
             If ziel.intBetrag <= 0 Then
                 strFehler = "Der Betrag ist nicht positiv."
-            ElseIf Not CheckIBAN(ziel.intKontonummer) Then
+            ElseIf Not CheckIBAN(ziel.strKontonummer) Then
                 strFehler = "Die IBAN ist ungültig (Kontonummer oder BLZ prüfen)."
-            ElseIf String.IsNullOrEmpty(ziel.intBLZ) Then
+            ElseIf String.IsNullOrEmpty(ziel.strBLZ) Then
                 strFehler = "Zur Bankleitzahl wurde keine BIC gefunden."
-            ElseIf Not IstBIC(ziel.intBLZ) Then
-                strFehler = "Die BIC '" & ziel.intBLZ & "' ist ungültig."
+            ElseIf Not IstBIC(ziel.strBLZ) Then
+                strFehler = "Die BIC '" & ziel.strBLZ & "' ist ungültig."
             ElseIf ziel.dtBenachrichtigungdatum = Nothing Then
                 strFehler = "Es ist kein Datum der SEPA-Unterrichtung (Mandat) eingetragen."
             Else
@@ -233,7 +233,7 @@ Public Class Banking
                 .ReqdColltnDt = GetNextBookingDateFromToday(gruppe.Key = SEPA.SequenceType1Code.FRST),
                 .Cdtr = New SEPA.PartyIdentificationSEPA5 With {.Nm = doc.CstmrDrctDbtInitn.GrpHdr.InitgPty.Nm},
                 .CdtrAcct = New SEPA.CashAccountSEPA1 With {.Id = New SEPA.AccountIdentificationSEPA With {.IBAN = strIBAN}},
-                .CdtrAgt = BICElement(quelle.intBLZ),
+                .CdtrAgt = BICElement(quelle.strBLZ),
                 .ChrgBr = SEPA.ChargeBearerTypeSEPACode.SLEV,
                 .ChrgBrSpecified = True,
                 .CdtrSchmeId = New SEPA.PartyIdentificationSEPA3 With {.Id = New SEPA.PartySEPA2 With {
@@ -248,9 +248,9 @@ Public Class Banking
                     .InstdAmt = New SEPA.ActiveOrHistoricCurrencyAndAmountSEPA With {.Ccy = SEPA.ActiveOrHistoricCurrencyCodeEUR.EUR, .Value = ziel.intBetrag * 0.01D},
                     .DrctDbtTx = New SEPA.DirectDebitTransactionSDD With {.MndtRltdInf = New SEPA.MandateRelatedInformationSDD With {
                         .MndtId = CStr(ziel.intKundennummer), .DtOfSgntr = ziel.dtBenachrichtigungdatum.Date}},
-                    .DbtrAgt = BICElement(ziel.intBLZ),
+                    .DbtrAgt = BICElement(ziel.strBLZ),
                     .Dbtr = New SEPA.PartyIdentificationSEPA2 With {.Nm = Kürzen(UmlauteErsetzen(ziel.strInhaber), 70)},
-                    .DbtrAcct = New SEPA.CashAccountSEPA2 With {.Id = New SEPA.AccountIdentificationSEPA With {.IBAN = ziel.intKontonummer.Replace(" ", "").ToUpper}},
+                    .DbtrAcct = New SEPA.CashAccountSEPA2 With {.Id = New SEPA.AccountIdentificationSEPA With {.IBAN = ziel.strKontonummer.Replace(" ", "").ToUpper}},
                     .RmtInf = If(strZweck = "", Nothing, New SEPA.RemittanceInformationSEPA1Choice With {.Item = strZweck})})
             Next
             doc.CstmrDrctDbtInitn.PmtInf.Add(pmt)
@@ -280,7 +280,7 @@ Public Class Banking
     ''' sonst ein Ergebnis je Schuldner in Eingabereihenfolge.
     ''' </summary>
     Public Shared Function toDTAUS(ByVal quelle As Konto, ByVal ziele As List(Of Konto)) As List(Of KontoFeedback)
-        If Not IstZiffern(quelle.intBLZ, 8, 8) OrElse Not IstZiffern(quelle.intKontonummer, 1, 10) Then Throw New Exception("Kontonummer oder BLZ des Auftraggeberkontos sind ungültig.")
+        If Not IstZiffern(quelle.strBLZ, 8, 8) OrElse Not IstZiffern(quelle.strKontonummer, 1, 10) Then Throw New Exception("Kontonummer oder BLZ des Auftraggeberkontos sind ungültig.")
 
         Dim strDatei = Speicherort("DTAUS-Datei (*.dta)|*.dta|Alle Dateien (*.*)|*.*")
         If String.IsNullOrEmpty(strDatei) Then Return Nothing
@@ -288,8 +288,8 @@ Public Class Banking
         Dim strAuftraggeber = DTAText(quelle.strInhaber)
         Dim sb As New StringBuilder
         ' A-Satz: LK = Lastschriften eines Kunden, Währung 1 = Euro
-        sb.Append("0128ALK" & Zahl(quelle.intBLZ, 8) & "00000000" & Feld(strAuftraggeber, 27) & Date.Today.ToString("ddMMyy") & Space(4) &
-                  Zahl(quelle.intKontonummer, 10) & Zahl(0, 10) & Space(15) & Space(8) & Space(24) & "1")
+        sb.Append("0128ALK" & Zahl(quelle.strBLZ, 8) & "00000000" & Feld(strAuftraggeber, 27) & Date.Today.ToString("ddMMyy") & Space(4) &
+                  Zahl(quelle.strKontonummer, 10) & Zahl(0, 10) & Space(15) & Space(8) & Space(24) & "1")
 
         Dim feedback As New List(Of KontoFeedback)
         Dim intAnzahl As Integer, lngSummeKto, lngSummeBLZ, lngSummeBetrag As Long
@@ -297,12 +297,12 @@ Public Class Banking
             Dim strFehler As String = Nothing
             If ziel.intBetrag <= 0 Then
                 strFehler = "Der Betrag ist nicht positiv."
-            ElseIf Not IstZiffern(ziel.intBLZ, 8, 8) Then
-                strFehler = "Die Bankleitzahl '" & ziel.intBLZ & "' ist ungültig."
-            ElseIf Not IstZiffern(ziel.intKontonummer, 1, 10) Then
-                strFehler = "Die Kontonummer '" & ziel.intKontonummer & "' ist ungültig."
+            ElseIf Not IstZiffern(ziel.strBLZ, 8, 8) Then
+                strFehler = "Die Bankleitzahl '" & ziel.strBLZ & "' ist ungültig."
+            ElseIf Not IstZiffern(ziel.strKontonummer, 1, 10) Then
+                strFehler = "Die Kontonummer '" & ziel.strKontonummer & "' ist ungültig."
             Else
-                Dim strBLZ = ziel.intBLZ.Trim, strKto = ziel.intKontonummer.Trim
+                Dim strBLZ = ziel.strBLZ.Trim, strKto = ziel.strKontonummer.Trim
                 ' Erweiterungsteile: 01 Name des Zahlungspflichtigen, 02 Verwendungszweck, 03 Name des Auftraggebers
                 Dim strName = DTAText(ziel.strInhaber), strZweck = DTAText(ziel.strVerwendungszweck).Trim
                 Dim erw As New List(Of String)
@@ -320,7 +320,7 @@ Public Class Banking
                 ' C-Satz, Textschlüssel 05000 = Lastschrift (Einzugsermächtigung)
                 Dim c As New StringBuilder
                 c.Append((187 + 29 * erw.Count).ToString("0000") & "C" & "00000000" & strBLZ & Zahl(strKto, 10) & Zahl(0, 13) &
-                         "05000" & " " & Zahl(0, 11) & Zahl(quelle.intBLZ, 8) & Zahl(quelle.intKontonummer, 10) & Zahl(ziel.intBetrag, 11) & Space(3) &
+                         "05000" & " " & Zahl(0, 11) & Zahl(quelle.strBLZ, 8) & Zahl(quelle.strKontonummer, 10) & Zahl(ziel.intBetrag, 11) & Space(3) &
                          Feld(strName, 27) & Space(8))
                 c.Append(Feld(strAuftraggeber, 27) & Feld(strZweck, 27) & "1" & Space(2) & erw.Count.ToString("00"))
                 For i = 0 To erw.Count - 1

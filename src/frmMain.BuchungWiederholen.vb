@@ -66,15 +66,15 @@ Partial Public Class frmMain
                     konto.strInhaber = konto_inhaber
                     konto.strGläubigernummer = gläubiger
 
-                    ' Index 0 of cmbVerfahren means SEPA; then intBLZ and intKontonummer hold BIC
+                    ' Index 0 of cmbVerfahren means SEPA; then strBLZ and strKontonummer hold BIC
                     ' and IBAN instead of BLZ and account number.
                     If fBank.cmbVerfahren.SelectedIndex = 0 Then
                         'SEPA
-                        konto.intBLZ = Banking.BLZtoBIC(konto_blz, sqlconn)
-                        konto.intKontonummer = Banking.KtoBLZtoIBAN(konto_number, konto_blz)
+                        konto.strBLZ = Banking.BLZtoBIC(konto_blz, sqlconn)
+                        konto.strKontonummer = Banking.KtoBLZtoIBAN(konto_number, konto_blz)
                     Else
-                        konto.intBLZ = konto_blz
-                        konto.intKontonummer = konto_number
+                        konto.strBLZ = konto_blz
+                        konto.strKontonummer = konto_number
                     End If
 
                     ' Kontoliste generieren, und die Beträge hinzufügen
@@ -93,8 +93,8 @@ Partial Public Class frmMain
                     daten.intBetrag = dgBuchungen.SelectedRows(0).Cells("betrag").Value * 100
                     daten.strVerwendungszweck = dgBuchungen.SelectedRows(0).Cells("verwendungszweck").Value.ToString
                     If fBank.cmbVerfahren.SelectedIndex = 0 Then
-                        daten.intKontonummer = Banking.KtoBLZtoIBAN(dgBuchungen.SelectedRows(0).Cells("bank_konto").Value, dgBuchungen.SelectedRows(0).Cells("bank_blz").Value)
-                        daten.intBLZ = Banking.BLZtoBIC(dgBuchungen.SelectedRows(0).Cells("bank_blz").Value, sqlconn)
+                        daten.strKontonummer = Banking.KtoBLZtoIBAN(dgBuchungen.SelectedRows(0).Cells("bank_konto").Value, dgBuchungen.SelectedRows(0).Cells("bank_blz").Value)
+                        daten.strBLZ = Banking.BLZtoBIC(dgBuchungen.SelectedRows(0).Cells("bank_blz").Value, sqlconn)
                         ' FRST when no earlier debit is found for this payer, RCUR when one is;
                         ' the check sees the IBAN and BIC set just above.
                         If PrüfeObBereitsAbgebucht(daten, sqlconn) = True Then
@@ -103,8 +103,8 @@ Partial Public Class frmMain
                             daten.sAbbuchungsSequenz = SEPA.SequenceType1Code.FRST
                         End If
                     Else
-                        daten.intKontonummer = dgBuchungen.SelectedRows(0).Cells("bank_konto").Value
-                        daten.intBLZ = dgBuchungen.SelectedRows(0).Cells("bank_blz").Value
+                        daten.strKontonummer = dgBuchungen.SelectedRows(0).Cells("bank_konto").Value
+                        daten.strBLZ = dgBuchungen.SelectedRows(0).Cells("bank_blz").Value
                     End If
 
                     ' A missing notification date becomes Nothing, the default Date, instead of
@@ -148,7 +148,7 @@ Partial Public Class frmMain
                         sqlBuchung.Parameters.AddWithValue("?val5", result.strErrorMessage)
                         ' For SEPA this text holds the IBAN and BIC in the places labelled Konto
                         ' and BLZ.
-                        sqlBuchung.Parameters.AddWithValue("?val6", konto.strInhaber & " (Konto " & konto.intKontonummer & " bei BLZ " & konto.intBLZ & ")")
+                        sqlBuchung.Parameters.AddWithValue("?val6", konto.strInhaber & " (Konto " & konto.strKontonummer & " bei BLZ " & konto.strBLZ & ")")
                         sqlBuchung.ExecuteNonQuery()
 
                         ' Mandatsspeicher updaten
@@ -156,7 +156,7 @@ Partial Public Class frmMain
                             ' Versuche, diese Transaktion einem SEPA-Mandat zuzuordnen
                             Dim sqlMandat As New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", sqlconn)
                             sqlMandat.Parameters.AddWithValue("?val1", result.ktoKunde.intKundennummer)
-                            sqlMandat.Parameters.AddWithValue("?val2", result.ktoKunde.intKontonummer)
+                            sqlMandat.Parameters.AddWithValue("?val2", result.ktoKunde.strKontonummer)
                             sqlMandat.ExecuteNonQuery()
                         End If
                     Next
@@ -255,11 +255,11 @@ Partial Public Class frmMain
 
                     If fBank.cmbVerfahren.SelectedIndex = 0 Then
                         'SEPA
-                        konto.intBLZ = Banking.BLZtoBIC(konto_blz, sqlconn)
-                        konto.intKontonummer = Banking.KtoBLZtoIBAN(konto_number, konto_blz)
+                        konto.strBLZ = Banking.BLZtoBIC(konto_blz, sqlconn)
+                        konto.strKontonummer = Banking.KtoBLZtoIBAN(konto_number, konto_blz)
                     Else
-                        konto.intBLZ = konto_blz
-                        konto.intKontonummer = konto_number
+                        konto.strBLZ = konto_blz
+                        konto.strKontonummer = konto_number
                     End If
 
                     ' Kontoliste generieren, und die Beträge hinzufügen
@@ -279,16 +279,16 @@ Partial Public Class frmMain
                             x.intBetrag = u_row.Cells("betrag").Value * 100
                             x.strVerwendungszweck = u_row.Cells("verwendungszweck").Value.ToString
                             If fBank.cmbVerfahren.SelectedIndex = 0 Then
-                                x.intKontonummer = Banking.KtoBLZtoIBAN(u_row.Cells("bank_konto").Value, u_row.Cells("bank_blz").Value)
-                                x.intBLZ = Banking.BLZtoBIC(u_row.Cells("bank_blz").Value, sqlconn)
+                                x.strKontonummer = Banking.KtoBLZtoIBAN(u_row.Cells("bank_konto").Value, u_row.Cells("bank_blz").Value)
+                                x.strBLZ = Banking.BLZtoBIC(u_row.Cells("bank_blz").Value, sqlconn)
                                 If PrüfeObBereitsAbgebucht(x, sqlconn) = True Then
                                     x.sAbbuchungsSequenz = SEPA.SequenceType1Code.RCUR
                                 Else
                                     x.sAbbuchungsSequenz = SEPA.SequenceType1Code.FRST
                                 End If
                             Else
-                                x.intKontonummer = u_row.Cells("bank_konto").Value
-                                x.intBLZ = u_row.Cells("bank_blz").Value
+                                x.strKontonummer = u_row.Cells("bank_konto").Value
+                                x.strBLZ = u_row.Cells("bank_blz").Value
                             End If
                             If Not u_row.Cells("sepa_unterrichtung").Value Is DBNull.Value Then
                                 x.dtBenachrichtigungdatum = u_row.Cells("sepa_unterrichtung").Value
@@ -321,7 +321,7 @@ Partial Public Class frmMain
                         sqlBuchung.Parameters.AddWithValue("?id", ids(a))
                         sqlBuchung.Parameters.AddWithValue("?val4", IIf(feedback(a).blnSuccess, "1", "0"))
                         sqlBuchung.Parameters.AddWithValue("?val5", feedback(a).strErrorMessage)
-                        sqlBuchung.Parameters.AddWithValue("?val7", konto.strInhaber & " (Konto " & konto.intKontonummer & " bei BLZ " & konto.intBLZ & ")")
+                        sqlBuchung.Parameters.AddWithValue("?val7", konto.strInhaber & " (Konto " & konto.strKontonummer & " bei BLZ " & konto.strBLZ & ")")
                         sqlBuchung.ExecuteNonQuery()
 
                         ' Mandatsspeicher updaten
@@ -329,7 +329,7 @@ Partial Public Class frmMain
                             ' Versuche, diese Transaktion einem SEPA-Mandat zuzuordnen
                             Dim sqlMandat As New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", sqlconn)
                             sqlMandat.Parameters.AddWithValue("?val1", feedback(a).ktoKunde.intKundennummer)
-                            sqlMandat.Parameters.AddWithValue("?val2", feedback(a).ktoKunde.intKontonummer)
+                            sqlMandat.Parameters.AddWithValue("?val2", feedback(a).ktoKunde.strKontonummer)
                             sqlMandat.ExecuteNonQuery()
                         End If
                     Next

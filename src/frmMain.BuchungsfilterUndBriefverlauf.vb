@@ -146,7 +146,7 @@ Partial Public Class frmMain
     Private Function PrüfeObBereitsAbgebucht(kto As Banking.Konto, ByRef con As MySqlConnection) As Boolean
         Dim cmdCount As New MySqlCommand("SELECT COUNT(*) FROM buchungen_mandate WHERE mandat_id = @mandat_id AND iban = @iban", con)
         cmdCount.Parameters.AddWithValue("@mandat_id", CStr(kto.intKundennummer))
-        cmdCount.Parameters.AddWithValue("@iban", kto.intKontonummer)
+        cmdCount.Parameters.AddWithValue("@iban", kto.strKontonummer)
         Dim intCount As Integer = CInt(cmdCount.ExecuteScalar)
 
         If intCount > 0 Then

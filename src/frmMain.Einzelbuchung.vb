@@ -105,15 +105,15 @@ Partial Public Class frmMain
 
                     quellkonto.strInhaber = Banking.UmlauteErsetzen(strInhaber)
                     quellkonto.strGläubigernummer = strGläubigernummer
-                    ' Index 0 is SEPA and any other index is DTAUS. For SEPA, intBLZ and
-                    ' intKontonummer carry the BIC and IBAN instead of the bank code and account
+                    ' Index 0 is SEPA and any other index is DTAUS. For SEPA, strBLZ and
+                    ' strKontonummer carry the BIC and IBAN instead of the bank code and account
                     ' number.
                     If formQuellbank.cmbVerfahren.SelectedIndex = 0 Then 'SELECTION = 0 =SEPA
-                        quellkonto.intBLZ = Banking.BLZtoBIC(strBLZ, mySqlConn)
-                        quellkonto.intKontonummer = Banking.KtoBLZtoIBAN(strKontonummer, strBLZ)
+                        quellkonto.strBLZ = Banking.BLZtoBIC(strBLZ, mySqlConn)
+                        quellkonto.strKontonummer = Banking.KtoBLZtoIBAN(strKontonummer, strBLZ)
                     Else
-                        quellkonto.intBLZ = strBLZ
-                        quellkonto.intKontonummer = strKontonummer
+                        quellkonto.strBLZ = strBLZ
+                        quellkonto.strKontonummer = strKontonummer
                     End If
 
 
@@ -136,8 +136,8 @@ Partial Public Class frmMain
 
                         If formQuellbank.cmbVerfahren.SelectedIndex = 0 Then ' = SEPA
                             'BLZ --> BIC, Kontonummer --> IBAN
-                            zielkonto.intKontonummer = Banking.KtoBLZtoIBAN(CStr(zeile.Cells("bank_konto").Value), CStr(zeile.Cells("bank_blz").Value))
-                            zielkonto.intBLZ = Banking.BLZtoBIC(CStr(zeile.Cells("bank_blz").Value), mySqlConn)
+                            zielkonto.strKontonummer = Banking.KtoBLZtoIBAN(CStr(zeile.Cells("bank_konto").Value), CStr(zeile.Cells("bank_blz").Value))
+                            zielkonto.strBLZ = Banking.BLZtoBIC(CStr(zeile.Cells("bank_blz").Value), mySqlConn)
 
                             'Prüfen, ob bereits abgebucht wurde
                             If PrüfeObBereitsAbgebucht(zielkonto, mySqlConn) Then
@@ -149,8 +149,8 @@ Partial Public Class frmMain
                             End If
                         Else
                             'Zielkonto = Mitgliedskonto
-                            zielkonto.intKontonummer = CStr(zeile.Cells("bank_konto").Value)
-                            zielkonto.intBLZ = CStr(zeile.Cells("bank_blz").Value)
+                            zielkonto.strKontonummer = CStr(zeile.Cells("bank_konto").Value)
+                            zielkonto.strBLZ = CStr(zeile.Cells("bank_blz").Value)
                         End If
 
                         'Buchungsdaten
@@ -224,9 +224,9 @@ Partial Public Class frmMain
                             cmd.Parameters.AddWithValue("?val6", rueckgabe.ktoKunde.intZusatzbeitrag / 100) 'Beitrag
                             ' The `zielkonto` column receives the source account text, while
                             ' `realkonto` (?val9) holds the debited member's account.
-                            cmd.Parameters.AddWithValue("?val7", quellkonto.strInhaber & " (Konto " & quellkonto.intKontonummer & " bei BLZ " & quellkonto.intBLZ & ")") 'Pendant des selektierten Konto-Raw-Strings
+                            cmd.Parameters.AddWithValue("?val7", quellkonto.strInhaber & " (Konto " & quellkonto.strKontonummer & " bei BLZ " & quellkonto.strBLZ & ")") 'Pendant des selektierten Konto-Raw-Strings
                             cmd.Parameters.AddWithValue("?val8", IIf(formQuellbank.cmbVerfahren.SelectedIndex = 0, "SEPA", "DTA"))
-                            cmd.Parameters.AddWithValue("?val9", IIf(formQuellbank.cmbVerfahren.SelectedIndex = 0, "IBAN: " & rueckgabe.ktoKunde.intKontonummer & ", BIC: " & rueckgabe.ktoKunde.intBLZ, "Kto: " & rueckgabe.ktoKunde.intKontonummer & ", BLZ: " & rueckgabe.ktoKunde.intBLZ))
+                            cmd.Parameters.AddWithValue("?val9", IIf(formQuellbank.cmbVerfahren.SelectedIndex = 0, "IBAN: " & rueckgabe.ktoKunde.strKontonummer & ", BIC: " & rueckgabe.ktoKunde.strBLZ, "Kto: " & rueckgabe.ktoKunde.strKontonummer & ", BLZ: " & rueckgabe.ktoKunde.strBLZ))
                             cmd.ExecuteNonQuery()
 
                             ' LastInsertedId belongs to this INSERT command, so it must be read
@@ -240,7 +240,7 @@ Partial Public Class frmMain
                                 ' key.
                                 cmd = New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", mySqlConn)
                                 cmd.Parameters.AddWithValue("?val1", rueckgabe.ktoKunde.intKundennummer)
-                                cmd.Parameters.AddWithValue("?val2", rueckgabe.ktoKunde.intKontonummer)
+                                cmd.Parameters.AddWithValue("?val2", rueckgabe.ktoKunde.strKontonummer)
                                 cmd.ExecuteNonQuery()
                             End If
 
@@ -285,8 +285,8 @@ Partial Public Class frmMain
 
                         If formQuellbank.cmbVerfahren.SelectedIndex = 0 Then 'SEPA
                             'BLZ --> BIC, Kontonummer --> IBAN
-                            zielkonto.intKontonummer = Banking.KtoBLZtoIBAN(CStr(zeile.Cells("bank_konto").Value), CStr(zeile.Cells("bank_blz").Value))
-                            zielkonto.intBLZ = Banking.BLZtoBIC(CStr(zeile.Cells("bank_blz").Value), mySqlConn)
+                            zielkonto.strKontonummer = Banking.KtoBLZtoIBAN(CStr(zeile.Cells("bank_konto").Value), CStr(zeile.Cells("bank_blz").Value))
+                            zielkonto.strBLZ = Banking.BLZtoBIC(CStr(zeile.Cells("bank_blz").Value), mySqlConn)
 
                             'Prüfen, ob bereits abgebucht wurde
                             If PrüfeObBereitsAbgebucht(zielkonto, mySqlConn) Then
@@ -296,8 +296,8 @@ Partial Public Class frmMain
                             End If
                         Else
                             'Zielkonto = Mitgliedskonto
-                            zielkonto.intKontonummer = CStr(zeile.Cells("bank_konto").Value)
-                            zielkonto.intBLZ = CStr(zeile.Cells("bank_blz").Value)
+                            zielkonto.strKontonummer = CStr(zeile.Cells("bank_konto").Value)
+                            zielkonto.strBLZ = CStr(zeile.Cells("bank_blz").Value)
                         End If
 
                         'Einzufügen, damit die Daten im portierbaren Format für die DTAUS-Erzeugung vorliegen
@@ -342,9 +342,9 @@ Partial Public Class frmMain
                             cmd.Parameters.AddWithValue("?val5", rueckgabe.strErrorMessage) 'Fehlermeldung
                             cmd.Parameters.AddWithValue("?val6", rueckgabe.ktoKunde.intVerwaltungsgebühr / 100) 'Verwaltungsgebühr
                             cmd.Parameters.AddWithValue("?val7", rueckgabe.ktoKunde.intZusatzbeitrag / 100) 'Zusatzbeitrag
-                            cmd.Parameters.AddWithValue("?val8", quellkonto.strInhaber & " (Konto " & quellkonto.intKontonummer & " bei BLZ " & quellkonto.intBLZ & ")") 'Pendant des selektierten Konto-Raw-Strings
+                            cmd.Parameters.AddWithValue("?val8", quellkonto.strInhaber & " (Konto " & quellkonto.strKontonummer & " bei BLZ " & quellkonto.strBLZ & ")") 'Pendant des selektierten Konto-Raw-Strings
                             cmd.Parameters.AddWithValue("?val9", IIf(formQuellbank.cmbVerfahren.SelectedIndex = 0, "SEPA", "DTA"))
-                            cmd.Parameters.AddWithValue("?val10", IIf(formQuellbank.cmbVerfahren.SelectedIndex = 0, "IBAN: " & rueckgabe.ktoKunde.intKontonummer & ", BIC: " & rueckgabe.ktoKunde.intBLZ, "Kto: " & rueckgabe.ktoKunde.intKontonummer & ", BLZ: " & rueckgabe.ktoKunde.intBLZ))
+                            cmd.Parameters.AddWithValue("?val10", IIf(formQuellbank.cmbVerfahren.SelectedIndex = 0, "IBAN: " & rueckgabe.ktoKunde.strKontonummer & ", BIC: " & rueckgabe.ktoKunde.strBLZ, "Kto: " & rueckgabe.ktoKunde.strKontonummer & ", BLZ: " & rueckgabe.ktoKunde.strBLZ))
                             cmd.ExecuteNonQuery()
 
                             Dim intBuchungID As Long = cmd.LastInsertedId 'Letzte ID (Buchung) holen, für Notizmodul
@@ -353,7 +353,7 @@ Partial Public Class frmMain
                             If formQuellbank.cmbVerfahren.SelectedIndex = 0 And rueckgabe.blnSuccess Then
                                 cmd = New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", mySqlConn)
                                 cmd.Parameters.AddWithValue("?val1", rueckgabe.ktoKunde.intKundennummer)
-                                cmd.Parameters.AddWithValue("?val2", rueckgabe.ktoKunde.intKontonummer)
+                                cmd.Parameters.AddWithValue("?val2", rueckgabe.ktoKunde.strKontonummer)
                                 cmd.ExecuteNonQuery()
                             End If
 

@@ -93,14 +93,14 @@ Partial Public Class frmMain
                     FirmenKonto.strInhaber = Banking.UmlauteErsetzen(sKontoInhaber)
                     FirmenKonto.strGläubigernummer = sGläubiger
 
-                    ' Index 0 of cmbVerfahren is SEPA and anything else is DTA. For SEPA, intBLZ
-                    ' and intKontonummer hold the BIC and IBAN instead of BLZ and account number.
+                    ' Index 0 of cmbVerfahren is SEPA and anything else is DTA. For SEPA, strBLZ
+                    ' and strKontonummer hold the BIC and IBAN instead of BLZ and account number.
                     If ziel.cmbVerfahren.SelectedIndex = 0 Then
-                        FirmenKonto.intBLZ = Banking.BLZtoBIC(sBLZ, DBCon)
-                        FirmenKonto.intKontonummer = Banking.KtoBLZtoIBAN(KontoNummer, sBLZ)
+                        FirmenKonto.strBLZ = Banking.BLZtoBIC(sBLZ, DBCon)
+                        FirmenKonto.strKontonummer = Banking.KtoBLZtoIBAN(KontoNummer, sBLZ)
                     Else
-                        FirmenKonto.intBLZ = sBLZ
-                        FirmenKonto.intKontonummer = KontoNummer
+                        FirmenKonto.strBLZ = sBLZ
+                        FirmenKonto.strKontonummer = KontoNummer
                     End If
 #End Region
 
@@ -139,8 +139,8 @@ Partial Public Class frmMain
 
                                 If ziel.cmbVerfahren.SelectedIndex = 0 Then ' SEPA
                                     ' KONTONUMMER UND BLZ BENÖTIGEN ALS IBAN/BIC, BIC DURCH SUCHE IN MITGLIEDERDATENBANK SUCHEN!
-                                    KundenKonto.intKontonummer = Banking.KtoBLZtoIBAN(zeile.Cells("bank_konto").Value, zeile.Cells("bank_blz").Value)
-                                    KundenKonto.intBLZ = Banking.BLZtoBIC(zeile.Cells("bank_blz").Value, DBCon) ' SEARCH FOR IT IN KONTO TABLE
+                                    KundenKonto.strKontonummer = Banking.KtoBLZtoIBAN(zeile.Cells("bank_konto").Value, zeile.Cells("bank_blz").Value)
+                                    KundenKonto.strBLZ = Banking.BLZtoBIC(zeile.Cells("bank_blz").Value, DBCon) ' SEARCH FOR IT IN KONTO TABLE
 
                                     ' Check, ob bereits abgebucht wurde und somit ein RCUR/FRST Typ vorliegen muss. NUR FÜR SEPAe NÖTIG!
                                     If PrüfeObBereitsAbgebucht(KundenKonto, DBCon) Then
@@ -149,8 +149,8 @@ Partial Public Class frmMain
                                         KundenKonto.sAbbuchungsSequenz = SEPA.SequenceType1Code.FRST
                                     End If
                                 Else ' DTA
-                                    KundenKonto.intKontonummer = zeile.Cells("bank_konto").Value
-                                    KundenKonto.intBLZ = zeile.Cells("bank_blz").Value
+                                    KundenKonto.strKontonummer = zeile.Cells("bank_konto").Value
+                                    KundenKonto.strBLZ = zeile.Cells("bank_blz").Value
                                 End If
 
                                 KundenKonten.Add(KundenKonto)
@@ -200,11 +200,11 @@ Partial Public Class frmMain
                             SQuery.Parameters.AddWithValue("?val4", IIf(Buchung.blnSuccess, "1", "0"))
                             SQuery.Parameters.AddWithValue("?val5", Buchung.strErrorMessage)
                             SQuery.Parameters.AddWithValue("?val6", Buchung.ktoKunde.intZusatzbeitrag / 100)
-                            SQuery.Parameters.AddWithValue("?val7", FirmenKonto.strInhaber & " (Konto " & FirmenKonto.intKontonummer & " bei BLZ " & FirmenKonto.intBLZ & ")")
+                            SQuery.Parameters.AddWithValue("?val7", FirmenKonto.strInhaber & " (Konto " & FirmenKonto.strKontonummer & " bei BLZ " & FirmenKonto.strBLZ & ")")
                             SQuery.Parameters.AddWithValue("?val8", IIf(ziel.cmbVerfahren.SelectedIndex = 0, "SEPA", "DTA"))
                             ' The account text follows the method, because the same fields hold
                             ' IBAN/BIC for SEPA and account number/BLZ for DTA.
-                            SQuery.Parameters.AddWithValue("?val9", IIf(ziel.cmbVerfahren.SelectedIndex = 0, "IBAN: " & Buchung.ktoKunde.intKontonummer & ", BIC: " & Buchung.ktoKunde.intBLZ, "Kto: " & Buchung.ktoKunde.intKontonummer & ", BLZ: " & Buchung.ktoKunde.intBLZ))
+                            SQuery.Parameters.AddWithValue("?val9", IIf(ziel.cmbVerfahren.SelectedIndex = 0, "IBAN: " & Buchung.ktoKunde.strKontonummer & ", BIC: " & Buchung.ktoKunde.strBLZ, "Kto: " & Buchung.ktoKunde.strKontonummer & ", BLZ: " & Buchung.ktoKunde.strBLZ))
                             SQuery.ExecuteNonQuery()
                             ' Read right after the insert, before SQuery is replaced, so the note
                             ' can reference this booking as "#BUCHUNG<id>".
@@ -214,7 +214,7 @@ Partial Public Class frmMain
                             If ziel.cmbVerfahren.SelectedIndex = 0 And Buchung.blnSuccess Then
                                 SQuery = New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", DBCon)
                                 SQuery.Parameters.AddWithValue("?val1", Buchung.ktoKunde.intKundennummer)
-                                SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.intKontonummer)
+                                SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.strKontonummer)
                                 SQuery.ExecuteNonQuery()
                             End If
 
@@ -267,8 +267,8 @@ Partial Public Class frmMain
 
                                 If ziel.cmbVerfahren.SelectedIndex = 0 Then ' SEPA
                                     ' KONTONUMMER UND BLZ BENÖTIGEN ALS IBAN/BIC, BIC DURCH SUCHE IN MITGLIEDERDATENBANK SUCHEN!
-                                    KundenKonto.intKontonummer = Banking.KtoBLZtoIBAN(zeile.Cells("bank_konto").Value, zeile.Cells("bank_blz").Value)
-                                    KundenKonto.intBLZ = Banking.BLZtoBIC(zeile.Cells("bank_blz").Value, DBCon) ' SEARCH FOR IT IN KONTO TABLE
+                                    KundenKonto.strKontonummer = Banking.KtoBLZtoIBAN(zeile.Cells("bank_konto").Value, zeile.Cells("bank_blz").Value)
+                                    KundenKonto.strBLZ = Banking.BLZtoBIC(zeile.Cells("bank_blz").Value, DBCon) ' SEARCH FOR IT IN KONTO TABLE
 
                                     ' Check, ob bereits abgebucht wurde und somit ein RCUR/FRST Typ vorliegen muss. NUR FÜR SEPAe NÖTIG!
                                     If PrüfeObBereitsAbgebucht(KundenKonto, DBCon) Then
@@ -277,8 +277,8 @@ Partial Public Class frmMain
                                         KundenKonto.sAbbuchungsSequenz = SEPA.SequenceType1Code.FRST
                                     End If
                                 Else ' DTA
-                                    KundenKonto.intKontonummer = zeile.Cells("bank_konto").Value
-                                    KundenKonto.intBLZ = zeile.Cells("bank_blz").Value
+                                    KundenKonto.strKontonummer = zeile.Cells("bank_konto").Value
+                                    KundenKonto.strBLZ = zeile.Cells("bank_blz").Value
                                 End If
 
                                 KundenKonten.Add(KundenKonto)
@@ -324,9 +324,9 @@ Partial Public Class frmMain
                             SQuery.Parameters.AddWithValue("?val5", Buchung.strErrorMessage)
                             SQuery.Parameters.AddWithValue("?val6", Buchung.ktoKunde.intVerwaltungsgebühr / 100)
                             SQuery.Parameters.AddWithValue("?val7", Buchung.ktoKunde.intZusatzbeitrag / 100)
-                            SQuery.Parameters.AddWithValue("?val8", FirmenKonto.strInhaber & " (Konto " & FirmenKonto.intKontonummer & " bei BLZ " & FirmenKonto.intBLZ & ")")
+                            SQuery.Parameters.AddWithValue("?val8", FirmenKonto.strInhaber & " (Konto " & FirmenKonto.strKontonummer & " bei BLZ " & FirmenKonto.strBLZ & ")")
                             SQuery.Parameters.AddWithValue("?val9", IIf(ziel.cmbVerfahren.SelectedIndex = 0, "SEPA", "DTA"))
-                            SQuery.Parameters.AddWithValue("?val10", IIf(ziel.cmbVerfahren.SelectedIndex = 0, "IBAN: " & Buchung.ktoKunde.intKontonummer & ", BIC: " & Buchung.ktoKunde.intBLZ, "Kto: " & Buchung.ktoKunde.intKontonummer & ", BLZ: " & Buchung.ktoKunde.intBLZ))
+                            SQuery.Parameters.AddWithValue("?val10", IIf(ziel.cmbVerfahren.SelectedIndex = 0, "IBAN: " & Buchung.ktoKunde.strKontonummer & ", BIC: " & Buchung.ktoKunde.strBLZ, "Kto: " & Buchung.ktoKunde.strKontonummer & ", BLZ: " & Buchung.ktoKunde.strBLZ))
                             SQuery.ExecuteNonQuery()
                             Dim BuchungsID As Long = SQuery.LastInsertedId
 
@@ -334,7 +334,7 @@ Partial Public Class frmMain
                             If ziel.cmbVerfahren.SelectedIndex = 0 And Buchung.blnSuccess Then
                                 SQuery = New MySqlCommand("REPLACE INTO buchungen_mandate VALUES (?val1, ?val2)", DBCon)
                                 SQuery.Parameters.AddWithValue("?val1", Buchung.ktoKunde.intKundennummer)
-                                SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.intKontonummer)
+                                SQuery.Parameters.AddWithValue("?val2", Buchung.ktoKunde.strKontonummer)
                                 SQuery.ExecuteNonQuery()
                             End If
 

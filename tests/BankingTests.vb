@@ -64,7 +64,7 @@ Public Class BankingTests
 
 #Region "Lastschriftdateien"
     Private Shared Function Schuldner(nr As Long, kto As String, blz As String, cent As Long, Optional seq As SequenceType1Code = SequenceType1Code.FRST, Optional unterrichtet As Date = Nothing) As Banking.Konto
-        Return New Banking.Konto With {.intKundennummer = nr, .strInhaber = "Müller, Hans " & nr, .intKontonummer = kto, .intBLZ = blz,
+        Return New Banking.Konto With {.intKundennummer = nr, .strInhaber = "Müller, Hans " & nr, .strKontonummer = kto, .strBLZ = blz,
             .intBetrag = cent, .strVerwendungszweck = "Mitgliedsbeitrag 2024 und Zusatzbeitrag Jugend", .sAbbuchungsSequenz = seq, .dtBenachrichtigungdatum = unterrichtet}
     End Function
 
@@ -84,7 +84,7 @@ Public Class BankingTests
     <Fact>
     Public Sub SEPA_Datei()
         Dim quelle As New Banking.Konto With {.strInhaber = "Sportverein Musterstadt", .strGläubigernummer = "DE98ZZZ09999999999",
-            .intKontonummer = "DE89370400440532013000", .intBLZ = "COBADEFFXXX"}
+            .strKontonummer = "DE89370400440532013000", .strBLZ = "COBADEFFXXX"}
         Dim ziele As New List(Of Banking.Konto) From {
             Schuldner(1, "DE02120300000000202051", "BYLADEM1001", 1250, SequenceType1Code.FRST, #1/15/2024#),
             Schuldner(2, "DE02500105170137075030", "INGDDEFFXXX", 3000, SequenceType1Code.RCUR, #2/1/2024#),
@@ -140,7 +140,7 @@ Public Class BankingTests
 
     <Fact>
     Public Sub DTAUS_Datei()
-        Dim quelle As New Banking.Konto With {.strInhaber = "Sportverein Musterstadt", .intKontonummer = "532013000", .intBLZ = "37040044"}
+        Dim quelle As New Banking.Konto With {.strInhaber = "Sportverein Musterstadt", .strKontonummer = "532013000", .strBLZ = "37040044"}
         Dim ziele As New List(Of Banking.Konto) From {
             Schuldner(1, "202051", "12030000", 1250),
             Schuldner(2, "137075030", "50010517", 3000),
