@@ -8,13 +8,13 @@ SET NAMES utf8mb4;
 
 CREATE TABLE system_config (
   name  VARCHAR(100) NOT NULL,          -- 'last_bic_update', 'smtp_senderaddress', 'modules_<MACHINENAME>', ...
-  value TEXT NOT NULL,                  -- a NULL here breaks frmMain.Start.vb:73 and frmMain.MailverlaufUndMassenmail.vb:262
-  PRIMARY KEY (name)                    -- REPLACE INTO ... needs it (frmMain.Start.vb:127)
+  value TEXT NOT NULL,                  -- a NULL here breaks frmMain.Start.vb and frmMain.MailverlaufUndMassenmail.vb
+  PRIMARY KEY (name)                    -- REPLACE INTO ... needs it (frmMain.Start.vb)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE system_log (
   id        INT NOT NULL AUTO_INCREMENT,
-  zeitpunkt DATETIME NOT NULL,          -- ORDER BY zeitpunkt (frmMain.Einstellungen.vb:530)
+  zeitpunkt DATETIME NOT NULL,          -- ORDER BY zeitpunkt (frmMain.Einstellungen.vb)
   station   VARCHAR(64) NOT NULL,       -- Environment.MachineName
   eintrag   TEXT NOT NULL,
   PRIMARY KEY (id)
@@ -22,7 +22,7 @@ CREATE TABLE system_log (
 
 CREATE TABLE update_texts (
   id        INT NOT NULL AUTO_INCREMENT,
-  name      VARCHAR(64) NOT NULL,       -- Environment.MachineName (frmMain.Start.vb:153-154)
+  name      VARCHAR(64) NOT NULL,       -- Environment.MachineName (frmMain.Start.vb)
   version   VARCHAR(50) NOT NULL,
   zeitpunkt DATETIME NOT NULL,
   text      TEXT NOT NULL,
@@ -34,7 +34,7 @@ CREATE TABLE bicliste (
   bankleitzahl VARCHAR(11) NOT NULL,
   bic          VARCHAR(11) NOT NULL,
   country      VARCHAR(64) NOT NULL,
-  PRIMARY KEY (bankleitzahl)            -- REPLACE INTO ... needs a unique key (frmMain.Start.vb:119)
+  PRIMARY KEY (bankleitzahl)            -- REPLACE INTO ... needs a unique key (frmMain.Start.vb)
 ) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4;
 
 CREATE TABLE sparten (
@@ -138,7 +138,7 @@ CREATE TABLE verbandsmitglieder (
   last_sync                 DATETIME NULL,
   PRIMARY KEY (id),
   KEY (verband_id)
-) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 AUTO_INCREMENT=10000000;  -- member numbers must have 8 digits (frmMain.VersicherungSpeichernUndFilterboxen.vb:193)
+) ENGINE=InnoDB DEFAULT CHARSET=utf8mb4 AUTO_INCREMENT=10000000;  -- member numbers must have 8 digits (frmMain.VersicherungSpeichernUndFilterboxen.vb)
 
 CREATE TABLE versicherungsnehmer (
   id                           INT NOT NULL AUTO_INCREMENT,
